@@ -1,0 +1,72 @@
+Imports System.IO
+Imports System.Text
+Imports cwCaptchaRec
+Imports cwCaptchaRec.vercode
+Imports cwSPS_WebDriverLib
+Imports cwSPS_SevUtilsLib
+Imports OpenQA.Selenium
+Imports System.IO.Compression
+
+Namespace normeTix
+Partial Public Class frmMain
+    Inherits Form
+
+    ''' <summary>
+    ''' 全部选中数据
+    ''' </summary>
+    Private Sub HandleKeyDownSelectAll(ByVal a As Object, ByVal b As KeyEventArgs)
+        ' Comparing with Keys.Control means Ctrl alone, so Ctrl+Shift+A does not select all.
+        Dim ctrl_a As Boolean = (GetKeyModifiers(b) = Keys.Control) And (GetKeyCode(b) = Keys.A)
+        If ctrl_a Then
+            SelectAllText(GetKwTextBox(Me))
+        End If
+    End Sub
+
+    Private Sub HandleKeyPressSuppress(ByVal a As Object, ByVal b As KeyPressEventArgs)
+        ' ChrW(8) is Backspace, and it must stay allowed or typed digits could not be erased.
+        Dim isAllowed As Boolean = IsDigitChar(GetKeyChar(b)) Or GetKeyChar(b) = ChrW(8)
+        If Not isAllowed Then
+            SetKeyHandled(b, True)
+        Else
+            SetKeyHandled(b, False)
+        End If
+    End Sub
+
+    Private Sub OnMainFormLoad(ByVal a As Object, ByVal b As EventArgs)
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.x5dqFEg0KO)
+    End Sub
+
+    Private Sub SaveRankings(ByVal a As Object, ByVal b As System.EventArgs)
+        Dim sw As System.IO.StreamWriter
+        Dim sw2 As System.IO.StreamWriter
+        ' When _isBusy is set, the confirmation is skipped and everything is cleared without
+        ' asking.
+        If Not _isBusy Then
+            If ShowMessage(ResolveFromIndex(39466), MsgBoxStyle.YesNo, ResolveFromIndex(500)) = MsgBoxResult.No Then
+                Return
+            End If
+        End If
+        ClearListItems(GetListItems(GetRankList(Me)))
+        ClearListItems(GetListItems(GetAltList(Me)))
+        ClearListItems(GetListItems(GetRankCount(Me)))
+        ' Append is False, so the file is truncated. The empty WriteLine leaves one line break,
+        ' not a zero-byte file.
+        sw = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35768))), False, CType(GetDefaultEncoding(), Encoding))
+        WriteLineToWriter(sw, "")
+        sw.Close()
+        sw2 = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732))), False, CType(GetDefaultEncoding(), Encoding))
+        WriteLineToWriter(sw2, "")
+        sw2.Close()
+        SetTextBoxText(GetNoRankTextBox(Me), "")
+    End Sub
+
+    Private Sub RunSafely(ByVal a As Object, ByVal b As System.EventArgs)
+        Try
+            GenerateReport()
+        Catch ex As Exception
+            ShowMessage(ResolveFromIndex(39534), MsgBoxStyle.OkOnly, ResolveFromIndex(34594))
+        End Try
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,132 @@
+Imports System.IO
+Imports System.Text
+Imports System.Runtime.InteropServices
+Imports System.Net
+Imports Newtonsoft
+Imports OpenQA.Selenium
+Imports OpenQA.Selenium.PhantomJS
+Imports OpenQA.Selenium.Support.UI
+Imports OpenQA.Selenium.Interactions
+Imports System.Security.Cryptography
+
+
+Namespace normeTix
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Private Sub RunWorkflow(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The chosen engine is saved first, before the refresh below and the column changes.
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.Standard)
+        RunWorkflow()
+        SetTimerEnabled(InvokeFormAction1(Me), True)
+        ' This engine only gets device ResolveFromIndex(2442); ValidateAndNotify enforces the same
+        ' pairing when the device is changed.
+        If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2550), False) = 0 Then
+            SetComboBoxText(GetDeviceComboBox(Me), ResolveFromIndex(2442))
+        End If
+        ' The check-back timer stays in whatever state it was only for engines 2422 and 2506;
+        ' every other engine turns it off.
+        If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2422), False) <> 0 And CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2506), False) <> 0 Then
+            SetTimerEnabled(GetCheckBackTimerObject(Me), False)
+        End If
+        Dim strSearch As String = CStr(GetComboText(GetSearchComboBox(Me)))
+        If CompareStrings(strSearch, ResolveFromIndex(2422), False) = 0 OrElse CompareStrings(strSearch, ResolveFromIndex(2526), False) = 0 Then
+            ' A width of 0 hides a column, so each engine block decides which result columns are
+            ' visible. Engines 2422 and 2526 share one layout.
+            SetColumnHeaderWidth(InvokeFormAction2(Me), 100)
+            SetColumnHeaderWidth(InvokeFormAction3(Me), 100)
+            SetColumnHeaderWidth(InvokeFormAction4(Me), 100)
+            SetColumnHeaderWidth(InvokeFormAction5(Me), 100)
+            SetColumnHeaderWidth(InvokeFormAction6(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction7(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction8(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction9(Me), 150)
+            SetColumnHeaderWidth(InvokeFormAction10(Me), 200)
+            SetColumnHeaderWidth(InvokeFormAction11(Me), 300)
+        ElseIf CompareStrings(strSearch, ResolveFromIndex(2506), False) = 0 Then
+            SetColumnHeaderWidth(InvokeFormAction2(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction3(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction4(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction5(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction6(Me), 100)
+            SetColumnHeaderWidth(InvokeFormAction7(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction8(Me), 150)
+            SetColumnHeaderWidth(InvokeFormAction9(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction11(Me), 0)
+        ElseIf CompareStrings(strSearch, ResolveFromIndex(2550), False) = 0 Then
+            ' InvokeFormAction11 is not set in this branch, so it keeps the width the previous
+            ' engine left.
+            SetColumnHeaderWidth(InvokeFormAction2(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction3(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction4(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction5(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction6(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction7(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction8(Me), 150)
+            SetColumnHeaderWidth(InvokeFormAction9(Me), 150)
+            SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
+            ' The GetBaiduBackPage control is detached from its parent only when the value read
+            ' under key 34138 equals the same string passed as the third argument.
+            If CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.Standard), ResolveFromIndex(1180), False) = 0 Then
+                SetParentControl(GetBaiduBackPage(Me), Nothing)
+            End If
+        End If
+    End Sub
+
+    Private Sub ResetDisplay(ByVal sender As Object, ByVal e As System.EventArgs)
+        SetTimerEnabled(InvokeFormAction1(Me), False)
+        RunRankCheck()
+    End Sub
+
+    ''' <summary>
+    ''' Any failure returns "". An encodingType other than 1 or 2 matches no Case and returns
+    ''' Nothing.
+    ''' </summary>
+    Private Function DownloadText(ByVal url As String, Optional ByVal encodingType As Byte = 1) As String
+        ProcessEvents()
+
+        Try
+            Dim Client As New WebClient()
+
+            Select Case encodingType
+                Case 1
+                    Dim reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetDefaultEncoding(), Encoding))
+                    Dim sc As String = CStr(ReadStreamToEnd(reader))
+                    DownloadText = sc
+                Case 2
+                    Dim utf8Reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetUtf8Encoding(), Encoding))
+                    Dim utf8Text As String = CStr(ReadStreamToEnd(utf8Reader))
+                    DownloadText = utf8Text
+            End Select
+
+        Catch ex As Exception
+            DownloadText = ""
+        End Try
+    End Function
+
+    Private Sub ApplyCurrentSelection(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowControl(GetFrmSet(GetDgwHolder()))
+    End Sub
+
+    Private Sub ValidateAndNotify(ByVal sender As Object, ByVal e As System.EventArgs)
+        If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2550), False) = 0 Then
+            If CompareStrings(GetComboText(GetDeviceComboBox(Me)), ResolveFromIndex(34288), False) = 0 Then
+                ShowMessage(ResolveFromIndex(43546), MsgBoxStyle.OkOnly, ResolveFromIndex(500))
+                ' The device is reset before the save below, so the rejected device is never
+                ' stored.
+                SetComboBoxText(GetDeviceComboBox(Me), ResolveFromIndex(2442))
+            End If
+        End If
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.Standard)
+    End Sub
+
+    Private Sub RefreshList(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowControl(GetFrmSetUserPw(GetDgwHolder()))
+    End Sub
+
+    Private Sub ReloadList(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowControl(GetFrmSetUserPw(GetDgwHolder()))
+    End Sub
+End Class
+End Namespace

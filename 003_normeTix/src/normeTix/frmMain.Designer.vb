@@ -1,0 +1,125 @@
+Namespace normeTix
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Private _lines As String()
+    Private _primaryDriver As OpenQA.Selenium.IWebDriver
+    Private _secondaryDriver As OpenQA.Selenium.IWebDriver
+    Private _components As System.ComponentModel.IContainer
+    Friend WithEvents tabSet As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cmbCity As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmbPro As System.Windows.Forms.ComboBox
+    Friend WithEvents tabMain As System.Windows.Forms.TabControl
+    Friend WithEvents pageRank As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents tabResult As System.Windows.Forms.TabControl
+    Friend WithEvents pageRankResult As System.Windows.Forms.TabPage
+    Friend WithEvents pageCollection As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents pageBaiduBack As System.Windows.Forms.TabPage
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents lblKwCount As System.Windows.Forms.Label
+    Friend WithEvents txtKw As System.Windows.Forms.TextBox
+    Friend WithEvents btnClearKw As System.Windows.Forms.Button
+    Friend WithEvents btnExp As System.Windows.Forms.Button
+    Friend WithEvents btnClearResult As System.Windows.Forms.Button
+    Friend WithEvents btnStart As System.Windows.Forms.Button
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents ExtraPage As System.Windows.Forms.TabPage
+    Friend WithEvents btnClearRes As System.Windows.Forms.Button
+    Friend WithEvents btnExport As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnSureLogin As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtFrom As System.Windows.Forms.TextBox
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lstRank As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lstChuangyi As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader10 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader11 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader12 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader15 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader16 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader17 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader18 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents 菜单ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 关于软件ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 间隔时间设置ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 登录软件帐号ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pageRankCount As System.Windows.Forms.TabPage
+    Friend WithEvents lstRankCount As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader13 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader14 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader19 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader20 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader21 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader22 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents btnCount As System.Windows.Forms.Button
+    Friend WithEvents tmr1 As System.Windows.Forms.Timer
+    Friend WithEvents tmr2 As System.Windows.Forms.Timer
+    Friend WithEvents cmbSearch As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents tmrOpenWebBack As System.Windows.Forms.Timer
+    Friend WithEvents cmbDevice As System.Windows.Forms.ComboBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents ColumnHeader23 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader24 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader25 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader26 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader27 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents 推广帐号设置ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnSetUser As System.Windows.Forms.Button
+    Friend WithEvents btnExpTxt As System.Windows.Forms.Button
+    Friend WithEvents btnChangeMac As System.Windows.Forms.Button
+    Friend WithEvents pageNoRank As System.Windows.Forms.TabPage
+    Friend WithEvents ColumnHeader28 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txtNoRank As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtWaitSplitKw As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplit As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents txtResultKw As System.Windows.Forms.TextBox
+    Friend WithEvents btnSplit As System.Windows.Forms.Button
+    Friend WithEvents btnSetTask As System.Windows.Forms.Button
+    Friend WithEvents btnStart_Multi As System.Windows.Forms.Button
+    Friend WithEvents lblTask As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents btnSetDir As System.Windows.Forms.Button
+    Friend WithEvents btnOpenDir As System.Windows.Forms.Button
+    Friend WithEvents 浏览器兼容处理ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnChromeBug As System.Windows.Forms.Button
+    Friend WithEvents cmbKwType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents btnDel As System.Windows.Forms.Button
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents tmrChkBack As System.Windows.Forms.Timer
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+End Class
+End Namespace

@@ -1,0 +1,165 @@
+Namespace normeTix
+Partial Public Class frmSetTask
+    Inherits Form
+
+    ''' <summary>
+    ''' Only backspace (Keys.Back, code 8) and ASCII digits 48–57 pass. Any other key is replaced by
+    ''' Chr(0), so it never reaches the text box.
+    ''' </summary>
+    Private Sub FilterDigitKeyPress(sender As Object, e As KeyPressEventArgs)
+        Select Case True
+            Case Asc(e.KeyChar) = Keys.Back
+
+            Case Asc(e.KeyChar) >= 48 AndAlso Asc(e.KeyChar) <= 57
+
+            Case Else
+                e.KeyChar = Chr(0)
+        End Select
+    End Sub
+
+    Private Sub FilterNumericKeyPress(sender As Object, e As KeyPressEventArgs)
+        Select Case True
+            Case Asc(e.KeyChar) = Keys.Back
+
+            Case Asc(e.KeyChar) >= 48 AndAlso Asc(e.KeyChar) <= 57
+
+            Case Else
+                e.KeyChar = Chr(0)
+        End Select
+    End Sub
+
+    Private Sub ShowTaskStatus(sender As Object, e As EventArgs)
+        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtMinPage.Text & GetResourceString(44948) & Me.txtMaxPage.Text)
+    End Sub
+    Private Sub ShowTaskInfo(sender As Object, e As EventArgs)
+        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtMinPage.Text & GetResourceString(44948) & Me.txtMaxPage.Text)
+    End Sub
+    Private Sub RebuildRankList(sender As Object, e As EventArgs)
+        ' VB's And binds tighter than Or, so this means: any choice is blank, or cities exist but
+        ' none is checked. Or and And do not short-circuit, so CountMatchingRows always runs.
+        Dim isEmpty As Boolean = Me.cmbDevice.Text = "" Or Me.cmbSearch.Text = "" Or Me.cmbPro.Text = "" Or Me.cmbCity.Items.Count > 0 And CountMatchingRows() = 0 Or Me.cmbKwType.Text = ""
+        If isEmpty Then
+            MsgBox(GetResourceString(59584), MsgBoxStyle.OkOnly, GetResourceString(34594))
+            Return
+        End If
+
+        If Me.cmbCity.Items.Count = 0 Then
+            ' The first column is a 1-based row number, the current count plus one. With 3 rows,
+            ' the new row gets "4".
+            Me.lvRunInfo.Items.Add(CStr(Me.lvRunInfo.Items.Count + 1))
+            Dim y As ListViewItem = Me.lvRunInfo.Items(Me.lvRunInfo.Items.Count - 1)
+            y.SubItems.Add(Me.cmbDevice.Text)
+            y.SubItems.Add(Me.cmbSearch.Text)
+            y.SubItems.Add(Me.cmbKwType.Text)
+            y.SubItems.Add(Me.cmbPro.Text)
+            ' With no city list, a fixed resource text fills the sixth column, so every row keeps
+            ' the same column count.
+            y.SubItems.Add(GetResourceString(2634))
+        Else
+            For x As Integer = 0 To Me.cmbCity.Items.Count - 1
+                Application.DoEvents()
+                If Me.cmbCity.GetItemChecked(x) Then
+                    Me.lvRunInfo.Items.Add(CStr(Me.lvRunInfo.Items.Count + 1))
+                    Dim cityItem As ListViewItem = Me.lvRunInfo.Items(Me.lvRunInfo.Items.Count - 1)
+                    cityItem.SubItems.Add(Me.cmbDevice.Text)
+                    cityItem.SubItems.Add(Me.cmbSearch.Text)
+                    cityItem.SubItems.Add(Me.cmbKwType.Text)
+                    cityItem.SubItems.Add(Me.cmbPro.Text)
+                    cityItem.SubItems.Add(Me.cmbCity.GetItemText(Me.cmbCity.Items(x)))
+                End If
+            Next
+        End If
+        UpdateTaskList()
+    End Sub
+    Private Function CountMatchingRows() As Integer
+        If Me.cmbCity.Items.Count = 0 Then
+            Return 0
+        End If
+
+        Dim checkedCount As Integer = 0
+        For kn As Integer = 0 To Me.cmbCity.Items.Count - 1
+            Application.DoEvents()
+            If Me.cmbCity.GetItemChecked(kn) Then
+                checkedCount += 1
+            End If
+        Next
+        Return checkedCount
+    End Function
+
+    Private Sub ConfirmDeleteRank(sender As Object, e As EventArgs)
+        Dim confirmed As Boolean = MsgBox(GetResourceString(59598), MsgBoxStyle.YesNo, GetResourceString(500)) = MsgBoxResult.Yes
+        If Not confirmed Then
+            Return
+        End If
+        Me.lvRunInfo.Items.Clear()
+        UpdateTaskList()
+    End Sub
+
+    Private Sub LoadRankItems(sender As Object, e As EventArgs)
+        Dim count As Integer = Me.lvRunInfo.SelectedItems.Count
+        Dim hasSelection As Boolean = count > 0
+        ' With no selection, the user gets a message and is never asked to confirm.
+        If hasSelection = False Then
+            MsgBox(GetResourceString(59638), MsgBoxStyle.OkOnly, GetResourceString(500))
+            Return
+        End If
+        Dim confirmed As Boolean = MsgBox(GetResourceString(59612), MsgBoxStyle.YesNo, GetResourceString(500)) = MsgBoxResult.Yes
+        If confirmed Then
+            ' RenumberItems runs once after all removals, so the number column is rewritten only
+            ' at the end.
+            For Each selectedItem As ListViewItem In Me.lvRunInfo.SelectedItems
+                Application.DoEvents()
+                selectedItem.Remove()
+            Next
+            RenumberItems()
+        End If
+    End Sub
+    Private Sub RefreshSelection(sender As Object, e As EventArgs)
+        Me.lvRunInfo.Focus()
+    End Sub
+
+    Private Sub HandleMouseSelect(sender As Object, e As MouseEventArgs)
+        Me.lvRunInfo.Focus()
+    End Sub
+
+    Private Sub CheckStartIndex(sender As Object, e As KeyEventArgs)
+        If Me.txtMinPage.Text = GetResourceString(1180) Then
+            Me.txtMinPage.Text = GetResourceString(1530)
+        End If
+        If CInt(Me.txtMinPage.Text) > Me.lvRunInfo.Items.Count Then
+            MsgBox(GetResourceString(59654), MsgBoxStyle.OkOnly, GetResourceString(500))
+        End If
+        ' The two checks are independent, so both messages can appear for one key press.
+        If CInt(Me.txtMinPage.Text) > CInt(Me.txtMaxPage.Text) Then
+            MsgBox(GetResourceString(59672), MsgBoxStyle.OkOnly, GetResourceString(500))
+        End If
+    End Sub
+    Private Sub HandleRankKeyUp(sender As Object, e As KeyEventArgs)
+        If Me.txtMaxPage.Text = GetResourceString(1180) Then
+            Me.txtMaxPage.Text = GetResourceString(1530)
+        End If
+        If CInt(Me.txtMaxPage.Text) > Me.lvRunInfo.Items.Count Then
+            MsgBox(GetResourceString(59654), MsgBoxStyle.OkOnly, GetResourceString(500))
+        End If
+        If CInt(Me.txtMaxPage.Text) < CInt(Me.txtMinPage.Text) Then
+            MsgBox(GetResourceString(59700), MsgBoxStyle.OkOnly, GetResourceString(500))
+        End If
+    End Sub
+
+    Private Sub SuppressInvalidKeys(sender As Object, e As KeyPressEventArgs)
+        ' Char.IsDigit also accepts non-ASCII Unicode digits, so this filter lets through more
+        ' than the 48–57 range used by the filters above.
+        Dim flag As Boolean = Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8)
+        If flag Then
+            e.Handled = False
+        Else
+            e.Handled = True
+        End If
+    End Sub
+    Private Sub SaveRunIndex(sender As Object, e As EventArgs)
+        ' The text is trimmed before saving, so surrounding spaces are never stored.
+        CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtRunIndex.Text), AppSettings.BindingOptions.ConfigPath)
+    End Sub
+
+End Class
+End Namespace
