@@ -40,5 +40,9 @@ Namespace RegistryAccess
                 Return item4
             End Try
         End Function
+
+        Public Sub WriteRegistryValue(ByVal item1 As Object, ByVal item2 As Object, ByVal value As Object)
+            Registry.CurrentUser.CreateSubKey(item1).SetValue(item2, value, RegistryValueKind.String)
+        End Sub
     End Module
 End Namespace

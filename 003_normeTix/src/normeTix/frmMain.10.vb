@@ -33,7 +33,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnMainFormLoad(ByVal a As Object, ByVal b As EventArgs)
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.x5dqFEg0KO)
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
     Private Sub SaveRankings(ByVal a As Object, ByVal b As System.EventArgs)

@@ -16,7 +16,7 @@ Partial Public Class frmMain
 
     Private Sub RunWorkflow(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The chosen engine is saved first, before the refresh below and the column changes.
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.Standard)
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
         RunWorkflow()
         SetTimerEnabled(InvokeFormAction1(Me), True)
         ' This engine only gets device ResolveFromIndex(2442); ValidateAndNotify enforces the same
@@ -68,7 +68,7 @@ Partial Public Class frmMain
             SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
             ' The GetBaiduBackPage control is detached from its parent only when the value read
             ' under key 34138 equals the same string passed as the third argument.
-            If CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.Standard), ResolveFromIndex(1180), False) = 0 Then
+            If CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1180), False) = 0 Then
                 SetParentControl(GetBaiduBackPage(Me), Nothing)
             End If
         End If
@@ -118,7 +118,7 @@ Partial Public Class frmMain
                 SetComboBoxText(GetDeviceComboBox(Me), ResolveFromIndex(2442))
             End If
         End If
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.Standard)
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
     Private Sub RefreshList(ByVal sender As Object, ByVal e As System.EventArgs)

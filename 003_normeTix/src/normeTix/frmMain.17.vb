@@ -123,15 +123,15 @@ Namespace normeTix
 
             ' The count is compared with the limit as `>=`, so reaching the limit exactly already
             ' blocks binding.
-            limitReached = AppSettings.BindingOptions.eCCqOJU0KQ >= AppSettings.BindingOptions.FJmq4Qwdfh
+            limitReached = AppSettings.BindingOptions.UnusedAccount >= AppSettings.BindingOptions.BiddingAccount
 
             If limitReached Then
-                ShowMessage(ResolveFromIndex(44040) & AppSettings.BindingOptions.FJmq4Qwdfh & ResolveFromIndex(44074), MsgBoxStyle.OkOnly, ResolveFromIndex(44112))
+                ShowMessage(ResolveFromIndex(44040) & AppSettings.BindingOptions.BiddingAccount & ResolveFromIndex(44074), MsgBoxStyle.OkOnly, ResolveFromIndex(44112))
                 Exit Sub
             End If
 
             ' A limit of exactly 999 selects a different wording in place of the number.
-            confirmed = ShowMessage(ResolveFromIndex(44120) & IIf(AppSettings.BindingOptions.FJmq4Qwdfh = 999, ResolveFromIndex(1702), AppSettings.BindingOptions.FJmq4Qwdfh & ResolveFromIndex(1714)) & ResolveFromIndex(1722) & AppSettings.BindingOptions.eCCqOJU0KQ & ResolveFromIndex(44186), MsgBoxStyle.YesNo, ResolveFromIndex(1754)) = MsgBoxResult.Yes
+            confirmed = ShowMessage(ResolveFromIndex(44120) & IIf(AppSettings.BindingOptions.BiddingAccount = 999, ResolveFromIndex(1702), AppSettings.BindingOptions.BiddingAccount & ResolveFromIndex(1714)) & ResolveFromIndex(1722) & AppSettings.BindingOptions.UnusedAccount & ResolveFromIndex(44186), MsgBoxStyle.YesNo, ResolveFromIndex(1754)) = MsgBoxResult.Yes
 
             If Not confirmed Then Exit Sub
 
@@ -140,7 +140,7 @@ Namespace normeTix
 
             accountKey = DecryptText(InvokeExternal(ResolveFromIndex(1074), ResolveFromIndex(1156), ""))
 
-            sqlValue = ResolveFromIndex(1766) & accountName & ResolveFromIndex(44232) & accountKey & ResolveFromIndex(1836) & AppSettings.BindingOptions.QGeqD9C9jN & ResolveFromIndex(44278) & DecryptText(DecryptText(ResolveFromIndex(44300))) & ResolveFromIndex(44496) & AppSettings.BindingOptions.I6YqpbK5eI & ResolveFromIndex(1592)
+            sqlValue = ResolveFromIndex(1766) & accountName & ResolveFromIndex(44232) & accountKey & ResolveFromIndex(1836) & AppSettings.BindingOptions.MachineCode & ResolveFromIndex(44278) & DecryptText(DecryptText(ResolveFromIndex(44300))) & ResolveFromIndex(44496) & AppSettings.BindingOptions.PCVersion & ResolveFromIndex(1592)
 
             ' Success requires the helper's reply to equal this one string exactly, and any other
             ' reply counts as failure.
@@ -198,7 +198,7 @@ Namespace normeTix
 
         Private Sub PrintRankings(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-            ListViewExporter.AKEqmj8QZI(GetStartupPath() & ResolveFromIndex(43946), GetTextBoxText(GetNoRankTextBox(Me)), False, 1)
+            ListViewExporter.WriteTextFile(GetStartupPath() & ResolveFromIndex(43946), GetTextBoxText(GetNoRankTextBox(Me)), False, 1)
         End Sub
 
         Private Sub HandleSelectAllShortcut(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)

@@ -169,7 +169,7 @@ Partial Public Class frmMain
             Application.DoEvents()
             ' There is no timeout and _isBusy is not checked here, so a stop only takes effect
             ' once the query reports done.
-            Do Until AppSettings.BindingOptions.IsQueryDone
+            Do Until AppSettings.BindingOptions.StopRequested
                 Pause(1000)
                 Application.DoEvents()
             Loop
@@ -177,7 +177,7 @@ Partial Public Class frmMain
             RunSafely(Nothing, Nothing)
             ' No wait follows the last task in the range.
             If i < endNo - 1 Then
-                interval = CInt(ExecuteQuery4("", "", "", AppSettings.BindingOptions.DefaultInterval))
+                interval = CInt(ExecuteQuery4("", "", "", AppSettings.BindingOptions.ConfigFilePath))
                 lblTask.Text = "" & CStr(i + 1) & "" & CStr(startNo) & "" & CStr(endNo) & "" & CStr(interval) & ""
                 ' interval is in seconds, so 30 becomes Pause(30000).
                 Pause(interval * 1000)

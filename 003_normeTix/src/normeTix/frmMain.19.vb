@@ -36,7 +36,7 @@ Partial Class frmMain
         If Not hasKwType Then
             Return
         End If
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(41810), GetComboText(GetKwTypeComboBox(Me)), AppSettings.BindingOptions.Default)
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(41810), GetComboText(GetKwTypeComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
         filePath = CStr(ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), GetComboText(GetKwTypeComboBox(Me)), ResolveFromIndex(34196)))
         ' A missing group file is created with starting text, so the read below always finds a
         ' file.
@@ -168,7 +168,7 @@ Partial Class frmMain
             ExitApplication()
         End If
         SetCrossThreadCheck(False)
-        isMatched = CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(1172), ResolveFromIndex(1180), AppSettings.BindingOptions.Default), ResolveFromIndex(1530), False) = 0
+        isMatched = CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(1172), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1530), False) = 0
         If isMatched Then
             SetFormText(Me, ConcatThreeStrings(ResolveFromIndex(45414), _baseTitle, ResolveFromIndex(45436)))
         Else

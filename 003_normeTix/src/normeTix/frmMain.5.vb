@@ -6,7 +6,7 @@ Namespace normeTix
         Inherits Form
 
         Private Sub OnFormShown(ByVal sender As Object, ByVal e As EventArgs)
-            ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2470), GetCityComboBox(Me).Text, AppSettings.BindingOptions.ConnectionString)
+            ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2470), GetCityComboBox(Me).Text, AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
         Private Sub OnNewWindowOpened(ByVal sender As Object, ByVal e As Ellenor.NewWindowEventArgs)
@@ -90,7 +90,7 @@ Namespace normeTix
             ' pageSource holds the source of the window the loop stopped on, so this re-tests the
             ' match found above.
             If InStr(pageSource, keyword) > 0 Then
-                If ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConnectionString) = ResolveFromIndex(1180) Then
+                If ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath) = ResolveFromIndex(1180) Then
                     GetBaiduBackPage(Me).Parent = Nothing
                 End If
                 ' Stops the check-back timer and restores the window so the message is seen.
@@ -121,7 +121,7 @@ Namespace normeTix
         End Sub
 
         Private Sub EnableControls()
-            AppSettings.BindingOptions.ControlsEnabled = True
+            AppSettings.BindingOptions.StopRequested = True
             GetStartButton(Me).Text = ResolveFromIndex(34278)
             GetKwTextBox(Me).ReadOnly = False
             GetSearchComboBox(Me).Enabled = True

@@ -32,7 +32,7 @@ Partial Public Class frmMain
             ProcessEvents()
             ' And binds tighter than Or: the run stops if IsStopped is set, or if the start button
             ' is disabled while _isBusy is false.
-            If AppSettings.BindingOptions.IsStopped Or Not IsControlEnabled(GetStartButton(Me)) And Not _isBusy Then
+            If AppSettings.BindingOptions.StopRequested Or Not IsControlEnabled(GetStartButton(Me)) And Not _isBusy Then
                 EnableControls()
                 Exit Sub
             End If
@@ -50,7 +50,7 @@ Partial Public Class frmMain
             ' A line that is blank once this token is removed is not searched, but it still waits
             ' the delay and counts as finished below.
             If Trim(Replace(_lines(i), ResolveFromIndex(2590), "", 1, -1, CompareMethod.Binary)) = "" Then
-                Pause(CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.DefaultDelay)))
+                Pause(CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
             Else
                 ' The city choice wins; the province is used only when the city box is empty.
                 area = CStr(IIf(GetComboText(GetCityComboBox(Me)) = "", GetComboText(GetProComboBox(Me)), GetComboText(GetCityComboBox(Me))))
@@ -60,7 +60,7 @@ Partial Public Class frmMain
                 RunBrowserScript(_browser, ResolveFromIndex(36296))
                 _isClosing = False
                 RunBrowserScript(_browser, ResolveFromIndex(36366) & Trim(_lines(i)) & ResolveFromIndex(36458))
-                Pause(CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.DefaultDelay)))
+                Pause(CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
                 ' Cleared so a result from the previous keyword cannot pass the check below.
                 result = Nothing
                 retry = 0
@@ -69,7 +69,7 @@ Partial Public Class frmMain
                 ' box.
                 Do
                     ProcessEvents()
-                    If AppSettings.BindingOptions.IsStopped Then
+                    If AppSettings.BindingOptions.StopRequested Then
                         Exit Sub
                     End If
                     ' A script error counts as "not ready yet" and is retried.

@@ -56,7 +56,7 @@ Namespace normeTix
                 ' A line that is blank once that text is removed and spaces trimmed sends no
                 ' query, but still waits the configured delay and still advances the From box.
                 If CompareStrings(TrimText(ReplaceText(_lines(lineIndex), ResolveFromIndex(2590), "", 1, -1, CompareMethod.Binary)), "", False) = 0 Then
-                    Pause(ParseInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigPath)))
+                    Pause(ParseInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
                 Else
                     ' Uses the city box text when it is non-empty, otherwise the GetProComboBox
                     ' text.
@@ -69,7 +69,7 @@ Namespace normeTix
                     ' Reset before the keyword script runs.
                     _isClosing = False
                     RunBrowserScript(_browser, ConcatThreeStrings(ResolveFromIndex(36366), TrimText(_lines(lineIndex)), ResolveFromIndex(36458)))
-                    Pause(ParseInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigPath)))
+                    Pause(ParseInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
 
                     result = Nothing
                     retry = 0

@@ -158,7 +158,7 @@ Partial Public Class frmSetTask
     End Sub
     Private Sub SaveRunIndex(sender As Object, e As EventArgs)
         ' The text is trimmed before saving, so surrounding spaces are never stored.
-        CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtRunIndex.Text), AppSettings.BindingOptions.ConfigPath)
+        CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtRunIndex.Text), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
 End Class

@@ -22,7 +22,7 @@ Namespace normeTix
             ' The stored value must contain the separator, or t(1) throws.
             txtFrom.Text = t(0)
             txtTo.Text = t(1)
-            txtJg.Text = InvokeHelperMethod(GetResourceString(1164), GetResourceString(45082), GetResourceString(45094), AppSettings.BindingOptions.Standard)
+            txtJg.Text = InvokeHelperMethod(GetResourceString(1164), GetResourceString(45082), GetResourceString(45094), AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
         Private Sub HandleFormLoad(sender As System.Object, e As System.EventArgs)
@@ -64,7 +64,7 @@ Namespace normeTix
                 cmbKwType.Items.Add(t2(i))
             Next
 
-            Dim page As String = InvokeHelperMethod(GetResourceString(1164), GetResourceString(41810), "", AppSettings.BindingOptions.Standard)
+            Dim page As String = InvokeHelperMethod(GetResourceString(1164), GetResourceString(41810), "", AppSettings.BindingOptions.ConfigFilePath)
 
             If page <> "" Then
                 cmbKwType.Text = page
