@@ -49,19 +49,19 @@ Partial Public Class frmSetTask
     End Sub
 
     Private Sub HandleTaskListLoad(ByVal sender As Object, ByVal e As EventArgs)
-        RefreshTaskItems(ListView1)
+        RefreshTaskItems(lstTask)
         RenumberItems()
     End Sub
 
     Private Sub HandleTaskListChanged(ByVal sender As Object, ByVal e As EventArgs)
-        RemoveCheckedItems(ListView1)
+        RemoveCheckedItems(lstTask)
         RenumberItems()
     End Sub
 
     Private Sub RenumberItems()
-        For i = 0 To ListView1.Items.Count - 1
+        For i = 0 To lstTask.Items.Count - 1
             Application.DoEvents()
-            ListView1.Items(i).Text = (i + 1).ToString
+            lstTask.Items(i).Text = (i + 1).ToString
         Next
         ' Every renumbering also saves the list.
         SaveTaskList()
@@ -71,10 +71,10 @@ Partial Public Class frmSetTask
     Private Sub SaveTaskList()
         Dim taskText As String = ""
 
-        If ListView1.Items.Count <> 0 Then
-            For n As Integer = 0 To ListView1.Items.Count - 1
+        If lstTask.Items.Count <> 0 Then
+            For n As Integer = 0 To lstTask.Items.Count - 1
                 Application.DoEvents()
-                Dim taskItem As ListViewItem = ListView1.Items(n)
+                Dim taskItem As ListViewItem = lstTask.Items(n)
                 If taskText = "" Then
                     ' The first row gets no row separator. Each row has six fields, and an empty
                     ' sixth field is saved as a default value.

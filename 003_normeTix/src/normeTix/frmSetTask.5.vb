@@ -29,10 +29,10 @@ Partial Public Class frmSetTask
     End Sub
 
     Private Sub ShowTaskStatus(sender As Object, e As EventArgs)
-        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtMinPage.Text & GetResourceString(44948) & Me.txtMaxPage.Text)
+        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
     Private Sub ShowTaskInfo(sender As Object, e As EventArgs)
-        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtMinPage.Text & GetResourceString(44948) & Me.txtMaxPage.Text)
+        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
     Private Sub RebuildRankList(sender As Object, e As EventArgs)
         ' VB's And binds tighter than Or, so this means: any choice is blank, or cities exist but
@@ -46,8 +46,8 @@ Partial Public Class frmSetTask
         If Me.cmbCity.Items.Count = 0 Then
             ' The first column is a 1-based row number, the current count plus one. With 3 rows,
             ' the new row gets "4".
-            Me.lvRunInfo.Items.Add(CStr(Me.lvRunInfo.Items.Count + 1))
-            Dim y As ListViewItem = Me.lvRunInfo.Items(Me.lvRunInfo.Items.Count - 1)
+            Me.lstTask.Items.Add(CStr(Me.lstTask.Items.Count + 1))
+            Dim y As ListViewItem = Me.lstTask.Items(Me.lstTask.Items.Count - 1)
             y.SubItems.Add(Me.cmbDevice.Text)
             y.SubItems.Add(Me.cmbSearch.Text)
             y.SubItems.Add(Me.cmbKwType.Text)
@@ -59,8 +59,8 @@ Partial Public Class frmSetTask
             For x As Integer = 0 To Me.cmbCity.Items.Count - 1
                 Application.DoEvents()
                 If Me.cmbCity.GetItemChecked(x) Then
-                    Me.lvRunInfo.Items.Add(CStr(Me.lvRunInfo.Items.Count + 1))
-                    Dim cityItem As ListViewItem = Me.lvRunInfo.Items(Me.lvRunInfo.Items.Count - 1)
+                    Me.lstTask.Items.Add(CStr(Me.lstTask.Items.Count + 1))
+                    Dim cityItem As ListViewItem = Me.lstTask.Items(Me.lstTask.Items.Count - 1)
                     cityItem.SubItems.Add(Me.cmbDevice.Text)
                     cityItem.SubItems.Add(Me.cmbSearch.Text)
                     cityItem.SubItems.Add(Me.cmbKwType.Text)
@@ -91,12 +91,12 @@ Partial Public Class frmSetTask
         If Not confirmed Then
             Return
         End If
-        Me.lvRunInfo.Items.Clear()
+        Me.lstTask.Items.Clear()
         UpdateTaskList()
     End Sub
 
     Private Sub LoadRankItems(sender As Object, e As EventArgs)
-        Dim count As Integer = Me.lvRunInfo.SelectedItems.Count
+        Dim count As Integer = Me.lstTask.SelectedItems.Count
         Dim hasSelection As Boolean = count > 0
         ' With no selection, the user gets a message and is never asked to confirm.
         If hasSelection = False Then
@@ -107,7 +107,7 @@ Partial Public Class frmSetTask
         If confirmed Then
             ' RenumberItems runs once after all removals, so the number column is rewritten only
             ' at the end.
-            For Each selectedItem As ListViewItem In Me.lvRunInfo.SelectedItems
+            For Each selectedItem As ListViewItem In Me.lstTask.SelectedItems
                 Application.DoEvents()
                 selectedItem.Remove()
             Next
@@ -115,33 +115,33 @@ Partial Public Class frmSetTask
         End If
     End Sub
     Private Sub RefreshSelection(sender As Object, e As EventArgs)
-        Me.lvRunInfo.Focus()
+        Me.lstTask.Focus()
     End Sub
 
     Private Sub HandleMouseSelect(sender As Object, e As MouseEventArgs)
-        Me.lvRunInfo.Focus()
+        Me.lstTask.Focus()
     End Sub
 
     Private Sub CheckStartIndex(sender As Object, e As KeyEventArgs)
-        If Me.txtMinPage.Text = GetResourceString(1180) Then
-            Me.txtMinPage.Text = GetResourceString(1530)
+        If Me.txtFrom.Text = GetResourceString(1180) Then
+            Me.txtFrom.Text = GetResourceString(1530)
         End If
-        If CInt(Me.txtMinPage.Text) > Me.lvRunInfo.Items.Count Then
+        If CInt(Me.txtFrom.Text) > Me.lstTask.Items.Count Then
             MsgBox(GetResourceString(59654), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
         ' The two checks are independent, so both messages can appear for one key press.
-        If CInt(Me.txtMinPage.Text) > CInt(Me.txtMaxPage.Text) Then
+        If CInt(Me.txtFrom.Text) > CInt(Me.txtTo.Text) Then
             MsgBox(GetResourceString(59672), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
     End Sub
     Private Sub HandleRankKeyUp(sender As Object, e As KeyEventArgs)
-        If Me.txtMaxPage.Text = GetResourceString(1180) Then
-            Me.txtMaxPage.Text = GetResourceString(1530)
+        If Me.txtTo.Text = GetResourceString(1180) Then
+            Me.txtTo.Text = GetResourceString(1530)
         End If
-        If CInt(Me.txtMaxPage.Text) > Me.lvRunInfo.Items.Count Then
+        If CInt(Me.txtTo.Text) > Me.lstTask.Items.Count Then
             MsgBox(GetResourceString(59654), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
-        If CInt(Me.txtMaxPage.Text) < CInt(Me.txtMinPage.Text) Then
+        If CInt(Me.txtTo.Text) < CInt(Me.txtFrom.Text) Then
             MsgBox(GetResourceString(59700), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
     End Sub
@@ -158,7 +158,7 @@ Partial Public Class frmSetTask
     End Sub
     Private Sub SaveRunIndex(sender As Object, e As EventArgs)
         ' The text is trimmed before saving, so surrounding spaces are never stored.
-        CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtRunIndex.Text), AppSettings.BindingOptions.ConfigFilePath)
+        CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtJg.Text), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
 End Class

@@ -9,11 +9,11 @@ Partial Class frmSetTask
     Friend WithEvents cmbPro As System.Windows.Forms.ComboBox
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents lstTask As System.Windows.Forms.ListView
-    Friend WithEvents colKwType As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSearch As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colDevice As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colCity As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPro As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colFT As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colSD As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colKw As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colBR As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colGP As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnClear As System.Windows.Forms.Button
     Friend WithEvents btnDel As System.Windows.Forms.Button
     Friend WithEvents btnUp As System.Windows.Forms.Button
@@ -21,7 +21,7 @@ Partial Class frmSetTask
     Friend WithEvents txtTo As System.Windows.Forms.TextBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents colNum As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colMx As System.Windows.Forms.ColumnHeader
 
     Private Sub HandleNumberKeyPress(sender As Object, e As KeyPressEventArgs)
         ' Backspace (ChrW(8)) is let through so digits can still be erased. Any other non-digit

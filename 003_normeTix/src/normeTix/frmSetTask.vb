@@ -2,9 +2,6 @@ Namespace normeTix
     Partial Public Class frmSetTask
         Inherits System.Windows.Forms.Form
 
-        Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
-        Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
-        Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
         Friend WithEvents cmbCity As UserControlDLL.ComCheckBoxList
         Friend WithEvents Label9 As System.Windows.Forms.Label
         Friend WithEvents txtJg As System.Windows.Forms.TextBox
@@ -13,7 +10,6 @@ Namespace normeTix
         Friend WithEvents txtNum As System.Windows.Forms.TextBox
         Friend WithEvents Label10 As System.Windows.Forms.Label
         Friend WithEvents cmbKwType As System.Windows.Forms.ComboBox
-        Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
 
         Private Sub HandleInvalidated(sender As System.Object, e As System.Windows.Forms.InvalidateEventArgs)
             Dim str As String = InvokeLateGetMember(GetResourceString(44830), GetResourceString(44922), GetResourceString(44938))
@@ -39,12 +35,12 @@ Namespace normeTix
                     Application.DoEvents()
                     ' Each record must have at least six fields, or the indexing below throws.
                     Dim columns() As String = Split(t(i), GetResourceString(35726))
-                    lvwList.Items.Add(columns(0))
-                    lvwList.Items(lvwList.Items.Count - 1).SubItems.Add(columns(1))
-                    lvwList.Items(lvwList.Items.Count - 1).SubItems.Add(columns(2))
-                    lvwList.Items(lvwList.Items.Count - 1).SubItems.Add(columns(3))
-                    lvwList.Items(lvwList.Items.Count - 1).SubItems.Add(columns(4))
-                    lvwList.Items(lvwList.Items.Count - 1).SubItems.Add(Replace(columns(5), GetResourceString(45072), ""))
+                    lstTask.Items.Add(columns(0))
+                    lstTask.Items(lstTask.Items.Count - 1).SubItems.Add(columns(1))
+                    lstTask.Items(lstTask.Items.Count - 1).SubItems.Add(columns(2))
+                    lstTask.Items(lstTask.Items.Count - 1).SubItems.Add(columns(3))
+                    lstTask.Items(lstTask.Items.Count - 1).SubItems.Add(columns(4))
+                    lstTask.Items(lstTask.Items.Count - 1).SubItems.Add(Replace(columns(5), GetResourceString(45072), ""))
                 Next
             End If
 
