@@ -2,6 +2,7 @@ using System;
 using System.Windows.Forms;
 using Cef3;
 using Ellenor;
+using MenuEntry = Startup2.MenuEntry;
 
 internal class ChromeContextMenu : CefContextMenuHandler
 {
@@ -31,7 +32,7 @@ internal class ChromeContextMenu : CefContextMenuHandler
             foreach (MenuItem item in menu.MenuItems)
             {
                 MenuEntry m = new MenuEntry();
-                m.MenuItem = item;
+                m.Tag = item;
                 m_MenuItems.Add(m);
 
                 if (item.Text == "-")
@@ -43,7 +44,7 @@ internal class ChromeContextMenu : CefContextMenuHandler
                     model.AddItem(i, item.Text);
                 }
 
-                m.ID = i;
+                m.StatusCode = i;
                 i++;
             }
         }
@@ -55,9 +56,9 @@ internal class ChromeContextMenu : CefContextMenuHandler
     {
         foreach (MenuEntry item in m_MenuItems)
         {
-            if (item.ID == command_id)
+            if (item.StatusCode == command_id)
             {
-                item.MenuItem.PerformClick();
+                ((MenuItem)item.Tag).PerformClick();
                 break;
             }
         }
