@@ -12,7 +12,8 @@ out=$(mktemp)
 xvfb-run -a mono "$runner" 001_Ellenor/tests/bin/Debug/net48/Ellenor.Tests.dll \
     003_normeTix/tests/bin/Debug/net48/normeTix.Tests.dll -noshadow 2>&1 | tee "$out"
 code=${PIPESTATUS[0]}
-awk '/Total: [0-9]+, Errors/ { gsub(",", ""); t += $3; e += $5; f += $7; s += $9 }
+awk '/Total: *[0-9]+, Errors/ { gsub(/[^0-9 ]/, " "); split($0, n, " +"); i = (n[1] == "" ? 2 : 1)
+         t += n[i]; e += n[i + 1]; f += n[i + 2]; s += n[i + 3] }
      END { printf "%d passed, %d failed\n", t - e - f - s, e + f }' "$out"
 rm -f "$out"
 exit "$code"

@@ -83,13 +83,11 @@ internal static class BrowserRegistry
         internal static DataAccess.DatabaseHelper Database;
         internal static readonly Dictionary<int, Ellenor.Core.CwbElement> ElementsByBrowser = new Dictionary<int, Ellenor.Core.CwbElement>();
 
-        /// <summary>
-        /// The page's setValue(id, value): sends the set-value command, then returns ElementValue,
-        /// which that command's per-frame GetValue passes leave holding the value from before the change.
-        /// </summary>
+        /// <summary>The page's setValue(id, value): sends the set-value command, then reads the element's value back.</summary>
         internal static string GetScriptValue(CefBrowser browser, string id, string value)
         {
             browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2326) + "|" + id + "|" + value));
+            browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2292) + "|" + id));
             return Convert.ToString(ElementValue);
         }
     }

@@ -3,8 +3,8 @@ using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.IO;
 using System.Linq;
-using System.Text;
 using System.Text.RegularExpressions;
+using System.Windows.Forms;
 using Cef3;
 using Ellenor.Core;
 using Xunit;
@@ -19,7 +19,12 @@ namespace Ellenor.Tests
         static readonly string[] entries =
         {
             "0\t/", "6\t.db", "16\tT", "28\t[V]", "34\t(", "40\t'", "46\t:", "56\t,", "62\t)", "68\t[/V]", "74\t[T]", "82\t[/T]",
-            "2144\tR", "2150\t.", "2156\tid", "2028\tvalue", "2424\t[TREE]",
+            "2144\tR", "2150\t.", "2156\tid", "2028\tvalue", "2014\tinput", "2002\t=", "2008\t;",
+            "2292\t[get]", "2326\t[set]", "2360\t[eval]", "2392\t[bind]", "2424\t[TREE]", "2164\tfnA", "2264\tfnB",
+            "3368\tvar sz = '", "3540\tx", "3728\t';", "3344\text",
+            "2456\tvar ext = { open: function (n) { native function backupElement(); return backupElement(n); }, run: function (s) { native function createHashString(); return createHashString(s); }, "
+                + "dump: function (s) { native function callBackElement(); return callBackElement(s); }, close: function () { native function showWarning(); return showWarning(); }, "
+                + "set: function (i, v) { native function setValue(); return setValue(i, v); }, quit: function () { native function getValue(); return getValue(); } };",
             "3750\t<D>", "3766\t#{0};", "3870\tM{0};", "3898\tU{0};", "3920\tH:", "3940\t{0}={1};", "3962\t</D>",
             "3980\ttext/x", "4002\tOK", "4052\tX-H", "4082\t1",
         };
@@ -31,104 +36,186 @@ namespace Ellenor.Tests
     [CollectionDefinition("Ellenor")]
     public class EllenorCollection : ICollectionFixture<StringsFile> { }
 
+    /// <summary>Each test hosts the control on a Form, as the program does, and closes the form at the end.</summary>
     [Collection("Ellenor")]
     public class EllenorTests
     {
-        static DataAccess.DatabaseHelper OpenDatabase(string name)
+        static ChromeWebBrowser Open(string html, Action<ChromeWebBrowser> beforeShow = null)
         {
-            var db = new DataAccess.DatabaseHelper();
-            db.InitializeDatabase(name);
-            Assert.Equal(0, db.ExecuteUpdate("CREATE TABLE t(a INTEGER, b TEXT)"));
-            Assert.Equal(2, db.ExecuteUpdate("INSERT INTO t VALUES(1, 'x'), (2, 'y')"));
-            return db;
+            var browser = new ChromeWebBrowser();
+            var form = new Form();
+            beforeShow?.Invoke(browser);
+            browser.Initialize(new CSharpBrowserSettings());
+            browser.Parent = form;
+            form.Show();
+            if (html != null) browser.LoadHtml(html, "http://t/p");
+            return browser;
+        }
+
+        static void Close(ChromeWebBrowser browser) { browser.FindForm().Dispose(); }
+
+        [Fact]
+        public void SetElementValue_ThenGetElementValue_ReadsTheInputsNewValue()
+        {
+            var browser = Open("<form><input id=\"q\" value=\"old\"><p id=\"t\">text</p></form>");
+            Assert.Equal("old", browser.GetElementValue("q"));
+            browser.SetElementValue("q", "new");
+            Assert.Equal("new", browser.GetElementValue("q"));
+            Assert.Equal("text", browser.GetElementValue("t"));
+            Assert.Equal("", browser.GetElementValue("none"));
+            Close(browser);
         }
 
         [Fact]
-        public void ExecuteUpdate_ReturnsAffectedRows_AndReopeningKeepsTheFile()
+        public void BindElementListener_KeepsTheBinding_ThatTheBindCommandLooksUp()
         {
-            string name = "ellenor_" + Guid.NewGuid().ToString("N");
-            var db = OpenDatabase(name);
-            try
-            {
-                db.InitializeDatabase(name);
-                Assert.Equal(2, db.ExecuteUpdate("UPDATE t SET b = 'z'"));
-            }
-            finally
-            {
-                db.CloseIfOpen();
-                File.Delete(Path.Combine(Directory.GetCurrentDirectory(), name + ".db"));
-            }
+            var browser = Open("<div><p id=\"p\">x</p></div>");
+            ChromeWebBrowser.TCallBackElementEventListener listener = (s, e) => { };
+            Assert.True(browser.BindElementListener("b1", "R.0.1.0", listener));
+            var binding = (ListenerBinding)browser.u6NNW8i03("b1");
+            Assert.Equal(new object[] { "R.0.1.0", "b1", listener }, new object[] { binding.id, binding.GetLabel(), binding.GetListener() });
+            Assert.Null(browser.u6NNW8i03("b2"));
+            Close(browser);
         }
 
         [Fact]
-        public void BuildInsertScript_JoinsRowsAndColumnsWithTheTableStrings()
+        public void EvaluateScript_ReturnsItsValue_RunsTheSizingScript_AndGivesNullWhenScriptFails()
         {
-            string name = "ellenor_" + Guid.NewGuid().ToString("N");
-            var db = OpenDatabase(name);
-            try
-            {
-                Assert.Equal("[T]T[/T][V]('a:1','b:x'),('a:2','b:y')[/V])", db.BuildInsertScript("SELECT a, b FROM t ORDER BY a"));
-                Assert.Equal("[T]T[/T][V][/V])", db.BuildInsertScript("SELECT a FROM t WHERE a > 5"));
-            }
-            finally
-            {
-                db.CloseIfOpen();
-                File.Delete(Path.Combine(Directory.GetCurrentDirectory(), name + ".db"));
-            }
-        }
-
-        sealed class App : CefApp
-        {
-            readonly CefRenderProcessHandler handler;
-            public App(CefRenderProcessHandler handler) { this.handler = handler; }
-            protected override CefRenderProcessHandler GetRenderProcessHandler() { return handler; }
+            var browser = Open("<p>x</p>", b => b.SetScreenSize(1027, 768));
+            Assert.Equal(42.0, browser.EvaluateScript("6*7"));
+            Assert.Equal("768x1027", browser.EvaluateScript("sz"));
+            Assert.Equal("function function", browser.EvaluateScript("typeof fnA + ' ' + typeof fnB"));
+            browser.ExecuteScript("var later = 'set'");
+            Assert.Equal("set", browser.EvaluateScript("later"));
+            Assert.Null(browser.EvaluateScript("nothing.here"));
+            Close(browser);
         }
 
         [Fact]
-        public void TreeCommand_BuildsIndexedElements_ThatTheDocumentSearches()
+        public void FilePage_LoadsItsSource_RaisesDocumentCompleted_AndItsTreeIsSearched()
         {
-            var renderer = new CefRenderBridge.JsBridgeRenderHandler();
-            renderer.SetBrowser(new ChromeWebBrowser());
-            CefRuntime.Initialize(new CefSettings { SingleProcess = true }, new App(renderer));
-            CefBrowser browser = CefBrowserHost.CreateBrowserSync(IntPtr.Zero, null, null);
-            browser.GetMainFrame().LoadString("<html><body><div id=\"a\"><p>x</p><p id=\"B\" class=\"k\">y</p></div><input id=\"c\" value=\"v\"></body></html>", "http://t/");
+            string file = Path.GetTempFileName();
+            File.WriteAllText(file, "<html><body><div id=\"a\"><p>x</p><p id=\"B\" class=\"k\">y</p></div></body></html>");
+            var browser = Open(null);
+            int completed = 0;
+            browser.DocumentCompleted += (s, e) => completed++;
+            browser.Navigate(new Uri(file).AbsoluteUri);
+            Assert.Equal(1, completed);
+            Assert.Equal(File.ReadAllText(file), browser.GetPageSource());
 
-            Assert.True(browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create("[TREE]")));
-            Assert.True(BrowserRegistry.GlobalScope.IsLoaded);
-            var doc = new CwbDocument(browser) { Root = BrowserRegistry.GlobalScope.ElementsByBrowser[browser.Identifier] };
-
+            CwbDocument doc = browser.GetDocument();
             Assert.Equal("R", doc.Root.IndexPath);
             Assert.Equal(new[] { "R.0.0.0.0", "R.0.0.0.1" }, doc.GetElementsByTagName("p").Select(e => e.IndexPath));
             CwbElement b = doc.GetElementById("b");
             Assert.Equal("R.0.0.0.1", b.IndexPath);
             Assert.Equal("k", b.Attributes["class"]);
-            Assert.Equal("R.0.0.1", doc.GetElementById("c").IndexPath);
             Assert.Null(doc.GetElementById("none"));
+            Close(browser);
+            File.Delete(file);
         }
 
         [Fact]
-        public void RequestDumpPage_IsReadInChunks_UpToItsByteLength()
+        public void DocumentCookies_AreCollected_ThenDeletedByTheDeleteFilter()
         {
-            var handler = new CefResourceDump.RequestDumpHandler();
+            var browser = Open("<p>x</p>");
+            CefCookieManager cookies = CefCookieManager.GetGlobal(null);
+            cookies.SetCookie("http://t/", new CefCookie { Name = "k", Value = "v" });
+            cookies.SetCookie("http://other/", new CefCookie { Name = "o", Value = "w" });
+            CwbDocument doc = browser.GetDocument();
+            Assert.Equal("k=v;", doc.Cookie);
+            Assert.Equal("t", doc.Cookies.Single().Domain);
+
+            cookies.VisitUrlCookies("http://t/p", true, new CookieExport.CookieCollector(CookieScope.CookieFilter.Delete, doc));
+            Assert.Empty(browser.GetDocument().Cookies);
+            cookies.VisitAllCookies(new CookieExport.CookieCollector(CookieScope.CookieFilter.Delete, doc));
+            Close(browser);
+        }
+
+        [Fact]
+        public void RawKeyDown_RaisesBrowserKeyDown_WithOnlyASingleModifierSet()
+        {
+            var browser = Open("<p>x</p>");
+            var seen = new List<BrowserKeyDownEventArgs>();
+            browser.BrowserKeyDown += (s, e) => seen.Add(e);
+            CefBrowserHost host = browser.cefBrowser.GetHost();
+            host.SendKeyEvent(new CefKeyEvent { EventType = CefKeyEventType.RawKeyDown, Modifiers = CefEventFlags.ControlDown, WindowsKeyCode = 65, Character = 'a', FocusOnEditableField = true });
+            host.SendKeyEvent(new CefKeyEvent { EventType = CefKeyEventType.Char, WindowsKeyCode = 65 });
+            host.SendKeyEvent(new CefKeyEvent { EventType = CefKeyEventType.RawKeyDown, Modifiers = CefEventFlags.ControlDown | CefEventFlags.ShiftDown, WindowsKeyCode = 66 });
+
+            Assert.Equal(2, seen.Count);
+            Assert.Equal(new object[] { false, true, false, true, Keys.A, 'a' }, new object[] { seen[0].Alt, seen[0].Ctrl, seen[0].Shift, seen[0].FocusOnEditableField, seen[0].KeyCode, seen[0].Key });
+            Assert.False(seen[1].Ctrl || seen[1].Shift);
+            Close(browser);
+        }
+
+        [Fact]
+        public void ContextMenuCommand_ClicksTheControlsMenuItem()
+        {
+            var browser = Open("<p>x</p>");
+            string clicked = null;
+            browser.ContextMenu = new ContextMenu(new[] { new MenuItem("One", (s, e) => clicked = "One"), new MenuItem("-"), new MenuItem("Two", (s, e) => clicked = "Two") });
+            CefMenuModel model = browser.cefBrowser.GetHost().ShowContextMenu();
+            Assert.Equal(new[] { "One", "", "Two" }, Enumerable.Range(0, model.Count).Select(model.GetLabelAt));
+            browser.cefBrowser.GetHost().RunContextMenuCommand(model.GetCommandIdAt(2));
+            Assert.Equal("Two", clicked);
+            Close(browser);
+        }
+
+        [Fact]
+        public void FileDownload_RaisesStartedAndUpdated_UntilComplete()
+        {
+            string source = Path.GetTempFileName();
+            File.WriteAllText(source, "12345");
+            var browser = Open("<p>x</p>");
+            int started = 0;
+            var updates = new List<DownloadEventArgs>();
+            browser.BeforeDownload += (s, e) => started++;
+            browser.DownloadUpdated += (s, e) => updates.Add(e);
+            browser.cefBrowser.GetHost().StartDownload(new Uri(source).AbsoluteUri);
+
+            string saved = Path.Combine(Directory.GetCurrentDirectory(), Path.GetFileName(source));
+            Assert.Equal(1, started);
+            Assert.Equal(new[] { true, false }, updates.Select(u => u.IsInProgress));
+            Assert.Equal(new object[] { 5L, 5L, 100, true }, new object[] { updates[1].TotalBytes, updates[1].ReceivedBytes, updates[1].PercentComplete, updates[1].IsComplete });
+            Assert.Equal("12345", File.ReadAllText(saved));
+            Close(browser);
+            File.Delete(saved);
+            File.Delete(source);
+        }
+
+        [Fact]
+        public void DumpSchemePage_ShowsTheRequest_WithEveryValueOfAHeader()
+        {
+            var browser = Open(null);
             CefRequest request = CefRequest.Create();
-            request.Method = "POST";
-            request.Url = "http://x/é";
+            request.Url = ChromeWebBrowser.DumpScheme + "://x/é";
             request.SetHeaderMap(new NameValueCollection { { "A", "1" }, { "A", "2" } });
-            var callback = new CefCallback();
-            Assert.True(handler.InvokeProcessRequest(request, callback));
-            Assert.True(callback.IsContinued);
-
-            var response = new CefResponse();
-            handler.InvokeGetResponseHeaders(response, out long length, out string redirect);
-            Assert.Equal(new object[] { "text/x", 200, "OK", "1", null }, new object[] { response.MimeType, response.Status, response.StatusText, response.GetHeaderMap()["x-h"], redirect });
-
-            var data = new MemoryStream();
-            var chunks = new List<int>();
-            while (handler.InvokeReadResponse(data, 7, out int read, callback)) chunks.Add(read);
-            Assert.Equal(length, data.Length);
-            Assert.All(chunks.Take(chunks.Count - 1), n => Assert.Equal(7, n));
+            browser.cefBrowser.GetMainFrame().LoadRequest(request);
             string nl = Environment.NewLine;
-            Assert.Equal("<D>#N;MPOST;Uhttp://x/é;" + nl + "H:" + nl + "A=1;A=2;" + nl + "</D>", Regex.Replace(Encoding.UTF8.GetString(data.ToArray()), "#\\d+;", "#N;"));
+            Assert.Equal("<D>#N;MGET;Udump://x/é;" + nl + "H:" + nl + "A=1;A=2;" + nl + "</D>", Regex.Replace(browser.GetPageSource(), "#\\d+;", "#N;"));
+            Close(browser);
+        }
+
+        [Fact]
+        public void PageScript_BacksUpToADatabase_RunsSql_AndReadsItBackAsInsertScript()
+        {
+            string name = "ellenor_" + Guid.NewGuid().ToString("N");
+            var browser = Open("<input id=\"q\" value=\"a\">");
+            try
+            {
+                Assert.Equal(2.0, browser.EvaluateScript("ext.open('" + name + "'); ext.run('CREATE TABLE t(a INTEGER, b TEXT)'); ext.run(\"INSERT INTO t VALUES(1, 'x'), (2, 'y')\")"));
+                Assert.Equal("[T]T[/T][V]('a:1','b:x'),('a:2','b:y')[/V])", browser.EvaluateScript("ext.close(); ext.open('" + name + "'); ext.dump('SELECT a, b FROM t ORDER BY a')"));
+                Assert.Equal("[T]T[/T][V][/V])", browser.EvaluateScript("ext.dump('SELECT a FROM t WHERE a > 5')"));
+                Assert.Equal("z", browser.EvaluateScript("ext.set('q', 'z')"));
+                Assert.Equal("ok", browser.EvaluateScript("ext.close(); ext.quit()"));
+                Assert.Null(browser.cefBrowser);
+            }
+            finally
+            {
+                BrowserRegistry.GlobalScope.Database.CloseIfOpen();
+                Close(browser);
+                File.Delete(Path.Combine(Directory.GetCurrentDirectory(), name + ".db"));
+            }
         }
     }
 }

@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Writes the tests' own normeTix.strings (invented values) beside the program before the first lookup.
 ''' </summary>

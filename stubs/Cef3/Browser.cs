@@ -22,7 +22,8 @@ namespace Cef3
         internal static CefSettings Settings;
         internal static CefApp App;
         static readonly Dictionary<string, CefSchemeHandlerFactory> schemes = new Dictionary<string, CefSchemeHandlerFactory>(StringComparer.OrdinalIgnoreCase);
-        internal static readonly List<KeyValuePair<string, CefV8Handler>> Extensions = new List<KeyValuePair<string, CefV8Handler>>();
+        /// <summary>Each extension's code and handler by its name; registering a name again replaces it.</summary>
+        internal static readonly Dictionary<string, KeyValuePair<string, CefV8Handler>> Extensions = new Dictionary<string, KeyValuePair<string, CefV8Handler>>();
 
         /// <summary>Unlike the real engine, a second call replaces the app; browsers keep the render handler they were created with.</summary>
         public static void Initialize(CefSettings settings, CefApp application)
@@ -35,7 +36,7 @@ namespace Cef3
 
         public static bool RegisterExtension(string extensionName, string javascriptCode, CefV8Handler handler)
         {
-            Extensions.Add(new KeyValuePair<string, CefV8Handler>(javascriptCode, handler));
+            Extensions[extensionName] = new KeyValuePair<string, CefV8Handler>(javascriptCode, handler);
             return true;
         }
 
@@ -89,7 +90,9 @@ namespace Cef3
         public bool SendProcessMessage(CefProcessId target, CefProcessMessage message)
         {
             if (target != CefProcessId.Renderer || RenderHandler == null) return false;
-            return RenderHandler.InvokeOnProcessMessageReceived(this, CefProcessId.Browser, message);
+            // An error in the renderer stays there, as it would in its own process.
+            try { return RenderHandler.InvokeOnProcessMessageReceived(this, CefProcessId.Browser, message); }
+            catch (Exception) { return false; }
         }
     }
 
@@ -196,25 +199,29 @@ namespace Cef3
 
         public void ExecuteJavaScript(string code, string url, int line) { V8Context.Execute(code); }
 
-        /// <summary>file:// reads the file, a registered scheme its handler's response; anything else loads an empty page.</summary>
         public void LoadUrl(string url)
         {
-            string html = string.Empty;
+            CefRequest request = CefRequest.Create();
+            request.Url = url;
+            LoadRequest(request);
+        }
+
+        /// <summary>file:// reads the file, a registered scheme its handler's response; anything else loads an empty page.</summary>
+        public void LoadRequest(CefRequest request)
+        {
+            string html = string.Empty, url = request.Url;
             Uri uri;
             if (Uri.TryCreate(url, UriKind.Absolute, out uri))
             {
                 CefSchemeHandlerFactory factory = CefRuntime.GetSchemeHandlerFactory(uri.Scheme);
-                if (factory != null) html = ReadResource(factory, url, uri.Scheme);
+                if (factory != null) html = ReadResource(factory, request, uri.Scheme);
                 else if (uri.IsFile && File.Exists(uri.LocalPath)) html = File.ReadAllText(uri.LocalPath);
             }
             LoadString(html, url);
         }
 
-        string ReadResource(CefSchemeHandlerFactory factory, string url, string scheme)
+        string ReadResource(CefSchemeHandlerFactory factory, CefRequest request, string scheme)
         {
-            CefRequest request = CefRequest.Create();
-            request.Url = url;
-            request.Method = "GET";
             CefCallback callback = new CefCallback();
             CefResourceHandler handler = factory.InvokeCreate(browser, this, scheme, request);
             if (handler == null || !handler.InvokeProcessRequest(request, callback)) return string.Empty;

@@ -44,7 +44,9 @@ namespace Ellenor
     {
         public delegate void TCallBackElementEventListener(object sender, EventArgs e);
 
-        CefBrowser cefBrowser;
+        /// <summary>Scheme whose pages show the request they were asked with (RequestDumpHandler).</summary>
+        internal const string DumpScheme = "dump";
+        internal CefBrowser cefBrowser;
         CSharpBrowserSettings settings;
         string startUrl;
         readonly Dictionary<string, ListenerBinding> bindings = new Dictionary<string, ListenerBinding>();
@@ -68,6 +70,7 @@ namespace Ellenor
             BrowserRegistry.GlobalScope.WebBrowser = this;
             BrowserRegistry.GlobalScope.Browser = this;
             BrowserRegistry.GlobalScope.Database = new DataAccess.DatabaseHelper();
+            CefRuntime.RegisterSchemeHandlerFactory(DumpScheme, null, new DumpSchemeFactory());
             if (IsHandleCreated) CreateBrowser();
         }
 
@@ -126,6 +129,25 @@ namespace Ellenor
             if (cefBrowser != null) cefBrowser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2326) + "|" + id + "|" + value));
         }
 
+        /// <summary>Keeps the binding under its label and sends the bind-listener command for it.</summary>
+        public bool BindElementListener(string label, string indexPath, TCallBackElementEventListener listener)
+        {
+            ListenerBinding binding = new ListenerBinding { id = indexPath };
+            binding.SetLabel(label);
+            binding.SetListener(listener);
+            bindings[label] = binding;
+            return SendAndWait(ProcessMessages.StringTable.CXBQFN4CDs(2392) + "|" + label);
+        }
+
+        /// <summary>The page's element tree and its URL's cookies; null before the browser exists.</summary>
+        public Core.CwbDocument GetDocument()
+        {
+            if (cefBrowser == null) return null;
+            Core.CwbDocument document = new Core.CwbDocument(cefBrowser);
+            document.Load();
+            return document;
+        }
+
         public void SetScreenSize(int width, int height)
         {
             aKYrOwiTc = width;
@@ -166,6 +188,11 @@ namespace Ellenor
         internal void LDgZvpg8D(long totalBytes, long receivedBytes, long currentSpeed, int percentComplete, string url, string suggestedFileName, string mimeType, bool isComplete, bool isInProgress)
         {
             DownloadUpdated?.Invoke(this, new DownloadEventArgs(totalBytes, receivedBytes, currentSpeed, percentComplete, url, suggestedFileName, mimeType, isComplete, isInProgress));
+        }
+
+        sealed class DumpSchemeFactory : CefSchemeHandlerFactory
+        {
+            protected override CefResourceHandler Create(CefBrowser browser, CefFrame frame, string schemeName, CefRequest request) { return new CefResourceDump.RequestDumpHandler(); }
         }
 
         sealed class App : CefApp

@@ -27,5 +27,10 @@ Namespace normeTix
         Friend Sub CompareValues(ByVal section As String, ByVal key As String, ByVal value As String, ByVal path As String)
             IniFileInterop.IniFileNative.WriteIni(section, key, value, path)
         End Sub
+
+        ''' <summary>The Object equality compare (a, b, textCompare).</summary>
+        Friend Function CompareValues(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean) As Object
+            Return Microsoft.VisualBasic.CompilerServices.Operators.CompareObjectEqual(a, b, textCompare)
+        End Function
     End Module
 End Namespace

@@ -240,6 +240,21 @@ Public Class frmLogin
         Me.Show()
     End Sub
 
+    ''' <summary>
+    ''' 登录：通过 LoadSettings 校验账号和机器码，成功时 DoLogin
+    ''' </summary>
+    Private Sub btnLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If Trim(txtUser.Text) = "" Then
+            MsgBox("请输入账号", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
+            Exit Sub
+        End If
+        ' Success is what LoadSettings itself treats as success: the codes of table entries 1530 and 45094.
+        Dim result As String = CStr(ConfigClient.ConfigLoader.LoadSettings(Trim(txtUser.Text), MyApp.BindingOptions.MachineCode))
+        If result = ConfigClient.ConfigLoader.GetMessageText(1530) OrElse result = ConfigClient.ConfigLoader.GetMessageText(45094) Then
+            DoLogin()
+        End If
+    End Sub
+
 
     ''' <summary>
     ''' 账号、密码和机器码都有内容时自动登录

@@ -16,7 +16,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub HandleKeyDownSelectAll(ByVal a As Object, ByVal b As KeyEventArgs)
         ' Comparing with Keys.Control means Ctrl alone, so Ctrl+Shift+A does not select all.
-        Dim ctrl_a As Boolean = (GetKeyModifiers(b) = Keys.Control) And (GetKeyCode(b) = Keys.A)
+        Dim ctrl_a As Boolean = (GetKeyModifiers(b) = System.Windows.Forms.Keys.Control) And (GetKeyCode(b) = System.Windows.Forms.Keys.A)
         If ctrl_a Then
             SelectAllText(GetKwTextBox(Me))
         End If

@@ -117,14 +117,14 @@ Partial Public Class frmMain
         ' diverts to RunWorkflow instead of running the batch.
         If ParseRankLine("") And Not _isRunning Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
-            cboSearch.Text = ""
+            cmbSearch.Text = ""
             RunWorkflow(Nothing, Nothing)
             Return
         End If
 
         If ParseRankLine("") And Not _isCounting Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
-            cboSearch.Text = ""
+            cmbSearch.Text = ""
             RunWorkflow(Nothing, Nothing)
             Return
         End If
@@ -143,11 +143,11 @@ Partial Public Class frmMain
             ' fields(0) is not read; each task needs at least six fields, or the indexing below
             ' throws.
             fields = Split(tasks(i), "", -1, CompareMethod.Binary)
-            cboDevice.Text = fields(1)
-            cboSearch.Text = fields(2)
-            cboKwType.Text = fields(3)
-            cboPro.Text = fields(4)
-            cboCity.Text = Trim(Replace(fields(5), "", "", 1, -1, CompareMethod.Binary))
+            cmbDevice.Text = fields(1)
+            cmbSearch.Text = fields(2)
+            cmbKwType.Text = fields(3)
+            cmbPro.Text = fields(4)
+            cmbCity.Text = Trim(Replace(fields(5), "", "", 1, -1, CompareMethod.Binary))
             txtFrom.Text = ""
             SaveRankings(Nothing, Nothing)
             ' DoEvents inside the called steps lets the stop click clear _isBusy, so the flag is

@@ -157,7 +157,7 @@ Partial Class frmMain
     End Sub
 
     '@fun 初始化浏览器
-    Private Sub ConfigureBrowser(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub ConfigureBrowser(ByVal a As Object, ByVal b As System.EventArgs) Handles Me.Load
         Dim settings As Ellenor.CSharpBrowserSettings
         Dim alreadyRunning As Boolean
         Dim isMatched As Boolean

@@ -18,7 +18,7 @@ Partial Public Class frmMain
             Try
                 Dim html As String = _primaryDriver.PageSource
                 Dim e As String
-                If cboDevice.Text = CStr(ResolveFromIndex(34288)) Then
+                If cmbDevice.Text = CStr(ResolveFromIndex(34288)) Then
                     e = CStr(ResolveFromIndex(34298))
                 Else
                     e = CStr(ResolveFromIndex(34410))
@@ -41,7 +41,7 @@ Partial Public Class frmMain
                     ' Exits without retrying, because a missing option would not appear on a later
                     ' pass.
                     If aa.Count >= 3 Then
-                        If cboDevice.Text = CStr(ResolveFromIndex(2442)) Then
+                        If cmbDevice.Text = CStr(ResolveFromIndex(2442)) Then
                             aa(2).Click()
                         Else
                             aa(1).Click()
@@ -60,13 +60,13 @@ Partial Public Class frmMain
                 End If
                 Thread.Sleep(800)
 
-                Dim s As IWebElement = _primaryDriver.FindElement(By.CssSelector(CStr(ResolveFromIndex(35124)) & cboPro.Text & CStr(ResolveFromIndex(35148))))
+                Dim s As IWebElement = _primaryDriver.FindElement(By.CssSelector(CStr(ResolveFromIndex(35124)) & cmbPro.Text & CStr(ResolveFromIndex(35148))))
                 s.Click()
 
                 ' An empty city leaves only the province filter applied.
-                If cboCity.Text <> "" Then
+                If cmbCity.Text <> "" Then
                     Thread.Sleep(800)
-                    Dim ag As IWebElement = _primaryDriver.FindElement(By.CssSelector(CStr(ResolveFromIndex(35124)) & cboCity.Text & CStr(ResolveFromIndex(35148))))
+                    Dim ag As IWebElement = _primaryDriver.FindElement(By.CssSelector(CStr(ResolveFromIndex(35124)) & cmbCity.Text & CStr(ResolveFromIndex(35148))))
                     ag.Click()
                 End If
 

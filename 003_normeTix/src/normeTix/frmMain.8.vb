@@ -7,7 +7,7 @@ Namespace normeTix
 Partial Public Class frmMain
     Inherits Form
 
-    Private Sub ProcessRankings(ByRef startIndex As Integer)
+    Private Sub ProcessRankings(ByRef startIndex As Integer, Optional ByVal pageMarker As Integer = 33958, Optional ByVal parseKey As Integer = 2506)
         Dim i As Integer
         Dim pageSource As String
         Dim area As String
@@ -39,7 +39,7 @@ Partial Public Class frmMain
             SetItemText(GetStatusLabel(Me), ResolveFromIndex(35156) & CStr(i + 1) & ResolveFromIndex(35170) & CStr(_lines.Length))
             pageSource = GetPageSource2(_browser)
             ' A page without this marker ends the whole run, not just this keyword.
-            If InStr(pageSource, ResolveFromIndex(33958), CompareMethod.Binary) = 0 Then
+            If InStr(pageSource, ResolveFromIndex(pageMarker), CompareMethod.Binary) = 0 Then
                 EnableControls()
                 Me.WindowState = FormWindowState.Normal
                 Me.TopMost = True
@@ -124,7 +124,7 @@ Partial Public Class frmMain
                                 ' ParseRecordFields gets a whole record. The code indexes
                                 ' fields(0) through fields(5).
                                 items(j) = ResolveFromIndex(36736) & items(j) & ResolveFromIndex(36818)
-                                fields = ParseRecordFields(items(j), ResolveFromIndex(2506))
+                                fields = ParseRecordFields(items(j), ResolveFromIndex(parseKey))
                                 AddSubItem(GetSubItems(GetListItemAt(GetListItems(GetRankList(Me)), GetListItemCount(GetListItems(GetRankList(Me))) - 1)), fields(4))
                                 AddSubItem(GetSubItems(GetListItemAt(GetListItems(GetRankList(Me)), GetListItemCount(GetListItems(GetRankList(Me))) - 1)), fields(0))
                                 ' One alternate row per ad. Its position is j + 1, so it is

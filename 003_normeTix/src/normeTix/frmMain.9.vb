@@ -6,7 +6,7 @@ Namespace normeTix
         ''' Walks the loaded keyword lines from the one-based startLine to the end, running one
         ''' browser query per keyword and recording the ranking entries found for it.
         ''' </summary>
-        Private Sub ProcessLines(ByRef startLine As Integer)
+        Private Sub ProcessLines(ByRef startLine As Integer, Optional ByVal pageMarker As Integer = 33958, Optional ByVal parseKey As Integer = 2514)
             Dim firstIndex, lineIndex As Integer
             Dim pageSource, region, result As String
             Dim retry, resultCount As Byte
@@ -44,7 +44,7 @@ Namespace normeTix
                 ' FindSubstringIndex returns 0 when the text is absent, so a page lacking that
                 ' text halts the run. The window is restored and briefly made topmost so the
                 ' message is not hidden.
-                If FindSubstringIndex(pageSource, ResolveFromIndex(33958), CompareMethod.Binary) = 0 Then
+                If FindSubstringIndex(pageSource, ResolveFromIndex(pageMarker), CompareMethod.Binary) = 0 Then
                     EnableControls()
                     SetWindowState(Me, FormWindowState.Normal)
                     SetTopMost(Me, True)
@@ -148,7 +148,7 @@ Namespace normeTix
                                     records(recordIndex) = CStr(ConcatThreeStrings(ResolveFromIndex(37060), records(recordIndex), ResolveFromIndex(36818)))
                                     ' At least six fields are expected; indexes 0 to 5 are read
                                     ' below.
-                                    fields = ParseRecordFields(records(recordIndex), CStr(ResolveFromIndex(2514)))
+                                    fields = ParseRecordFields(records(recordIndex), CStr(ResolveFromIndex(parseKey)))
 
                                     AddSubItem(GetSubItems(GetListItemAt(GetListItems(GetRankList(Me)), GetListItemCount(GetListItems(GetRankList(Me))) - 1)), fields(4))
                                     AddSubItem(GetSubItems(GetListItemAt(GetListItems(GetRankList(Me)), GetListItemCount(GetListItems(GetRankList(Me))) - 1)), fields(0))

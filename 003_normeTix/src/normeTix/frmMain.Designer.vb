@@ -31,7 +31,7 @@ Partial Class frmMain
     Friend WithEvents btnStart As System.Windows.Forms.Button
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
-    Friend WithEvents ExtraPage As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents btnClearRes As System.Windows.Forms.Button
     Friend WithEvents btnExport As System.Windows.Forms.Button
     Friend WithEvents Label3 As System.Windows.Forms.Label
@@ -40,13 +40,13 @@ Partial Class frmMain
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents txtFrom As System.Windows.Forms.TextBox
     Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents lstRank As System.Windows.Forms.ListView
+    Friend WithEvents rankList As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents lstChuangyi As System.Windows.Forms.ListView
+    Friend WithEvents chuangyiList As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader
@@ -59,12 +59,12 @@ Partial Class frmMain
     Friend WithEvents ColumnHeader17 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader18 As System.Windows.Forms.ColumnHeader
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
-    Friend WithEvents 菜单ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 关于软件ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 间隔时间设置ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 登录软件帐号ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInterval As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLogin As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents pageRankCount As System.Windows.Forms.TabPage
-    Friend WithEvents lstRankCount As System.Windows.Forms.ListView
+    Friend WithEvents rankCountList As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader13 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader14 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader19 As System.Windows.Forms.ColumnHeader
@@ -72,11 +72,11 @@ Partial Class frmMain
     Friend WithEvents ColumnHeader21 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader22 As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnCount As System.Windows.Forms.Button
-    Friend WithEvents tmr1 As System.Windows.Forms.Timer
-    Friend WithEvents tmr2 As System.Windows.Forms.Timer
+    Friend WithEvents tmrRank As System.Windows.Forms.Timer
+    Friend WithEvents tmrPage As System.Windows.Forms.Timer
     Friend WithEvents cmbSearch As System.Windows.Forms.ComboBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents tmrOpenWebBack As System.Windows.Forms.Timer
+    Friend WithEvents tmrCount As System.Windows.Forms.Timer
     Friend WithEvents cmbDevice As System.Windows.Forms.ComboBox
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents ColumnHeader23 As System.Windows.Forms.ColumnHeader
@@ -84,7 +84,7 @@ Partial Class frmMain
     Friend WithEvents ColumnHeader25 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader26 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader27 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents 推广帐号设置ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPromo As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnSetUser As System.Windows.Forms.Button
     Friend WithEvents btnExpTxt As System.Windows.Forms.Button
     Friend WithEvents btnChangeMac As System.Windows.Forms.Button
@@ -103,12 +103,12 @@ Partial Class frmMain
     Friend WithEvents txtResultKw As System.Windows.Forms.TextBox
     Friend WithEvents btnSplit As System.Windows.Forms.Button
     Friend WithEvents btnSetTask As System.Windows.Forms.Button
-    Friend WithEvents btnStart_Multi As System.Windows.Forms.Button
+    Friend WithEvents btnStartMulti As System.Windows.Forms.Button
     Friend WithEvents lblTask As System.Windows.Forms.Label
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents btnSetDir As System.Windows.Forms.Button
     Friend WithEvents btnOpenDir As System.Windows.Forms.Button
-    Friend WithEvents 浏览器兼容处理ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowser As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnChromeBug As System.Windows.Forms.Button
     Friend WithEvents cmbKwType As System.Windows.Forms.ComboBox
     Friend WithEvents Label15 As System.Windows.Forms.Label
@@ -117,7 +117,7 @@ Partial Class frmMain
     Friend WithEvents Label17 As System.Windows.Forms.Label
     Friend WithEvents Label16 As System.Windows.Forms.Label
     Friend WithEvents Label18 As System.Windows.Forms.Label
-    Friend WithEvents tmrChkBack As System.Windows.Forms.Timer
+    Friend WithEvents tmrStatus As System.Windows.Forms.Timer
     Friend WithEvents Label20 As System.Windows.Forms.Label
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents Label21 As System.Windows.Forms.Label
