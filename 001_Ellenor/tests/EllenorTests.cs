@@ -18,15 +18,15 @@ namespace Ellenor.Tests
     {
         static readonly string[] entries =
         {
-            "0\t/", "6\t.db", "16\tT", "28\t[V]", "34\t(", "40\t'", "46\t:", "56\t,", "62\t)", "68\t[/V]", "74\t[T]", "82\t[/T]",
-            "2144\tR", "2150\t.", "2156\tid", "2028\tvalue", "2014\tinput", "2002\t=", "2008\t;",
+            "0\t/[", "6\t]", "16\tT", "28\t[V]", "34\t[(]", "46\t[:]", "56\t[,]", "62\t[)]", "68\t[/V]", "74\t[T]", "82\t[/T]",
+            "2144\t[R]", "2150\t~", "2156\tdata-k", "2028\tdata-v", "2014\tx-in", "2002\t[=]", "2008\t[;]",
             "2292\t[get]", "2326\t[set]", "2360\t[eval]", "2392\t[bind]", "2424\t[TREE]", "2164\tfnA", "2264\tfnB",
-            "3368\tvar sz = '", "3540\tx", "3728\t';", "3344\text",
-            "2456\tvar ext = { open: function (n) { native function backupElement(); return backupElement(n); }, run: function (s) { native function createHashString(); return createHashString(s); }, "
-                + "dump: function (s) { native function callBackElement(); return callBackElement(s); }, close: function () { native function showWarning(); return showWarning(); }, "
-                + "set: function (i, v) { native function setValue(); return setValue(i, v); }, quit: function () { native function getValue(); return getValue(); } };",
-            "3750\t<D>", "3766\t#{0};", "3870\tM{0};", "3898\tU{0};", "3920\tH:", "3940\t{0}={1};", "3962\t</D>",
-            "3980\ttext/x", "4002\tOK", "4052\tX-H", "4082\t1",
+            "3368\tvar t_sz='[", "3540\t][", "3728\t]';", "3344\t[ext]",
+            "2456\tvar tx={open:function(n){native function backupElement();return backupElement(n);},run:function(s){native function createHashString();return createHashString(s);},"
+                + "dump:function(s){native function callBackElement();return callBackElement(s);},close:function(){native function showWarning();return showWarning();},"
+                + "set:function(i,v){native function setValue();return setValue(i,v);},quit:function(){native function getValue();return getValue();}};",
+            "3750\t[D]", "3766\t[#{0}]", "3870\t[M{0}]", "3898\t[U{0}]", "3920\t[H]", "3940\t[{0}|{1}]", "3962\t[/D]",
+            "3980\t[m]", "4002\t[ok]", "4052\t[h]", "4082\t[1]",
         };
         readonly string path = Path.Combine(Path.GetDirectoryName(typeof(ProcessMessages.StringTable).Assembly.Location), "Ellenor.strings");
         public StringsFile() { File.WriteAllLines(path, entries); }
@@ -55,14 +55,12 @@ namespace Ellenor.Tests
         static void Close(ChromeWebBrowser browser) { browser.FindForm().Dispose(); }
 
         [Fact]
-        public void SetElementValue_ThenGetElementValue_ReadsTheInputsNewValue()
+        public void SetElementValue_WritesAnAttribute_GetElementValue_ReadsInnerText()
         {
-            var browser = Open("<form><input id=\"q\" value=\"old\"><p id=\"t\">text</p></form>");
-            Assert.Equal("old", browser.GetElementValue("q"));
+            var browser = Open("<input id=\"q\"><x-in id=\"v\">in</x-in><p id=\"t\">text</p>");
             browser.SetElementValue("q", "new");
-            Assert.Equal("new", browser.GetElementValue("q"));
-            Assert.Equal("text", browser.GetElementValue("t"));
-            Assert.Equal("", browser.GetElementValue("none"));
+            Assert.Equal("new", browser.GetDocument().GetElementsByTagName("input").Single().Attributes["data-v"]);
+            Assert.Equal(new[] { "text", "", "" }, new[] { "t", "v", "none" }.Select(browser.GetElementValue));
             Close(browser);
         }
 
@@ -71,9 +69,9 @@ namespace Ellenor.Tests
         {
             var browser = Open("<div><p id=\"p\">x</p></div>");
             ChromeWebBrowser.TCallBackElementEventListener listener = (s, e) => { };
-            Assert.True(browser.BindElementListener("b1", "R.0.1.0", listener));
+            Assert.True(browser.BindElementListener("b1", "[R]~0~1~0", listener));
             var binding = (ListenerBinding)browser.u6NNW8i03("b1");
-            Assert.Equal(new object[] { "R.0.1.0", "b1", listener }, new object[] { binding.id, binding.GetLabel(), binding.GetListener() });
+            Assert.Equal(new object[] { "[R]~0~1~0", "b1", listener }, new object[] { binding.id, binding.GetLabel(), binding.GetListener() });
             Assert.Null(browser.u6NNW8i03("b2"));
             Close(browser);
         }
@@ -83,7 +81,7 @@ namespace Ellenor.Tests
         {
             var browser = Open("<p>x</p>", b => b.SetScreenSize(1027, 768));
             Assert.Equal(42.0, browser.EvaluateScript("6*7"));
-            Assert.Equal("768x1027", browser.EvaluateScript("sz"));
+            Assert.Equal("[768][1027]", browser.EvaluateScript("t_sz"));
             Assert.Equal("function function", browser.EvaluateScript("typeof fnA + ' ' + typeof fnB"));
             browser.ExecuteScript("var later = 'set'");
             Assert.Equal("set", browser.EvaluateScript("later"));
@@ -95,7 +93,7 @@ namespace Ellenor.Tests
         public void FilePage_LoadsItsSource_RaisesDocumentCompleted_AndItsTreeIsSearched()
         {
             string file = Path.GetTempFileName();
-            File.WriteAllText(file, "<html><body><div id=\"a\"><p>x</p><p id=\"B\" class=\"k\">y</p></div></body></html>");
+            File.WriteAllText(file, "<html><body><div data-k=\"a\"><p>x</p><p data-k=\"B\" class=\"k\">y</p></div></body></html>");
             var browser = Open(null);
             int completed = 0;
             browser.DocumentCompleted += (s, e) => completed++;
@@ -104,10 +102,10 @@ namespace Ellenor.Tests
             Assert.Equal(File.ReadAllText(file), browser.GetPageSource());
 
             CwbDocument doc = browser.GetDocument();
-            Assert.Equal("R", doc.Root.IndexPath);
-            Assert.Equal(new[] { "R.0.0.0.0", "R.0.0.0.1" }, doc.GetElementsByTagName("p").Select(e => e.IndexPath));
+            Assert.Equal("[R]", doc.Root.IndexPath);
+            Assert.Equal(new[] { "[R]~0~0~0~0", "[R]~0~0~0~1" }, doc.GetElementsByTagName("p").Select(e => e.IndexPath));
             CwbElement b = doc.GetElementById("b");
-            Assert.Equal("R.0.0.0.1", b.IndexPath);
+            Assert.Equal("[R]~0~0~0~1", b.IndexPath);
             Assert.Equal("k", b.Attributes["class"]);
             Assert.Null(doc.GetElementById("none"));
             Close(browser);
@@ -122,7 +120,7 @@ namespace Ellenor.Tests
             cookies.SetCookie("http://t/", new CefCookie { Name = "k", Value = "v" });
             cookies.SetCookie("http://other/", new CefCookie { Name = "o", Value = "w" });
             CwbDocument doc = browser.GetDocument();
-            Assert.Equal("k=v;", doc.Cookie);
+            Assert.Equal("k[=]v[;]", doc.Cookie);
             Assert.Equal("t", doc.Cookies.Single().Domain);
 
             cookies.VisitUrlCookies("http://t/p", true, new CookieExport.CookieCollector(CookieScope.CookieFilter.Delete, doc));
@@ -192,7 +190,7 @@ namespace Ellenor.Tests
             request.SetHeaderMap(new NameValueCollection { { "A", "1" }, { "A", "2" } });
             browser.cefBrowser.GetMainFrame().LoadRequest(request);
             string nl = Environment.NewLine;
-            Assert.Equal("<D>#N;MGET;Udump://x/é;" + nl + "H:" + nl + "A=1;A=2;" + nl + "</D>", Regex.Replace(browser.GetPageSource(), "#\\d+;", "#N;"));
+            Assert.Equal("[D][#N][MGET][Udump://x/é]" + nl + "[H]" + nl + "[A|1][A|2]" + nl + "[/D]", Regex.Replace(browser.GetPageSource(), "#\\d+", "#N"));
             Close(browser);
         }
 
@@ -200,21 +198,21 @@ namespace Ellenor.Tests
         public void PageScript_BacksUpToADatabase_RunsSql_AndReadsItBackAsInsertScript()
         {
             string name = "ellenor_" + Guid.NewGuid().ToString("N");
-            var browser = Open("<input id=\"q\" value=\"a\">");
+            var browser = Open("<p id=\"q\" role=\"textbox\">a</p>");
             try
             {
-                Assert.Equal(2.0, browser.EvaluateScript("ext.open('" + name + "'); ext.run('CREATE TABLE t(a INTEGER, b TEXT)'); ext.run(\"INSERT INTO t VALUES(1, 'x'), (2, 'y')\")"));
-                Assert.Equal("[T]T[/T][V]('a:1','b:x'),('a:2','b:y')[/V])", browser.EvaluateScript("ext.close(); ext.open('" + name + "'); ext.dump('SELECT a, b FROM t ORDER BY a')"));
-                Assert.Equal("[T]T[/T][V][/V])", browser.EvaluateScript("ext.dump('SELECT a FROM t WHERE a > 5')"));
-                Assert.Equal("z", browser.EvaluateScript("ext.set('q', 'z')"));
-                Assert.Equal("ok", browser.EvaluateScript("ext.close(); ext.quit()"));
+                Assert.Equal(2.0, browser.EvaluateScript("tx.open('" + name + "'); tx.run('CREATE TABLE t(a INTEGER, b TEXT)'); tx.run(\"INSERT INTO t VALUES(1, 'x'), (2, 'y')\")"));
+                Assert.Equal("[T]T[/T][V][(]a[:]1[,]b[:]x[)][,][(]a[:]2[,]b[:]y[)][/V][)]", browser.EvaluateScript("tx.close(); tx.open('" + name + "'); tx.dump('SELECT a, b FROM t ORDER BY a')"));
+                Assert.Equal("[T]T[/T][V][/V][)]", browser.EvaluateScript("tx.dump('SELECT a FROM t WHERE a > 5')"));
+                Assert.Equal("a", browser.EvaluateScript("tx.set('q', 'z')"));
+                Assert.Equal("ok", browser.EvaluateScript("tx.close(); tx.quit()"));
                 Assert.Null(browser.cefBrowser);
             }
             finally
             {
                 BrowserRegistry.GlobalScope.Database.CloseIfOpen();
                 Close(browser);
-                File.Delete(Path.Combine(Directory.GetCurrentDirectory(), name + ".db"));
+                File.Delete(Path.Combine(Directory.GetCurrentDirectory(), "[" + name + "]"));
             }
         }
     }
