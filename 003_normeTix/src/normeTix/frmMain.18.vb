@@ -10,7 +10,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub ScanEntries(sender As Object, e As EventArgs)
+    Private Sub ScanEntries(sender As Object, e As EventArgs) Handles btnSplit.Click
         Dim words() As String
         Dim result As String
         Dim i As Integer
@@ -49,7 +49,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub CopyResultToClipboard(sender As Object, e As EventArgs)
+    Private Sub CopyResultToClipboard(sender As Object, e As EventArgs) Handles btnSetTask.Click
         frmSetTask.Show()
     End Sub
 
@@ -59,7 +59,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub UpdateRankings(sender As Object, e As EventArgs)
+    Private Sub UpdateRankings(sender As Object, e As EventArgs) Handles btnStartMulti.Click
         Dim taskText As String
         Dim tasks() As String
         Dim rangeText As String
@@ -70,7 +70,9 @@ Partial Public Class frmMain
         Dim fields() As String
         Dim interval As Integer
 
-        If btnStartMulti.Text <> "" Then
+        ' The button's two labels are blank here, so a running batch (_isBusy) is what makes
+        ' this click a stop.
+        If btnStartMulti.Text <> "" Or _isBusy Then
             btnStartMulti.Text = ""
             _isBusy = False
             lblTask.Text = ""
@@ -96,15 +98,15 @@ Partial Public Class frmMain
             Return
         End If
 
-        taskText = InvokeExternal("", "", "")
+        taskText = InvokeExternal(ResolveFromIndex(44694), ResolveFromIndex(44780), "")
         If Trim(taskText) = "" Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
             Return
         End If
 
-        tasks = Split(taskText, "", -1, CompareMethod.Binary)
-        rangeText = InvokeExternal("", "", "")
-        range = Split(rangeText, "", -1, CompareMethod.Binary)
+        tasks = Split(taskText, ResolveFromIndex(44820), -1, CompareMethod.Binary)
+        rangeText = InvokeExternal(ResolveFromIndex(44830), ResolveFromIndex(44922), "")
+        range = Split(rangeText, ResolveFromIndex(44948), -1, CompareMethod.Binary)
         ' Range values are 1-based task numbers, so an end equal to tasks.Length is still
         ' accepted.
         If range(0) > tasks.Length Or range(1) > tasks.Length Then
@@ -142,12 +144,12 @@ Partial Public Class frmMain
             lblTask.Text = "" & CStr(i + 1) & "" & CStr(startNo) & "" & CStr(endNo) & ""
             ' fields(0) is not read; each task needs at least six fields, or the indexing below
             ' throws.
-            fields = Split(tasks(i), "", -1, CompareMethod.Binary)
+            fields = Split(tasks(i), ResolveFromIndex(35726), -1, CompareMethod.Binary)
             cmbDevice.Text = fields(1)
             cmbSearch.Text = fields(2)
             cmbKwType.Text = fields(3)
             cmbPro.Text = fields(4)
-            cmbCity.Text = Trim(Replace(fields(5), "", "", 1, -1, CompareMethod.Binary))
+            cmbCity.Text = Trim(Replace(fields(5), ResolveFromIndex(45072), "", 1, -1, CompareMethod.Binary))
             txtFrom.Text = ""
             SaveRankings(Nothing, Nothing)
             ' DoEvents inside the called steps lets the stop click clear _isBusy, so the flag is
@@ -177,7 +179,7 @@ Partial Public Class frmMain
             RunSafely(Nothing, Nothing)
             ' No wait follows the last task in the range.
             If i < endNo - 1 Then
-                interval = CInt(ExecuteQuery4("", "", "", AppSettings.BindingOptions.ConfigFilePath))
+                interval = CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(45082), "", AppSettings.BindingOptions.ConfigFilePath))
                 lblTask.Text = "" & CStr(i + 1) & "" & CStr(startNo) & "" & CStr(endNo) & "" & CStr(interval) & ""
                 ' interval is in seconds, so 30 becomes Pause(30000).
                 Pause(interval * 1000)
@@ -212,20 +214,20 @@ Partial Public Class frmMain
         ' The index is a Short, so task numbers above 32767 overflow in CShort.
         Dim i As Short
 
-        rangeText = InvokeExternal("", "", "")
-        range = Split(rangeText, "", -1, CompareMethod.Binary)
+        rangeText = InvokeExternal(ResolveFromIndex(44830), ResolveFromIndex(44922), "")
+        range = Split(rangeText, ResolveFromIndex(44948), -1, CompareMethod.Binary)
         startNo = CInt(range(0))
         endNo = CInt(range(1))
-        taskText = InvokeExternal("", "", "")
+        taskText = InvokeExternal(ResolveFromIndex(44694), ResolveFromIndex(44780), "")
         If Trim(taskText) = "" Then
             Return False
         End If
 
-        tasks = Split(taskText, "", -1, CompareMethod.Binary)
-        ' This returns True at the first task in the range whose text contains the keyword.
+        tasks = Split(taskText, ResolveFromIndex(44820), -1, CompareMethod.Binary)
+        ' This returns True at the first task in the range that has the keyword as a whole field.
         For i = CShort(startNo - 1) To CShort(endNo - 1)
             Application.DoEvents()
-            If InStr(tasks(i), "" & keyword & "", CompareMethod.Binary) > 0 Then
+            If InStr(tasks(i), ResolveFromIndex(35726) & keyword & ResolveFromIndex(35726), CompareMethod.Binary) > 0 Then
                 Return True
             End If
         Next
@@ -239,7 +241,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub SetOutputFolder(sender As Object, e As EventArgs)
+    Private Sub SetOutputFolder(sender As Object, e As EventArgs) Handles btnSetDir.Click
         Dim dlg As FolderBrowserDialog
         Dim folder As String
         Dim hasFolder As Boolean
@@ -252,7 +254,7 @@ Partial Public Class frmMain
         folder = dlg.SelectedPath
         hasFolder = (folder <> "")
         If hasFolder Then
-            DelegateToExternalCall("", "", folder)
+            DelegateToExternalCall(ResolveFromIndex(40290), ResolveFromIndex(40374), folder)
             MsgBox("" & folder, MsgBoxStyle.OkOnly, "")
         Else
             MsgBox("", MsgBoxStyle.OkOnly, "")
@@ -265,10 +267,10 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OpenOutputFolder(sender As Object, e As EventArgs)
+    Private Sub OpenOutputFolder(sender As Object, e As EventArgs) Handles btnOpenDir.Click
         Dim folder As String
 
-        folder = InvokeExternal("", "", "")
+        folder = InvokeExternal(ResolveFromIndex(40290), ResolveFromIndex(40374), "")
         If folder = "" Then
             ' With no stored folder, the startup folder is opened instead.
             folder = Application.StartupPath & ""

@@ -48,12 +48,12 @@ Partial Public Class frmSetTask
 
     End Sub
 
-    Private Sub HandleTaskListLoad(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleTaskListLoad(ByVal sender As Object, ByVal e As EventArgs) Handles btnDown.Click
         RefreshTaskItems(lstTask)
         RenumberItems()
     End Sub
 
-    Private Sub HandleTaskListChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleTaskListChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnUp.Click
         RemoveCheckedItems(lstTask)
         RenumberItems()
     End Sub
@@ -89,7 +89,7 @@ Partial Public Class frmSetTask
 
     End Sub
 
-    Private Sub HandleSaveClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleSaveClick(ByVal sender As Object, ByVal e As EventArgs) Handles cmbSearch.SelectedIndexChanged
         RunTaskStateMachine()
         If cmbSearch.Text = GetResourceString(2550) Then
             cmbDevice.Text = GetResourceString(2442)

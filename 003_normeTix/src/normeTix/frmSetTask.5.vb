@@ -6,7 +6,7 @@ Partial Public Class frmSetTask
     ''' Only backspace (Keys.Back, code 8) and ASCII digits 48–57 pass. Any other key is replaced by
     ''' Chr(0), so it never reaches the text box.
     ''' </summary>
-    Private Sub FilterDigitKeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub FilterDigitKeyPress(sender As Object, e As KeyPressEventArgs) Handles txtFrom.KeyPress
         Select Case True
             Case Asc(e.KeyChar) = Keys.Back
 
@@ -17,7 +17,7 @@ Partial Public Class frmSetTask
         End Select
     End Sub
 
-    Private Sub FilterNumericKeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub FilterNumericKeyPress(sender As Object, e As KeyPressEventArgs) Handles txtTo.KeyPress
         Select Case True
             Case Asc(e.KeyChar) = Keys.Back
 
@@ -28,13 +28,13 @@ Partial Public Class frmSetTask
         End Select
     End Sub
 
-    Private Sub ShowTaskStatus(sender As Object, e As EventArgs)
+    Private Sub ShowTaskStatus(sender As Object, e As EventArgs) Handles txtFrom.TextChanged
         InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
-    Private Sub ShowTaskInfo(sender As Object, e As EventArgs)
+    Private Sub ShowTaskInfo(sender As Object, e As EventArgs) Handles txtTo.TextChanged
         InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
-    Private Sub RebuildRankList(sender As Object, e As EventArgs)
+    Private Sub RebuildRankList(sender As Object, e As EventArgs) Handles btnAdd.Click
         ' VB's And binds tighter than Or, so this means: any choice is blank, or cities exist but
         ' none is checked. Or and And do not short-circuit, so CountMatchingRows always runs.
         Dim isEmpty As Boolean = Me.cmbDevice.Text = "" Or Me.cmbSearch.Text = "" Or Me.cmbPro.Text = "" Or Me.cmbCity.Items.Count > 0 And CountMatchingRows() = 0 Or Me.cmbKwType.Text = ""
@@ -86,7 +86,7 @@ Partial Public Class frmSetTask
         Return checkedCount
     End Function
 
-    Private Sub ConfirmDeleteRank(sender As Object, e As EventArgs)
+    Private Sub ConfirmDeleteRank(sender As Object, e As EventArgs) Handles btnClear.Click
         Dim confirmed As Boolean = MsgBox(GetResourceString(59598), MsgBoxStyle.YesNo, GetResourceString(500)) = MsgBoxResult.Yes
         If Not confirmed Then
             Return
@@ -95,7 +95,7 @@ Partial Public Class frmSetTask
         UpdateTaskList()
     End Sub
 
-    Private Sub LoadRankItems(sender As Object, e As EventArgs)
+    Private Sub LoadRankItems(sender As Object, e As EventArgs) Handles btnDel.Click
         Dim count As Integer = Me.lstTask.SelectedItems.Count
         Dim hasSelection As Boolean = count > 0
         ' With no selection, the user gets a message and is never asked to confirm.
@@ -114,15 +114,15 @@ Partial Public Class frmSetTask
             RenumberItems()
         End If
     End Sub
-    Private Sub RefreshSelection(sender As Object, e As EventArgs)
+    Private Sub RefreshSelection(sender As Object, e As EventArgs) Handles lstTask.MouseEnter
         Me.lstTask.Focus()
     End Sub
 
-    Private Sub HandleMouseSelect(sender As Object, e As MouseEventArgs)
+    Private Sub HandleMouseSelect(sender As Object, e As MouseEventArgs) Handles lstTask.MouseDown
         Me.lstTask.Focus()
     End Sub
 
-    Private Sub CheckStartIndex(sender As Object, e As KeyEventArgs)
+    Private Sub CheckStartIndex(sender As Object, e As KeyEventArgs) Handles txtFrom.KeyUp
         If Me.txtFrom.Text = GetResourceString(1180) Then
             Me.txtFrom.Text = GetResourceString(1530)
         End If
@@ -134,7 +134,7 @@ Partial Public Class frmSetTask
             MsgBox(GetResourceString(59672), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
     End Sub
-    Private Sub HandleRankKeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub HandleRankKeyUp(sender As Object, e As KeyEventArgs) Handles txtTo.KeyUp
         If Me.txtTo.Text = GetResourceString(1180) Then
             Me.txtTo.Text = GetResourceString(1530)
         End If
@@ -146,7 +146,7 @@ Partial Public Class frmSetTask
         End If
     End Sub
 
-    Private Sub SuppressInvalidKeys(sender As Object, e As KeyPressEventArgs)
+    Private Sub SuppressInvalidKeys(sender As Object, e As KeyPressEventArgs) Handles txtJg.KeyPress
         ' Char.IsDigit also accepts non-ASCII Unicode digits, so this filter lets through more
         ' than the 48–57 range used by the filters above.
         Dim flag As Boolean = Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8)
@@ -156,7 +156,7 @@ Partial Public Class frmSetTask
             e.Handled = True
         End If
     End Sub
-    Private Sub SaveRunIndex(sender As Object, e As EventArgs)
+    Private Sub SaveRunIndex(sender As Object, e As EventArgs) Handles txtJg.TextChanged
         ' The text is trimmed before saving, so surrounding spaces are never stored.
         CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtJg.Text), AppSettings.BindingOptions.ConfigFilePath)
     End Sub

@@ -23,7 +23,7 @@ Partial Class frmSetTask
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents colMx As System.Windows.Forms.ColumnHeader
 
-    Private Sub HandleNumberKeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub HandleNumberKeyPress(sender As Object, e As KeyPressEventArgs) Handles txtNum.KeyPress
         ' Backspace (ChrW(8)) is let through so digits can still be erased. Any other non-digit
         ' key is swallowed by setting Handled.
         If Char.IsDigit(e.KeyChar) Or e.KeyChar = ChrW(8) Then
@@ -33,7 +33,7 @@ Partial Class frmSetTask
         End If
     End Sub
 
-    Private Sub FillTaskList(sender As Object, e As EventArgs)
+    Private Sub FillTaskList(sender As Object, e As EventArgs) Handles btnPiAdd.Click
         ' VB's And binds tighter than Or, so the city test is "list has cities And
         ' CountMatchingRows() = 0". Or and And do not short-circuit, so CountMatchingRows() always
         ' runs.

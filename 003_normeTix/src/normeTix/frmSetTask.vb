@@ -11,7 +11,7 @@ Namespace normeTix
         Friend WithEvents Label10 As System.Windows.Forms.Label
         Friend WithEvents cmbKwType As System.Windows.Forms.ComboBox
 
-        Private Sub HandleInvalidated(sender As System.Object, e As System.Windows.Forms.InvalidateEventArgs)
+        Private Sub HandleInvalidated(sender As System.Object, e As System.Windows.Forms.InvalidateEventArgs) Handles Me.Invalidated
             Dim str As String = InvokeLateGetMember(GetResourceString(44830), GetResourceString(44922), GetResourceString(44938))
             Dim t() As String = Split(str, GetResourceString(44948))
 
@@ -21,7 +21,7 @@ Namespace normeTix
             txtJg.Text = InvokeHelperMethod(GetResourceString(1164), GetResourceString(45082), GetResourceString(45094), AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
-        Private Sub HandleFormLoad(sender As System.Object, e As System.EventArgs)
+        Private Sub HandleFormLoad(sender As System.Object, e As System.EventArgs) Handles Me.Load
             Dim str As String = InvokeLateGetMember(GetResourceString(44694), GetResourceString(44780), "")
 
             ' Splitting an empty string gives one empty field, and columns(1) would then throw. An
