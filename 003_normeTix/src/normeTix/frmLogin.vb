@@ -211,7 +211,7 @@ Public Class frmLogin
     ''' <remarks></remarks>
     Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
         Clipboard.Clear()
-        Clipboard.SetText(Me.LinkLabel1.Text)
+        Clipboard.SetText(Me.llblMac.Text)
         MsgBox("已经把机器码复制到剪切板，请粘贴给我们", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
     End Sub
 
