@@ -2,6 +2,10 @@ Namespace normeTix
 Partial Public Class frmMain
     Inherits Form
 
+    Private Sub btnCount_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCount.Click
+        GenerateRankingReport(GetSearchComboBox(Me).Text)
+    End Sub
+
     ''' <summary>
     ''' Rebuilds the summary list from the checked results. Each source item is grouped into one
     ''' row, keyed by FindRankIndex on a key subitem, subitem 6 and searchType. Every row keeps this
