@@ -10,8 +10,9 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 export MONO_IOMAP=all
 out=$(mktemp)
 xvfb-run -a mono "$runner" 001_Ellenor/tests/bin/Debug/net48/Ellenor.Tests.dll \
-    003_normeTix/tests/bin/Debug/net48/normeTix.Tests.dll -noshadow 2>&1 | tee "$out"
-code=${PIPESTATUS[0]}
+    003_normeTix/tests/bin/Debug/net48/normeTix.Tests.dll -noshadow > "$out" 2>&1
+code=$?
+cat "$out"
 awk '/Total: *[0-9]+, Errors/ { gsub(/[^0-9 ]/, " "); split($0, n, " +"); i = (n[1] == "" ? 2 : 1)
          t += n[i]; e += n[i + 1]; f += n[i + 2]; s += n[i + 3] }
      END { printf "%d passed, %d failed\n", t - e - f - s, e + f }' "$out"
