@@ -76,6 +76,54 @@ Module TestStrings
         "45228" & vbTab & "[G]", ' MainWindowTests
         "34208" & vbTab & "[N]", ' MainWindowTests
         "2374" & vbTab & "\\[cleanup].sh", ' MainWindowTests
+        "33958" & vbTab & "[p2]", ' RankCheckTests
+        "33836" & vbTab & "[p1]", ' RankCheckTests
+        "34032" & vbTab & "[p4]", ' RankCheckTests
+        "36022" & vbTab & "0", ' RankCheckTests
+        "36366" & vbTab & "var kw = '", ' RankCheckTests
+        "36458" & vbTab & "';", ' RankCheckTests
+        "36532" & vbTab & "kw == 'none' ? '[nothing]' : kw == 'wait' ? '' : res", ' RankCheckTests
+        "36918" & vbTab & "kw == 'none' ? '[nothing]' : kw == 'wait' ? '' : res", ' RankCheckTests
+        "36640" & vbTab & "[captcha]", ' RankCheckTests
+        "36736" & vbTab & "[A]", ' RankCheckTests
+        "36818" & vbTab & "[/A]", ' RankCheckTests
+        "37018" & vbTab & "[B]", ' RankCheckTests
+        "37060" & vbTab & "[B]", ' RankCheckTests
+        "35950" & vbTab & "[no page]", ' RankCheckTests
+        "34932" & vbTab & "[stopped]", ' RankCheckTests
+        "34602" & vbTab & "[login]", ' RankCheckTests
+        "3090" & vbTab & "<x>", ' RankCheckTests
+        "3118" & vbTab & "</x>", ' RankCheckTests
+        "2494" & vbTab & "[E1m]", ' RankCheckTests
+        "2558" & vbTab & "u=", ' RankCheckTests
+        "2590" & vbTab & "'>", ' RankCheckTests
+        "2596" & vbTab & "www.", ' RankCheckTests
+        "2640" & vbTab & "<t", ' RankCheckTests
+        "2652" & vbTab & "</t>", ' RankCheckTests
+        "2666" & vbTab & "<d", ' RankCheckTests
+        "2676" & vbTab & "</d>", ' RankCheckTests
+        "2688" & vbTab & "<x1>", ' RankCheckTests
+        "2740" & vbTab & "</x2>", ' RankCheckTests
+        "2758" & vbTab & "<g>", ' RankCheckTests
+        "2834" & vbTab & "</g>", ' RankCheckTests
+        "2842" & vbTab & "href=", ' RankCheckTests
+        "2876" & vbTab & "<x2>", ' RankCheckTests
+        "3194" & vbTab & ">", ' RankCheckTests
+        "4228" & vbTab & "<h", ' RankCheckTests
+        "4276" & vbTab & "<m", ' RankCheckTests
+        "4148" & vbTab & "<p5", ' RankCheckTests
+        "4376" & vbTab & "<p7", ' RankCheckTests
+        "4004" & vbTab & "<k", ' RankCheckTests
+        "3628" & vbTab & "<h", ' RankCheckTests
+        "3078" & vbTab & "</h>", ' RankCheckTests
+        "3636" & vbTab & "[|]", ' RankCheckTests
+        "3650" & vbTab & "<m", ' RankCheckTests
+        "3706" & vbTab & "href='", ' RankCheckTests
+        "3916" & vbTab & "url='", ' RankCheckTests
+        "3952" & vbTab & "<k", ' RankCheckTests
+        "42052" & vbTab & "does not exist", ' RankCheckTests
+        "42140" & vbTab & "[update]", ' RankCheckTests
+        "42236" & vbTab & "[nochrome]", ' RankCheckTests
         "43946" & vbTab & "\[norank].txt" ' StartTests
     }
 

@@ -30,7 +30,7 @@ Partial Public Class frmMain
         ' startIndex is 1-based, so a value of 1 begins at _lines(0).
         For i = startIndex - 1 To _lines.Length - 1
             ProcessEvents()
-            ' And binds tighter than Or: the run stops if IsStopped is set, or if the start button
+            ' And binds tighter than Or: the run stops if StopRequested is set, or if the start button
             ' is disabled while _isBusy is false.
             If AppSettings.BindingOptions.StopRequested Or Not IsControlEnabled(GetStartButton(Me)) And Not _isBusy Then
                 EnableControls()

@@ -1,0 +1,160 @@
+Imports System.Reflection
+
+''' <summary>
+''' The rank check behind the login check: the engine loops through the embedded browser, the
+''' record parsing, the stop click, and a back-end browser that cannot start.
+''' </summary>
+Public Class RankCheckTests
+    Implements IDisposable
+    Private ReadOnly iniPath As String = Path.GetTempFileName()
+    Private ReadOnly oldIni As String = AppSettings.BindingOptions.ConfigFilePath
+    Private ReadOnly dir As String = Application.StartupPath
+    Private ReadOnly files As String() = {dir & "/[kw]RK.txt", dir & "/[rank1].txt", dir & "/[rank2].txt", Path.GetDirectoryName(GetType(Ellenor.ChromeWebBrowser).Assembly.Location) & "/Ellenor.strings", dir & "/[norank].txt"}
+    Private f As normeTix.frmMain
+
+    Public Sub New()
+        TestStrings.EnsureWritten()
+        AppSettings.BindingOptions.ConfigFilePath = iniPath
+        ' Engine [E4] starts no back-end browser when the engine timer fires.
+        File.WriteAllLines(iniPath, {"[[S]]", "kEngine=[E4]"})
+        File.WriteAllText(files(4), "")
+        ' The browser's script command needs its own invented id in Ellenor's table.
+        File.WriteAllLines(files(3), {"2292" & vbTab & "[get]", "2326" & vbTab & "[set]", "2360" & vbTab & "[eval]", "2392" & vbTab & "[bind]"})
+        ResetEllenorStrings()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If f IsNot Nothing Then f.tmrCount.Enabled = False : f.Dispose()
+        AppSettings.BindingOptions.ConfigFilePath = oldIni
+        AppSettings.BindingOptions.IsLoggedIn = False
+        File.Delete(iniPath)
+        For Each p As String In files : File.Delete(p) : Next
+        ResetEllenorStrings()
+    End Sub
+
+    Private Shared Sub ResetEllenorStrings()
+        GetType(Ellenor.ChromeWebBrowser).Assembly.GetType("ProcessMessages.StringTable").GetField("table", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>Shows the form with the keywords and a page holding the marker; res is what the result script gives.</summary>
+    Private Function Open(ByVal keywords As String, ByVal page As String, ByVal res As String) As normeTix.frmMain
+        f = New normeTix.frmMain()
+        f.Show()
+        Application.DoEvents()
+        f.cmbKwType.Items.Add("RK")
+        f.cmbKwType.SelectedIndex = 0
+        f.txtKw.Text = keywords
+        Dim browser As Ellenor.ChromeWebBrowser = f.pageBaiduBack.Controls.OfType(Of Ellenor.ChromeWebBrowser)().First()
+        browser.Handle.ToString() ' the back-end tab is not shown, so its browser is created here
+        browser.LoadHtml("<p>" & page & "</p>", "about:blank")
+        browser.ExecuteScript("var res = """ & res & """;")
+        AppSettings.BindingOptions.StopRequested = False
+        Return f
+    End Function
+
+    Private Shared Function Row(ByVal item As ListViewItem) As String()
+        Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub EngineTwoRunPutsANoResultKeywordInTheNoRankBoxAndAnAdIntoTheRankRow()
+        Open("none" & vbCrLf & "kw", "[p2]", "[A]<x>ad:kw</x>[/A]")
+        ' The ad columns and both result files are filled through CallByName with member names
+        ' that only the real string table holds, so the run ends at the first ad column here.
+        Assert.IsType(Of MissingMemberException)(Record.Exception(Sub() f.CheckEngineTwoRanks(1)))
+        Assert.Equal("none", f.txtNoRank.Text)
+        Assert.Equal({"kw", "ad:kw", "[all]"}, Row(f.rankList.Items(0)))
+        Assert.Equal("kw", f.chuangyiList.Items(0).Text)
+        Assert.Equal("1", f.txtFrom.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EngineOneOtherDeviceRunParsesItsOwnLayoutFromItsOwnPage()
+        Open("kw", "[p1]", "[B]<t>x href=http%3A%2F%2Fad1.example%2F'>T1</t><x2>shop</x2>[/A]")
+        Assert.IsType(Of MissingMemberException)(Record.Exception(Sub() f.CheckEngineOneRanksAlt(1)))
+        Assert.Equal({"kw", "shop", "http://ad1.example/"}, Row(f.rankList.Items(0)))
+        Assert.Equal("", f.txtNoRank.Text)
+    End Sub
+
+    <Fact>
+    Public Sub APageWithoutTheEnginesMarkerEndsTheRunWithItsMessage()
+        Open("kw", "[p2]", "")
+        f.cmbSearch.Enabled = False
+        Assert.Equal({"[no page]"}, ModalBoxes.Answer(Sub() f.CheckEngineFourRanks(1)))
+        Assert.True(f.cmbSearch.Enabled)
+        Assert.True(AppSettings.BindingOptions.StopRequested)
+        Assert.Empty(f.rankList.Items)
+    End Sub
+
+    <Fact>
+    Public Sub StartClickedDuringARunStopsItAndUnlocksTheControls()
+        Open("wait" & vbCrLf & "kw", "[p2]", "[A]<x>ad</x>[/A]")
+        f.btnStart.Text = "[running]"
+        f.cmbSearch.Enabled = False
+        Dim stopper As New Timer() With {.Interval = 300}
+        AddHandler stopper.Tick, Sub()
+                                     stopper.Stop()
+                                     f.btnStart.PerformClick()
+                                 End Sub
+        stopper.Start()
+        f.CheckEngineTwoRanks(1)
+        stopper.Dispose()
+        Assert.Equal({"[stopped]", ""}, {f.lblStatus.Text, f.btnStart.Text})
+        Assert.True(f.cmbSearch.Enabled)
+        Assert.Empty(f.rankList.Items)
+        Assert.Equal("", f.txtFrom.Text)
+    End Sub
+
+    <Fact>
+    Public Sub StartIsRefusedWhenTheLicenceRecheckFails()
+        Open("kw", "[p2]", "")
+        AppSettings.BindingOptions.IsLoggedIn = True
+        Assert.Equal({"[noreply]", "[login]"}, ModalBoxes.Answer(AddressOf f.btnStart.PerformClick))
+        Assert.True(f.GetDgwHolder().frmLogin.Visible)
+        f.GetDgwHolder().frmLogin.Dispose()
+        Assert.False(f.txtKw.ReadOnly)
+        Assert.Empty(f.rankList.Items)
+    End Sub
+
+    <Theory>
+    <InlineData("[E1]", "u=http%3A%2F%2Fwww.ad.example%2Fp'><t class=a>Title</t><d>Desc</d><x1>Extra</x2><g>http://t.example/</g>", "http://www.ad.example/p|ad.example|Title|Desc|Extra|http://t.example/")>
+    <InlineData("[E3]", "<h href='{0}'>Title</h><h>Desc</h><m>Extra</h>", "x<span class=""prov-name"">ad3.example</span>|ad3.example|Title|Desc|Extra|{0}")>
+    <InlineData("[E4]", "url='ad4.example>$tail'><k>T4</x2>", "ad4.example>$tail|ad4.example|T4|[all]|[all]|[all]")>
+    Public Sub RecordsSplitIntoSixFieldsByTheEnginesLayout(ByVal key As String, ByVal content As String, ByVal expected As String)
+        ' Engine 3 reads the shown address from the page its link leads to.
+        Dim linked As String = Path.GetTempFileName()
+        File.WriteAllText(linked, "x<span class=""prov-name"">ad3.example</span>")
+        Dim url As String = New Uri(linked).AbsoluteUri
+        f = New normeTix.frmMain()
+        Dim fields As String() = CType(GetType(normeTix.frmMain).GetMethod("ParseRecordFields", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {String.Format(content, url), key}), String())
+        File.Delete(linked)
+        Assert.Equal(String.Format(expected, url).Split("|"c), fields)
+    End Sub
+
+    <Fact>
+    Public Sub ABackEndBrowserThatCannotStartShowsItsMessageAndLeavesTheWindowUsable()
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Dim madeDir As Boolean = Not Directory.Exists(dir & "/chromedriver")
+        Directory.CreateDirectory(dir & "/chromedriver")
+        f = New normeTix.frmMain()
+        Try
+            ' No chromedriver on the PATH: the driver service cannot be found.
+            Environment.SetEnvironmentVariable("PATH", "/nonexistent")
+            f.cmbSearch.SelectedIndex = 1
+            Dim texts As List(Of String) = ModalBoxes.Answer(Sub()
+                                                                 Dim watch As Stopwatch = Stopwatch.StartNew()
+                                                                 Do Until f.GetDgwHolder().frmChrome.Visible OrElse watch.ElapsedMilliseconds > 5000
+                                                                     Application.DoEvents()
+                                                                 Loop
+                                                             End Sub)
+            Assert.Equal({"[update]"}, texts)
+            Assert.True(f.GetDgwHolder().frmChrome.Visible)
+            Assert.True(f.btnStart.Enabled And f.cmbSearch.Enabled)
+            Assert.Same(f.tabMain, f.pageBaiduBack.Parent)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+            f.GetDgwHolder().frmChrome.Dispose()
+            If madeDir Then Directory.Delete(dir & "/chromedriver")
+        End Try
+    End Sub
+End Class
