@@ -14,7 +14,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' 全部选中数据
     ''' </summary>
-    Private Sub HandleKeyDownSelectAll(ByVal a As Object, ByVal b As KeyEventArgs)
+    Private Sub HandleKeyDownSelectAll(ByVal a As Object, ByVal b As KeyEventArgs) Handles txtKw.KeyDown
         ' Comparing with Keys.Control means Ctrl alone, so Ctrl+Shift+A does not select all.
         Dim ctrl_a As Boolean = (GetKeyModifiers(b) = System.Windows.Forms.Keys.Control) And (GetKeyCode(b) = System.Windows.Forms.Keys.A)
         If ctrl_a Then
@@ -22,7 +22,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub HandleKeyPressSuppress(ByVal a As Object, ByVal b As KeyPressEventArgs)
+    Private Sub HandleKeyPressSuppress(ByVal a As Object, ByVal b As KeyPressEventArgs) Handles txtFrom.KeyPress
         ' ChrW(8) is Backspace, and it must stay allowed or typed digits could not be erased.
         Dim isAllowed As Boolean = IsDigitChar(GetKeyChar(b)) Or GetKeyChar(b) = ChrW(8)
         If Not isAllowed Then
@@ -32,11 +32,11 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnMainFormLoad(ByVal a As Object, ByVal b As EventArgs)
+    Private Sub OnMainFormLoad(ByVal a As Object, ByVal b As EventArgs) Handles txtFrom.TextChanged
         ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
-    Private Sub SaveRankings(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub SaveRankings(ByVal a As Object, ByVal b As System.EventArgs) Handles btnClearResult.Click
         Dim sw As System.IO.StreamWriter
         Dim sw2 As System.IO.StreamWriter
         ' When _isBusy is set, the confirmation is skipped and everything is cleared without
@@ -60,7 +60,7 @@ Partial Public Class frmMain
         SetTextBoxText(GetNoRankTextBox(Me), "")
     End Sub
 
-    Private Sub RunSafely(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub RunSafely(ByVal a As Object, ByVal b As System.EventArgs) Handles btnExp.Click
         Try
             GenerateReport()
         Catch ex As Exception

@@ -14,7 +14,7 @@ Namespace normeTix
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub RunWorkflow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RunWorkflow(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSearch.SelectedIndexChanged
         ' The chosen engine is saved first, before the refresh below and the column changes.
         ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
         RunWorkflow()
@@ -74,7 +74,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ResetDisplay(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ResetDisplay(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrCount.Tick
         SetTimerEnabled(InvokeFormAction1(Me), False)
         RunRankCheck()
     End Sub
@@ -105,11 +105,11 @@ Partial Public Class frmMain
         End Try
     End Function
 
-    Private Sub ApplyCurrentSelection(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ApplyCurrentSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInterval.Click
         ShowControl(GetFrmSet(GetDgwHolder()))
     End Sub
 
-    Private Sub ValidateAndNotify(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ValidateAndNotify(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDevice.SelectedIndexChanged
         If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2550), False) = 0 Then
             If CompareStrings(GetComboText(GetDeviceComboBox(Me)), ResolveFromIndex(34288), False) = 0 Then
                 ShowMessage(ResolveFromIndex(43546), MsgBoxStyle.OkOnly, ResolveFromIndex(500))
@@ -121,12 +121,30 @@ Partial Public Class frmMain
         ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
-    Private Sub RefreshList(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RefreshList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPromo.Click
         ShowControl(GetFrmSetUserPw(GetDgwHolder()))
     End Sub
 
-    Private Sub ReloadList(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ReloadList(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetUser.Click
         ShowControl(GetFrmSetUserPw(GetDgwHolder()))
+    End Sub
+
+    Private Sub ShowLogin(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLogin.Click
+        ShowControl(GetLoginForm(GetDgwHolder()))
+    End Sub
+
+    Private Sub SaveProvince(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPro.SelectedIndexChanged
+        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2454), GetComboText(GetProComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
+    End Sub
+
+    ' A second click on the same column reverses the order; the list's Tag keeps the sorted column.
+    Private Sub SortResultList(ByVal sender As Object, ByVal e As ColumnClickEventArgs) Handles rankList.ColumnClick, chuangyiList.ColumnClick, rankCountList.ColumnClick
+        Dim lv As ListView = CType(sender, ListView)
+        Dim last As ColumnSort = TryCast(lv.ListViewItemSorter, ColumnSort)
+        Dim sorter As New ColumnSort(e.Column)
+        sorter.bAscending = Not (last IsNot Nothing AndAlso last.bAscending AndAlso Equals(lv.Tag, e.Column))
+        lv.Tag = e.Column
+        lv.ListViewItemSorter = sorter
     End Sub
 End Class
 End Namespace

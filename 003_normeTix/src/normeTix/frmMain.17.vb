@@ -6,7 +6,7 @@ Namespace normeTix
     Partial Public Class frmMain
         Inherits Form
 
-        Private Sub ExportListViewToFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub ExportListViewToFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExpTxt.Click
 
             Dim hasNoItems As Boolean
             ' The ranking list is checked, so an empty list exits here before any folder or file
@@ -113,7 +113,7 @@ Namespace normeTix
         End Sub
 
 
-        Private Sub ImportRecords(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub ImportRecords(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeMac.Click
 
             Dim limitReached As Boolean
 
@@ -196,12 +196,12 @@ Namespace normeTix
         End Function
 
 
-        Private Sub PrintRankings(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub PrintRankings(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNoRank.TextChanged
 
             ListViewExporter.WriteTextFile(GetStartupPath() & ResolveFromIndex(43946), GetTextBoxText(GetNoRankTextBox(Me)), False, 1)
         End Sub
 
-        Private Sub HandleSelectAllShortcut(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Private Sub HandleSelectAllShortcut(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNoRank.KeyDown
 
             Dim isSelectAll As Boolean
 

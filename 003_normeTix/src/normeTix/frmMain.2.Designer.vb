@@ -240,7 +240,7 @@ Namespace normeTix
             '
             Me.cmbDevice.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cmbDevice.FormattingEnabled = True
-            Me.cmbDevice.Items.AddRange(New Object() {"", ""})
+            Me.cmbDevice.Items.AddRange(New Object() {ResolveFromIndex(34288), ResolveFromIndex(2442)})
             Me.cmbDevice.Location = New System.Drawing.Point(247, 25)
             Me.cmbDevice.Name = "cmbDevice"
             Me.cmbDevice.Size = New System.Drawing.Size(73, 20)
@@ -259,7 +259,7 @@ Namespace normeTix
             '
             Me.cmbSearch.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cmbSearch.FormattingEnabled = True
-            Me.cmbSearch.Items.AddRange(New Object() {"", "", "", ""})
+            Me.cmbSearch.Items.AddRange(New Object() {ResolveFromIndex(2422), ResolveFromIndex(2506), ResolveFromIndex(2526), ResolveFromIndex(2550)})
             Me.cmbSearch.Location = New System.Drawing.Point(407, 25)
             Me.cmbSearch.Name = "cmbSearch"
             Me.cmbSearch.Size = New System.Drawing.Size(81, 20)

@@ -5,7 +5,7 @@ Namespace normeTix
     Partial Public Class frmMain
         Inherits Form
 
-        Private Sub OnFormShown(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnFormShown(ByVal sender As Object, ByVal e As EventArgs) Handles cmbCity.SelectedIndexChanged
             ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2470), GetCityComboBox(Me).Text, AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
@@ -23,7 +23,7 @@ Namespace normeTix
         ''' <summary>
         ''' Only sets a flag; nothing here stops running work.
         ''' </summary>
-        Private Sub OnFormClosed(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnFormClosed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.FormClosed
             _isClosing = True
         End Sub
 
@@ -31,7 +31,7 @@ Namespace normeTix
         ''' Keeps the form above the browser windows while pages are checked. Every exit path below
         ''' sets TopMost back to False.
         ''' </summary>
-        Private Sub ProcessPages(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub ProcessPages(ByVal sender As Object, ByVal e As EventArgs) Handles tmrStatus.Tick
             Me.TopMost = True
             Dim pageSource As String = ""
             Dim keyword As String = ""
@@ -101,7 +101,7 @@ Namespace normeTix
             Me.TopMost = False
         End Sub
 
-        Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles txtKw.TextChanged
             ' The keyword box is saved to a file named from the category, then its lines are
             ' cached and counted.
             If GetKwTypeComboBox(Me).Text <> "" Then
@@ -114,7 +114,7 @@ Namespace normeTix
             End If
         End Sub
 
-        Private Sub OnExitRequested(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnExitRequested(ByVal sender As Object, ByVal e As EventArgs) Handles btnClearKw.Click
             If MsgBox(ResolveFromIndex(34252), MsgBoxStyle.YesNo, ResolveFromIndex(500)) = MsgBoxResult.Yes Then
                 GetKwTextBox(Me).Clear()
             End If

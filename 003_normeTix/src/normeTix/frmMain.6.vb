@@ -11,7 +11,7 @@ Namespace normeTix
         ''' Click handler for the start button. It either stops a run or validates the input, locks
         ''' the form and runs the check for the chosen engine and device.
         ''' </summary>
-        Private Sub CheckRankings(sender As Object, e As EventArgs)
+        Private Sub CheckRankings(sender As Object, e As EventArgs) Handles btnStart.Click
             Dim startIndex As Integer
             ' If the button no longer shows this label, a run is in progress, so this click only
             ' sets the status and re-enables the controls.

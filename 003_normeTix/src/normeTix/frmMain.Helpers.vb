@@ -613,14 +613,14 @@ Namespace normeTix
         End Sub
         ''' <summary>
         ''' The running processes of that name. Under Mono another copy of a program is named after
-        ''' the runtime (mono-sgen), so a process whose command line runs name.exe counts as well.
+        ''' the runtime (mono-sgen), so a Mono process whose command line runs name.exe counts as well.
         ''' </summary>
         Friend Function FindProcessesByName(ByVal name As String) As Process()
             Dim found As New List(Of Process)(Process.GetProcessesByName(name))
             For Each p As Process In Process.GetProcesses()
                 Try
                     Dim args As String() = File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0))
-                    If Not found.Exists(Function(q) q.Id = p.Id) AndAlso Array.Exists(args, Function(arg) String.Equals(Path.GetFileName(arg), name & ".exe", StringComparison.OrdinalIgnoreCase)) Then found.Add(p)
+                    If Not found.Exists(Function(q) q.Id = p.Id) AndAlso Path.GetFileName(args(0)).StartsWith("mono") AndAlso Array.Exists(args, Function(arg) String.Equals(Path.GetFileName(arg), name & ".exe", StringComparison.OrdinalIgnoreCase)) Then found.Add(p)
                 Catch ex As Exception
                 End Try
             Next
