@@ -98,6 +98,8 @@ namespace Ellenor.Tests
             int completed = 0;
             browser.DocumentCompleted += (s, e) => completed++;
             browser.Navigate(new Uri(file).AbsoluteUri);
+            Assert.Equal(0, completed);
+            Application.DoEvents();
             Assert.Equal(1, completed);
             Assert.Equal(File.ReadAllText(file), browser.GetPageSource());
 

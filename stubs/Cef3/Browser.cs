@@ -1,11 +1,13 @@
 // Stand-in for the Cef3 engine API (CefGlue-shaped): runtime, browser, host and frame. Everything
 // runs in one process (as with SingleProcess): SendProcessMessage reaches the render-process
 // handler synchronously, and a page is the HTML it was given (a string, a file:// URL or what a
-// registered scheme handler returns); there is no network.
+// registered scheme handler returns); there is no network. As in the engine, a load ends later:
+// OnLoadEnd is posted to the caller's message loop when there is one.
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Text;
+using System.Threading;
 
 namespace Cef3
 {
@@ -234,7 +236,7 @@ namespace Cef3
             return Encoding.UTF8.GetString(data.ToArray());
         }
 
-        /// <summary>Replaces the page: a new DOM and script context, then OnContextCreated and OnLoadEnd.</summary>
+        /// <summary>Replaces the page: a new DOM and script context, then OnContextCreated; OnLoadEnd follows.</summary>
         public void LoadString(string html, string url)
         {
             CefRequest request = CefRequest.Create();
@@ -246,7 +248,10 @@ namespace Cef3
             V8Context = new CefV8Context(this);
             if (browser.RenderHandler != null) browser.RenderHandler.InvokeOnContextCreated(browser, this, V8Context);
             CefLoadHandler loadHandler = browser.Client == null ? null : browser.Client.InvokeGetLoadHandler();
-            if (loadHandler != null) loadHandler.InvokeOnLoadEnd(browser, this, 200);
+            if (loadHandler == null) return;
+            SynchronizationContext loop = SynchronizationContext.Current;
+            if (loop == null) loadHandler.InvokeOnLoadEnd(browser, this, 200);
+            else loop.Post(state => loadHandler.InvokeOnLoadEnd(browser, this, 200), null);
         }
     }
 }
