@@ -157,4 +157,34 @@ Public Class RankCheckTests
             If madeDir Then Directory.Delete(dir & "/chromedriver")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ABackEndBrowserOpensItsPageFillsTheSavedAccountAndTheCheckBackFindsIt()
+        File.WriteAllText(TestStrings.BackEndPage, "<html><body>[p2][ready]<input id='acct'><input id='pass'></body></html>")
+        RegistryAccess.RegistryValueReader.WriteRegistryValue("Software\normeTixTests\[promo]", "[user]", normeTix.TextCipher.Encrypt(normeTix.TextCipher.Encrypt("u1")))
+        RegistryAccess.RegistryValueReader.WriteRegistryValue("Software\normeTixTests\[promo]", "[pw]", normeTix.TextCipher.Encrypt(normeTix.TextCipher.Encrypt("p1")))
+        f = New normeTix.frmMain()
+        Dim driver As OpenQA.Selenium.IWebDriver = Nothing
+        Try
+            f.cmbSearch.SelectedIndex = 1
+            Dim watch As Stopwatch = Stopwatch.StartNew()
+            Do Until f.tmrStatus.Enabled OrElse watch.ElapsedMilliseconds > 30000
+                Application.DoEvents()
+            Loop
+            driver = CType(GetType(normeTix.frmMain).GetField("_secondaryDriver", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), OpenQA.Selenium.IWebDriver)
+            Assert.True(f.tmrStatus.Enabled)
+            Assert.Equal({"u1", "p1"}, {driver.FindElement(OpenQA.Selenium.By.Id("acct")).GetAttribute("value"), driver.FindElement(OpenQA.Selenium.By.Id("pass")).GetAttribute("value")})
+            ' The check-back finds the engine's page marker in the driver's window.
+            Assert.Equal({"[found]"}, ModalBoxes.Answer(Sub()
+                                                            Do While f.tmrStatus.Enabled
+                                                                Application.DoEvents()
+                                                            Loop
+                                                        End Sub))
+            Assert.Null(f.pageBaiduBack.Parent)
+        Finally
+            If driver IsNot Nothing Then driver.Quit()
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\normeTixTests\[promo]", False)
+            File.Delete(TestStrings.BackEndPage)
+        End Try
+    End Sub
 End Class

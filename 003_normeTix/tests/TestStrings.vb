@@ -4,6 +4,8 @@
 ''' Writes the tests' own normeTix.strings (invented values) beside the program before the first lookup.
 ''' </summary>
 Module TestStrings
+    ''' <summary>The back-end browser's page (RankCheckTests writes it).</summary>
+    Friend ReadOnly BackEndPage As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TestStrings).Assembly.Location), "back-end.html")
     Private ReadOnly Entries As String() = {
         "60192" & vbTab & "k3y!",
         "44694" & vbTab & "Software\\normeTixTests\\[task]", ' TaskTests
@@ -124,6 +126,22 @@ Module TestStrings
         "42052" & vbTab & "does not exist", ' RankCheckTests
         "42140" & vbTab & "[update]", ' RankCheckTests
         "42236" & vbTab & "[nochrome]", ' RankCheckTests
+        "41844" & vbTab & "--headless", ' RankCheckTests
+        "41880" & vbTab & "--no-sandbox", ' RankCheckTests
+        "41916" & vbTab & "--disable-gpu", ' RankCheckTests
+        "41942" & vbTab & "--window-size=800,600", ' RankCheckTests
+        "41996" & vbTab & New Uri(BackEndPage).AbsoluteUri, ' RankCheckTests
+        "42372" & vbTab & "Software\\normeTixTests\\[promo]", ' RankCheckTests
+        "42448" & vbTab & "[user]", ' RankCheckTests
+        "42458" & vbTab & "[pw]", ' RankCheckTests
+        "42468" & vbTab & "[ready]", ' RankCheckTests
+        "42518" & vbTab & "acct", ' RankCheckTests
+        "42538" & vbTab & "Software\\normeTixTests\\[promo]", ' RankCheckTests
+        "42636" & vbTab & "[remember]", ' RankCheckTests
+        "42656" & vbTab & "[yes]", ' RankCheckTests
+        "42670" & vbTab & "[yes]", ' RankCheckTests
+        "42682" & vbTab & "pass", ' RankCheckTests
+        "34148" & vbTab & "[found]", ' RankCheckTests
         "43946" & vbTab & "\[norank].txt" ' StartTests
     }
 
