@@ -187,4 +187,26 @@ Public Class RankCheckTests
             File.Delete(TestStrings.BackEndPage)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub RegionFiltersSwitchTheDeviceViewAndClickTheProvinceOnTheEnginesPage()
+        File.WriteAllText(TestStrings.BackEndPage, "<html><body><p id='log'></p><b class='dev' onclick='c(""dev"")'>d</b><i class='opt' onclick='c(""o0"")'>0</i><i class='opt' onclick='c(""o1"")'>1</i><i class='opt' onclick='c(""o2"")'>2</i><b class='reg' onclick='c(""reg"")'>r</b><a data-r='[Q]' onclick='c(""Q"")'>q</a><script>function c(x) { document.getElementById('log').textContent += x + ';'; }</script></body></html>")
+        Dim options As New OpenQA.Selenium.Chrome.ChromeOptions()
+        options.AddArguments("--headless", "--no-sandbox")
+        Dim driver As New OpenQA.Selenium.Chrome.ChromeDriver(options)
+        Try
+            driver.Navigate().GoToUrl(New Uri(TestStrings.BackEndPage).AbsoluteUri)
+            f = New normeTix.frmMain()
+            GetType(normeTix.frmMain).GetField("_primaryDriver", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, driver)
+            f.cmbDevice.SelectedIndex = 0
+            f.cmbPro.Items.Add("[Q]")
+            f.cmbPro.SelectedIndex = 0
+            Assert.True(CBool(GetType(normeTix.frmMain).GetMethod("ScrapeRankings", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)))
+            ' The page lacks the device view's marker: the view is switched to the device's option first.
+            Assert.Equal("dev;o1;reg;Q;", driver.FindElement(OpenQA.Selenium.By.Id("log")).Text)
+        Finally
+            driver.Quit()
+            File.Delete(TestStrings.BackEndPage)
+        End Try
+    End Sub
 End Class

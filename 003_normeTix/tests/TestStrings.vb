@@ -142,6 +142,12 @@ Module TestStrings
         "42670" & vbTab & "[yes]", ' RankCheckTests
         "42682" & vbTab & "pass", ' RankCheckTests
         "34148" & vbTab & "[found]", ' RankCheckTests
+        "34298" & vbTab & "[pc view]", ' RankCheckTests
+        "34950" & vbTab & "dev", ' RankCheckTests
+        "35012" & vbTab & "opt", ' RankCheckTests
+        "35074" & vbTab & "reg", ' RankCheckTests
+        "35124" & vbTab & "[data-r='", ' RankCheckTests
+        "35148" & vbTab & "']", ' RankCheckTests
         "43946" & vbTab & "\[norank].txt" ' StartTests
     }
 
