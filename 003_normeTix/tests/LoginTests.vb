@@ -7,7 +7,7 @@ Public Class LoginTests
 
     Private ReadOnly savedKeys As New Dictionary(Of String, Dictionary(Of String, Object))
     Private ReadOnly savedIni As String = BindingOptions.ConfigFilePath
-    Private ReadOnly iniPath As String = IO.Path.GetTempFileName()
+    Private ReadOnly iniPath As String = TestStrings.QuietIni()
 
     Public Sub New()
         TestStrings.EnsureWritten()

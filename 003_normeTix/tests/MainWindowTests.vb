@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 ''' <summary>The main window's everyday jobs, driven through its controls.</summary>
 Public Class MainWindowTests
     Implements IDisposable
-    Private ReadOnly iniPath As String = Path.GetTempFileName()
+    Private ReadOnly iniPath As String = TestStrings.QuietIni()
     Private ReadOnly oldIni As String = AppSettings.BindingOptions.ConfigFilePath
     Private ReadOnly regKeys As String() = Registry.CurrentUser.GetSubKeyNames()
     Private ReadOnly dir As String = Application.StartupPath
@@ -14,8 +14,6 @@ Public Class MainWindowTests
     Public Sub New()
         TestStrings.EnsureWritten()
         AppSettings.BindingOptions.ConfigFilePath = iniPath
-        ' Engine [E4] starts no back-end when the engine timer fires.
-        File.WriteAllLines(iniPath, {"[[S]]", "kEngine=[E4]"})
         File.WriteAllText(files(0), "")
     End Sub
 
@@ -35,7 +33,6 @@ Public Class MainWindowTests
         f = New normeTix.frmMain()
         f.Show()
         Application.DoEvents()
-        f.Invalidate()
         Return f
     End Function
 

@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class RankCheckTests
     Implements IDisposable
-    Private ReadOnly iniPath As String = Path.GetTempFileName()
+    Private ReadOnly iniPath As String = TestStrings.QuietIni()
     Private ReadOnly oldIni As String = AppSettings.BindingOptions.ConfigFilePath
     Private ReadOnly dir As String = Application.StartupPath
     Private ReadOnly files As String() = {dir & "/[kw]RK.txt", dir & "/[rank1].txt", dir & "/[rank2].txt", Path.GetDirectoryName(GetType(Ellenor.ChromeWebBrowser).Assembly.Location) & "/Ellenor.strings", dir & "/[norank].txt"}
@@ -15,8 +15,6 @@ Public Class RankCheckTests
     Public Sub New()
         TestStrings.EnsureWritten()
         AppSettings.BindingOptions.ConfigFilePath = iniPath
-        ' Engine [E4] starts no back-end browser when the engine timer fires.
-        File.WriteAllLines(iniPath, {"[[S]]", "kEngine=[E4]"})
         File.WriteAllText(files(4), "")
         ' The browser's script command needs its own invented id in Ellenor's table.
         File.WriteAllLines(files(3), {"2292" & vbTab & "[get]", "2326" & vbTab & "[set]", "2360" & vbTab & "[eval]", "2392" & vbTab & "[bind]"})

@@ -5,11 +5,13 @@ Public Class ReportTests
     Private Const RegKey As String = "Software\normeTixTests\[report]"
     Private ReadOnly startup As String = Application.StartupPath
     Private ReadOnly outDir As String = Path.Combine(Path.GetTempPath(), "normeTixReport" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly oldIni As String = AppSettings.BindingOptions.ConfigFilePath
     Private ReadOnly form As normeTix.frmMain
 
     Public Sub New()
         TestStrings.EnsureWritten()
         AppSettings.BindingOptions.IsLoggedIn = True
+        AppSettings.BindingOptions.ConfigFilePath = TestStrings.QuietIni()
         File.WriteAllText(startup & "\[norank].txt", "词三")
         form = New normeTix.frmMain()
         form.Show()
@@ -18,6 +20,8 @@ Public Class ReportTests
 
     Private Sub Cleanup()
         form.Dispose()
+        File.Delete(AppSettings.BindingOptions.ConfigFilePath)
+        AppSettings.BindingOptions.ConfigFilePath = oldIni
         For Each name As String In {"[norank]", "[rank1]", "[rank2]"}
             File.Delete(startup & "\" & name & ".txt")
         Next

@@ -8,7 +8,7 @@ Public Class TaskTests
 
     Private Const RegKey As String = "Software\normeTixTests\[task]"
     Private ReadOnly savedIni As String = BindingOptions.ConfigFilePath
-    Private ReadOnly iniPath As String = Path.GetTempFileName()
+    Private ReadOnly iniPath As String = TestStrings.QuietIni()
 
     Public Sub New()
         TestStrings.EnsureWritten()
@@ -41,8 +41,6 @@ Public Class TaskTests
     Private Shared Function Editor() As normeTix.frmSetTask
         Dim form As New normeTix.frmSetTask()
         form.Show()
-        ' Mono raises no Invalidated when a form is shown (only e.g. after a dialog over it): ask for the repaint.
-        form.Invalidate()
         Application.DoEvents()
         Return form
     End Function
@@ -136,8 +134,6 @@ Public Class TaskTests
         Save("[tasks]", "1|[M]|[E3]|g1|[P1]|c1[row]2|[PC]|[E3]|g2|[P0]|[nocity]")
         Save("[range]", "1[-]2")
         File.WriteAllText(Application.StartupPath & "\[norank].txt", "")
-        ' Engine [E4] starts no back-end when the main window's engine timer fires.
-        File.WriteAllLines(iniPath, {"[[S]]", "kEngine=[E4]"})
         Using main As New normeTix.frmMain()
             main.Show()
             Application.DoEvents()

@@ -151,6 +151,13 @@ Module TestStrings
         "43946" & vbTab & "\[norank].txt" ' StartTests
     }
 
+    ''' <summary>A new INI whose saved engine ([E4]) starts no back-end browser when a main window opens and restores it.</summary>
+    Function QuietIni() As String
+        Dim path As String = IO.Path.GetTempFileName()
+        File.WriteAllLines(path, {"[[S]]", "kEngine=[E4]"})
+        Return path
+    End Function
+
     Sub EnsureWritten()
         Dim path As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(normeTix.TextCipher).Assembly.Location), "normeTix.strings")
         File.WriteAllLines(path, Entries)

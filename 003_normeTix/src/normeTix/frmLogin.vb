@@ -9,6 +9,12 @@ Public Class frmLogin
         AddHandler btnLogin.Click, AddressOf btnLogin_Click
     End Sub
 
+    ''' <summary>Windows raises Invalidated once the handle is created, before Load, and the settings are read there; Mono does not, so it is raised here.</summary>
+    Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+        MyBase.OnHandleCreated(e)
+        OnInvalidated(New InvalidateEventArgs(ClientRectangle))
+    End Sub
+
 #Region "其他函数"
     ''' <summary>
     ''' 获得网页源码

@@ -11,6 +11,11 @@ Namespace normeTix
     ''' over WinForms, the VB runtime, files, HTTP, Selenium and the embedded browser.
     ''' </summary>
     Partial Public Class frmMain
+        ''' <summary>Windows raises Invalidated once the handle is created, before Load, and the settings are read there; Mono does not, so it is raised here.</summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            OnInvalidated(New InvalidateEventArgs(ClientRectangle))
+        End Sub
 
 #Region "Hidden strings"
         Friend Shared Function ResolveFromIndex(ByVal id As Integer) As String

@@ -1,6 +1,12 @@
 Namespace normeTix
     ' frmSetTask's one-line proxies (what the obfuscator left as calls).
     Partial Public Class frmSetTask
+        ''' <summary>Windows raises Invalidated once the handle is created, before Load, and the settings are read there; Mono does not, so it is raised here.</summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            OnInvalidated(New InvalidateEventArgs(ClientRectangle))
+        End Sub
+
         Private Shared Function GetResourceString(ByVal id As Integer) As String
             Return ResourceLookup.ResourceStrings.GetString(id)
         End Function
