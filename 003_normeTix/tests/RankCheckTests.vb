@@ -165,10 +165,12 @@ Public Class RankCheckTests
         Dim driver As OpenQA.Selenium.IWebDriver = Nothing
         Try
             f.cmbSearch.SelectedIndex = 1
-            Dim watch As Stopwatch = Stopwatch.StartNew()
-            Do Until f.tmrStatus.Enabled OrElse watch.ElapsedMilliseconds > 30000
-                Application.DoEvents()
-            Loop
+            Assert.Empty(ModalBoxes.Answer(Sub()
+                                               Dim watch As Stopwatch = Stopwatch.StartNew()
+                                               Do Until f.tmrStatus.Enabled OrElse watch.ElapsedMilliseconds > 30000
+                                                   Application.DoEvents()
+                                               Loop
+                                           End Sub))
             driver = CType(GetType(normeTix.frmMain).GetField("_secondaryDriver", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), OpenQA.Selenium.IWebDriver)
             Assert.True(f.tmrStatus.Enabled)
             Assert.Equal({"u1", "p1"}, {driver.FindElement(OpenQA.Selenium.By.Id("acct")).GetAttribute("value"), driver.FindElement(OpenQA.Selenium.By.Id("pass")).GetAttribute("value")})
@@ -187,7 +189,7 @@ Public Class RankCheckTests
     End Sub
 
     <Fact>
-    Public Sub RegionFiltersSwitchTheDeviceViewAndClickTheProvinceOnTheEnginesPage()
+    Public Sub RegionFiltersSwitchTheDeviceViewAndClickTheProvinceButNeedThreeDeviceOptions()
         File.WriteAllText(TestStrings.BackEndPage, "<html><body><p id='log'></p><b class='dev' onclick='c(""dev"")'>d</b><i class='opt' onclick='c(""o0"")'>0</i><i class='opt' onclick='c(""o1"")'>1</i><i class='opt' onclick='c(""o2"")'>2</i><b class='reg' onclick='c(""reg"")'>r</b><a data-r='[Q]' onclick='c(""Q"")'>q</a><script>function c(x) { document.getElementById('log').textContent += x + ';'; }</script></body></html>")
         Dim options As New OpenQA.Selenium.Chrome.ChromeOptions()
         options.AddArguments("--headless", "--no-sandbox")
@@ -199,9 +201,19 @@ Public Class RankCheckTests
             f.cmbDevice.SelectedIndex = 0
             f.cmbPro.Items.Add("[Q]")
             f.cmbPro.SelectedIndex = 0
-            Assert.True(CBool(GetType(normeTix.frmMain).GetMethod("ScrapeRankings", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)))
+            ' It retries until the filters are set, so it runs beside the test, which waits a bounded time.
+            Dim scrape As Func(Of Boolean) = Function()
+                                                 Dim run As Threading.Tasks.Task(Of Object) = Threading.Tasks.Task.Run(Function() GetType(normeTix.frmMain).GetMethod("ScrapeRankings", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing))
+                                                 Assert.True(run.Wait(30000))
+                                                 Return CBool(run.Result)
+                                             End Function
+            Assert.True(scrape())
             ' The page lacks the device view's marker: the view is switched to the device's option first.
             Assert.Equal("dev;o1;reg;Q;", driver.FindElement(OpenQA.Selenium.By.Id("log")).Text)
+            ' With fewer than three device options the filters are not set.
+            driver.ExecuteScript("document.getElementsByClassName('opt')[2].remove(); document.getElementById('log').textContent = '';")
+            Assert.False(scrape())
+            Assert.Equal("dev;", driver.FindElement(OpenQA.Selenium.By.Id("log")).Text)
         Finally
             driver.Quit()
             File.Delete(TestStrings.BackEndPage)
