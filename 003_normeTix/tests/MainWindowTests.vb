@@ -63,12 +63,13 @@ Public Class MainWindowTests
         Assert.Equal({100, 0, 150}, {f.ColumnHeader2.Width, f.ColumnHeader8.Width, f.ColumnHeader9.Width})
         f.cmbDevice.SelectedIndex = 0
         f.cmbPro.SelectedIndex = f.cmbPro.Items.IndexOf("[Q]")
-        f.cmbCity.Items.Add("[C]")
-        f.cmbCity.SelectedIndex = 0
-        Assert.Equal({"[E3]", "[PC]", "[Q]", "[C]"}, {Ini("kEngine"), Ini("kDevice"), Ini("kPro"), Ini("kCity")})
+        Assert.Empty(f.cmbCity.Items)
+        f.cmbPro.SelectedIndex = f.cmbPro.Items.IndexOf("[P1]")
+        f.cmbCity.SelectedIndex = 1
+        Assert.Equal({"[E3]", "[PC]", "[P1]", "d2"}, {Ini("kEngine"), Ini("kDevice"), Ini("kPro"), Ini("kCity")})
         Open()
         f.tmrCount.Enabled = False
-        Assert.Equal({"[E3]", "[PC]", "[Q]"}, {f.cmbSearch.Text, f.cmbDevice.Text, f.cmbPro.Text})
+        Assert.Equal({"[E3]", "[PC]", "[P1]", "d2"}, {f.cmbSearch.Text, f.cmbDevice.Text, f.cmbPro.Text, f.cmbCity.Text})
     End Sub
 
     <Fact>

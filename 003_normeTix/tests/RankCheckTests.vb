@@ -97,7 +97,7 @@ Public Class RankCheckTests
         stopper.Start()
         f.CheckEngineTwoRanks(1)
         stopper.Dispose()
-        Assert.Equal({"[stopped]", ""}, {f.lblStatus.Text, f.btnStart.Text})
+        Assert.Equal({"[stopped]", "[start]"}, {f.lblStatus.Text, f.btnStart.Text})
         Assert.True(f.cmbSearch.Enabled)
         Assert.Empty(f.rankList.Items)
         Assert.Equal("", f.txtFrom.Text)

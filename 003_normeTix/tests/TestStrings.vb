@@ -68,6 +68,8 @@ Module TestStrings
         "2470" & vbTab & "kCity", ' MainWindowTests
         "2478" & vbTab & "kFrom", ' MainWindowTests
         "43196" & vbTab & "[Q]", ' MainWindowTests
+        "55702" & vbTab & "d1[,]d2", ' MainWindowTests
+        "34278" & vbTab & "[start]", ' MainWindowTests
         "43546" & vbTab & "[device]", ' MainWindowTests
         "45280" & vbTab & "[dup]", ' MainWindowTests
         "45316" & vbTab & "[last]", ' MainWindowTests

@@ -135,6 +135,10 @@ Partial Public Class frmMain
 
     Private Sub SaveProvince(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPro.SelectedIndexChanged
         ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2454), GetComboText(GetProComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
+        ' The city list follows the province, from the same lists as the task editor's.
+        Dim cities As String = frmSetTask.GetCityList(GetComboText(GetSearchComboBox(Me)), GetComboText(GetProComboBox(Me)))
+        GetCityComboBox(Me).Items.Clear()
+        If cities <> "" Then GetCityComboBox(Me).Items.AddRange(Split(cities, ResolveFromIndex(4626)))
     End Sub
 
     ' A second click on the same column reverses the order; the list's Tag keeps the sorted column.

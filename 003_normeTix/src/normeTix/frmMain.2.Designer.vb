@@ -504,7 +504,7 @@ Namespace normeTix
             Me.btnStart.Name = "btnStart"
             Me.btnStart.Size = New System.Drawing.Size(71, 26)
             Me.btnStart.TabIndex = 48
-            Me.btnStart.Text = ""
+            Me.btnStart.Text = ResolveFromIndex(34278)
             Me.btnStart.UseVisualStyleBackColor = True
             '
             'tabResult

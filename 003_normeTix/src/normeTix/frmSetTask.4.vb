@@ -31,15 +31,54 @@ Namespace normeTix
             Dim extraColumn As New DataColumn(GetResourceString(49614), GetType(String))
             dt.Columns.Add(extraColumn)
 
-            ' The value stays empty when the search type or province matches no Case. The check
-            ' further down then skips binding, and the list stays cleared and unbound.
+            Dim text = GetCityList(cmbSearch.Text, cmbPro.Text)
+
+            ' When nothing matched, no rows are added and DataSource is left as Nothing. The user
+            ' sees an empty checklist, and no error is raised.
+            If text <> "" Then
+                ' A list with no separator gives one item. Consecutive or trailing separators give
+                ' empty strings, and each empty string becomes its own blank row. For example,
+                ' three names followed by a trailing separator give four rows, and the last one is
+                ' blank.
+                Dim items = Split(text, GetResourceString(4626))
+                ' Row order follows the order of names in the resource string, and the list shows
+                ' them in that order with no sorting.
+                For j = 0 To items.Length - 1
+                    Dim row = dt.NewRow()
+                    ' Display text and value are the same string, so reading SelectedValue returns
+                    ' the city name itself. If a name appears twice in one list, the two rows
+                    ' cannot be told apart.
+                    row(0) = items(j)
+                    row(1) = items(j)
+                    ' Every row gets the same constant in the third column. This column is not
+                    ' bound to display or value, so it is visible only to code that reads the
+                    ' DataRowView.
+                    row(2) = GetResourceString(42656)
+                    dt.Rows.Add(row)
+                Next
+                ' Binding happens only after all rows are added, so the list is filled once rather
+                ' than refreshed row by row.
+                cmbCity.DataSource = dt
+                ' DisplayMember and ValueMember must use the same resource ids as the column names
+                ' added above. If a name does not match a column, the binding fails, and the
+                ' entries no longer show the city name.
+                cmbCity.DisplayMember = GetResourceString(49580)
+                cmbCity.ValueMember = GetResourceString(49600)
+            End If
+        End Sub
+
+        ' The cities of one engine's province, joined by entry 4626. The task editor and the main
+        ' window both list them.
+        Friend Shared Function GetCityList(ByVal search As String, ByVal province As String) As String
+            ' The value stays empty when the search type or province matches no Case. The task
+            ' editor then skips binding, and the list stays cleared and unbound.
             Dim text = ""
             ' Select Case compares strings by the file's Option Compare setting, which is
             ' case-sensitive unless set otherwise. The visible text must match a resource value
             ' exactly. Only the first matching Case runs.
-            Select Case cmbSearch.Text
+            Select Case search
                 Case GetResourceString(2422)
-                    Select Case cmbPro.Text
+                    Select Case province
                         Case GetResourceString(29504)
                             ' The element wraps the resource string, and reading Value gives that
                             ' same text back, so the element name never changes the result. The
@@ -103,7 +142,7 @@ Namespace normeTix
                 ' search type does not. Selecting it under another search type matches no case and
                 ' leaves the list empty.
                 Case GetResourceString(2506)
-                    Select Case cmbPro.Text
+                    Select Case province
                         Case GetResourceString(29504)
                             text = New XElement(XName.Get(GetResourceString(4690), ""), GetResourceString(53200)).Value
                         Case GetResourceString(29512)
@@ -166,7 +205,7 @@ Namespace normeTix
                             text = New XElement(XName.Get(GetResourceString(4690), ""), GetResourceString(54338)).Value
                     End Select
                 Case GetResourceString(2526)
-                    Select Case cmbPro.Text
+                    Select Case province
                         Case GetResourceString(29504)
                             text = New XElement(XName.Get(GetResourceString(4690), ""), GetResourceString(55702)).Value
                         Case GetResourceString(29512)
@@ -225,7 +264,7 @@ Namespace normeTix
                 ' This search type adds province 33686, which no other search type offers. The
                 ' third search type has no extra province at all.
                 Case GetResourceString(2550)
-                    Select Case cmbPro.Text
+                    Select Case province
                         Case GetResourceString(29504)
                             text = New XElement(XName.Get(GetResourceString(4690), ""), GetResourceString(57174)).Value
                         Case GetResourceString(29512)
@@ -287,40 +326,8 @@ Namespace normeTix
                             text = New XElement(XName.Get(GetResourceString(4690), ""), GetResourceString(59518)).Value
                     End Select
             End Select
-
-            ' When nothing matched, no rows are added and DataSource is left as Nothing. The user
-            ' sees an empty checklist, and no error is raised.
-            If text <> "" Then
-                ' A list with no separator gives one item. Consecutive or trailing separators give
-                ' empty strings, and each empty string becomes its own blank row. For example,
-                ' three names followed by a trailing separator give four rows, and the last one is
-                ' blank.
-                Dim items = Split(text, GetResourceString(4626))
-                ' Row order follows the order of names in the resource string, and the list shows
-                ' them in that order with no sorting.
-                For j = 0 To items.Length - 1
-                    Dim row = dt.NewRow()
-                    ' Display text and value are the same string, so reading SelectedValue returns
-                    ' the city name itself. If a name appears twice in one list, the two rows
-                    ' cannot be told apart.
-                    row(0) = items(j)
-                    row(1) = items(j)
-                    ' Every row gets the same constant in the third column. This column is not
-                    ' bound to display or value, so it is visible only to code that reads the
-                    ' DataRowView.
-                    row(2) = GetResourceString(42656)
-                    dt.Rows.Add(row)
-                Next
-                ' Binding happens only after all rows are added, so the list is filled once rather
-                ' than refreshed row by row.
-                cmbCity.DataSource = dt
-                ' DisplayMember and ValueMember must use the same resource ids as the column names
-                ' added above. If a name does not match a column, the binding fails, and the
-                ' entries no longer show the city name.
-                cmbCity.DisplayMember = GetResourceString(49580)
-                cmbCity.ValueMember = GetResourceString(49600)
-            End If
-        End Sub
+            Return text
+        End Function
 
     End Class
 End Namespace
