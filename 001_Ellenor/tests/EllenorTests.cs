@@ -65,14 +65,13 @@ namespace Ellenor.Tests
         }
 
         [Fact]
-        public void BindElementListener_KeepsTheBinding_ThatTheBindCommandLooksUp()
+        public void BoundElementListener_IsCalledForEachClickFromPageScript_AnUnboundElementCallsNothing()
         {
-            var browser = Open("<div><p id=\"p\">x</p></div>");
-            ChromeWebBrowser.TCallBackElementEventListener listener = (s, e) => { };
-            Assert.True(browser.BindElementListener("b1", "[R]~0~1~0", listener));
-            var binding = (ListenerBinding)browser.u6NNW8i03("b1");
-            Assert.Equal(new object[] { "[R]~0~1~0", "b1", listener }, new object[] { binding.id, binding.GetLabel(), binding.GetListener() });
-            Assert.Null(browser.u6NNW8i03("b2"));
+            var browser = Open("<div><p id=\"p\">x</p><b id=\"o\">y</b></div>");
+            var senders = new List<object>();
+            Assert.True(browser.BindElementListener("click", "[R]~0~0", (s, e) => senders.Add(s)));
+            browser.ExecuteScript("document.getElementById('p').click(); document.getElementById('o').click(); document.getElementById('p').click()");
+            Assert.Equal(new[] { "P", "P" }, senders.Select(s => ((CefDomNode)s).ElementTagName));
             Close(browser);
         }
 
@@ -81,6 +80,7 @@ namespace Ellenor.Tests
         {
             var browser = Open("<p>x</p>", b => b.SetScreenSize(1027, 768));
             Assert.Equal(42.0, browser.EvaluateScript("6*7"));
+            Assert.Equal(new object[] { 7.0, "fallback" }, new[] { browser.EvaluateScript("6 | 1"), browser.EvaluateScript("6 > 100 || 'fallback'") });
             Assert.Equal("[768][1027]", browser.EvaluateScript("t_sz"));
             Assert.Equal("function function", browser.EvaluateScript("typeof fnA + ' ' + typeof fnB"));
             browser.ExecuteScript("var later = 'set'");
@@ -132,7 +132,7 @@ namespace Ellenor.Tests
         }
 
         [Fact]
-        public void RawKeyDown_RaisesBrowserKeyDown_WithOnlyASingleModifierSet()
+        public void RawKeyDown_RaisesBrowserKeyDown_WithEachModifierItCarries()
         {
             var browser = Open("<p>x</p>");
             var seen = new List<BrowserKeyDownEventArgs>();
@@ -144,7 +144,7 @@ namespace Ellenor.Tests
 
             Assert.Equal(2, seen.Count);
             Assert.Equal(new object[] { false, true, false, true, Keys.A, 'a' }, new object[] { seen[0].Alt, seen[0].Ctrl, seen[0].Shift, seen[0].FocusOnEditableField, seen[0].KeyCode, seen[0].Key });
-            Assert.False(seen[1].Ctrl || seen[1].Shift);
+            Assert.Equal(new[] { false, true, true }, new[] { seen[1].Alt, seen[1].Ctrl, seen[1].Shift });
             Close(browser);
         }
 

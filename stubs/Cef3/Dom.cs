@@ -1,9 +1,13 @@
 // Stand-in for the Cef3 engine API (CefGlue-shaped): the DOM a CefDomVisitor walks, kept by
 // HtmlAgilityPack. Names and values follow CEF: tag names upper case, "" where CEF gives an
-// empty string for a node that is not an element.
+// empty string for a node that is not an element. A node's event listeners are called when page
+// script clicks it or dispatches an event to it.
 using System.Collections.Generic;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using HtmlAgilityPack;
+using Jint;
+using Jint.Native;
 
 namespace Cef3
 {
@@ -22,9 +26,24 @@ namespace Cef3
         }
     }
 
+    /// <summary>The engine calls HandleEvent when the node it was added to gets an event of its type.</summary>
+    public abstract class CefDomEventListener
+    {
+        protected abstract void HandleEvent(CefDomEvent e);
+        internal void InvokeHandleEvent(CefDomEvent e) { HandleEvent(e); }
+    }
+
+    public sealed class CefDomEvent
+    {
+        internal CefDomEvent(string type, CefDomNode target) { Type = type; Target = target; }
+        public string Type { get; private set; }
+        public CefDomNode Target { get; private set; }
+    }
+
     public sealed class CefDomNode
     {
         static readonly string[] nonTextInputs = { "checkbox", "radio", "submit", "button", "hidden", "image", "reset", "file" };
+        static readonly ConditionalWeakTable<HtmlNode, List<KeyValuePair<string, CefDomEventListener>>> listeners = new ConditionalWeakTable<HtmlNode, List<KeyValuePair<string, CefDomEventListener>>>();
         readonly HtmlNode node;
         internal CefDomNode(HtmlNode node) { this.node = node; }
 
@@ -83,6 +102,50 @@ namespace Cef3
             return attributes;
         }
 
+        /// <summary>As in the DOM, a listener that equals one already added for the type is not added again.</summary>
+        public void AddEventListener(string eventType, CefDomEventListener listener, bool useCapture)
+        {
+            List<KeyValuePair<string, CefDomEventListener>> list = listeners.GetOrCreateValue(node);
+            KeyValuePair<string, CefDomEventListener> entry = new KeyValuePair<string, CefDomEventListener>(eventType, listener);
+            if (!list.Contains(entry)) list.Add(entry);
+        }
+
+        /// <summary>Calls the listeners added for the type, in the order they were added.</summary>
+        internal void DispatchEvent(string eventType)
+        {
+            List<KeyValuePair<string, CefDomEventListener>> list;
+            if (!listeners.TryGetValue(node, out list)) return;
+            foreach (KeyValuePair<string, CefDomEventListener> entry in list.ToArray())
+                if (entry.Key == eventType) entry.Value.InvokeHandleEvent(new CefDomEvent(eventType, this));
+        }
+
         static CefDomNode Wrap(HtmlNode node) { return node == null ? null : new CefDomNode(node); }
+    }
+
+    /// <summary>What page script reaches of the DOM: document.getElementById, and an element's click() and dispatchEvent({ type }).</summary>
+    internal sealed class ScriptDocument
+    {
+        readonly CefDomDocument document;
+        internal ScriptDocument(CefDomDocument document) { this.document = document; }
+
+        public ScriptElement getElementById(string id)
+        {
+            CefDomNode node = document.GetElementById(id);
+            return node == null ? null : new ScriptElement(node);
+        }
+    }
+
+    internal sealed class ScriptElement
+    {
+        readonly CefDomNode node;
+        internal ScriptElement(CefDomNode node) { this.node = node; }
+
+        public void click() { node.DispatchEvent("click"); }
+
+        public bool dispatchEvent(JsValue e)
+        {
+            node.DispatchEvent(e.AsObject().Get("type").AsString());
+            return true;
+        }
     }
 }

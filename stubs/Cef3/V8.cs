@@ -1,5 +1,5 @@
 // Stand-in for the Cef3 engine API (CefGlue-shaped): script contexts and values. Script runs in
-// Jint, one engine a context. Functions set on the global object, and an extension's
+// Jint, one engine a context, with the frame's document. Functions set on the global object, and an extension's
 // "native function NAME();" declarations, call their CefV8Handler with the function's name.
 // A value wraps a plain .NET object (string, int, double, bool, DateTime) or a function.
 using System;
@@ -55,6 +55,7 @@ namespace Cef3
             {
                 if (engine != null) return engine;
                 engine = new Engine();
+                engine.SetValue("document", new ScriptDocument(Frame.Document));
                 foreach (KeyValuePair<string, CefV8Value> p in global.Properties) SetGlobal(p.Key, p.Value);
                 foreach (KeyValuePair<string, CefV8Handler> extension in CefRuntime.Extensions.Values)
                 {

@@ -25,7 +25,7 @@ namespace CefKeyboardForwarding
             // Only RawKeyDown is forwarded, so each press reaches the control once, not again for
             // the Char or KeyUp events of the same key.
             if(GetEventType(keyEvent) == CefKeyEventType.RawKeyDown)
-                ForwardKeyEvent(hostControl, GetModifiers(keyEvent) == CefEventFlags.AltDown, GetModifiers(keyEvent) == CefEventFlags.ControlDown, GetModifiers(keyEvent) == CefEventFlags.ShiftDown, GetFocusOnEditableField(keyEvent),GetWindowsKeyCode(keyEvent) , GetCharacter(keyEvent));
+                ForwardKeyEvent(hostControl, (GetModifiers(keyEvent) & CefEventFlags.AltDown) != 0, (GetModifiers(keyEvent) & CefEventFlags.ControlDown) != 0, (GetModifiers(keyEvent) & CefEventFlags.ShiftDown) != 0, GetFocusOnEditableField(keyEvent),GetWindowsKeyCode(keyEvent) , GetCharacter(keyEvent));
             // Forwarding never consumes the event; it goes on to the base handler unchanged, so
             // the page still receives the key.
             return base.OnPreKeyEvent(browser, keyEvent, osEvent, out isKeyboardShortcut);

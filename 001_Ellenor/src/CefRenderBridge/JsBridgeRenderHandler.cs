@@ -66,7 +66,8 @@ namespace CefRenderBridge
                 CefV8Exception exception;
                 // The outcome of TryEval is not checked, so a script that throws can leave result
                 // null and the IsString test below would fail.
-                e.GetMainFrame().V8Context.TryEval(parts[1], out result, out exception);
+                // The script is everything after the command's '|', so a '|' inside it is kept.
+                e.GetMainFrame().V8Context.TryEval(((string)o.Name).Substring(command.Length + 1), out result, out exception);
                 // Cleared first so a value of a type tested below none of these checks leaves null
                 // rather than the previous result.
                 BrowserRegistry.GlobalScope.VjLktiBur0 = null;

@@ -159,10 +159,12 @@ namespace DomScraper
 			for (int index = 0; child != null; index++)
 			{
 				string childPath = (string)ConcatPath(path, GetResourceString(2150), index.ToString());
-				// When a child's path equals the binding id, the remaining siblings at this level
-				// are skipped. The caller's level continues with its own next sibling.
+				// When a child's path equals the binding id, the listener is attached to that child
+				// for the binding's event, and the remaining siblings at this level are skipped. The
+				// caller's level continues with its own next sibling.
 				if (IsEqual(childPath, GetBindingId(binding)))
 				{
+					AddEventListener(child, GetLabel(binding), listenerHost);
 					return;
 				}
 				BindListeners(child, childPath, listenerHost);
@@ -321,6 +323,16 @@ namespace DomScraper
 		internal static void SetIndexPath(object element, object path)
 		{
 			((Ellenor.Core.CwbElement)element).IndexPath = (string)path;
+		}
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal static object GetLabel(object listenerBinding)
+		{
+			return ((ListenerBinding)listenerBinding).GetLabel();
+		}
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal static void AddEventListener(object node, object eventType, object listener)
+		{
+			((CefDomNode)node).AddEventListener((string)eventType, (CefDomEventListener)listener, false);
 		}
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static object GetListener(object listenerBinding)
