@@ -9,8 +9,9 @@ done
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 export MONO_IOMAP=all
 out=$(mktemp)
+# -noappdomain: Mono can deadlock unloading a test domain while a timer thread is still running.
 xvfb-run -a mono "$runner" 001_Ellenor/tests/bin/Debug/net48/Ellenor.Tests.dll \
-    003_normeTix/tests/bin/Debug/net48/normeTix.Tests.dll -noshadow > "$out" 2>&1
+    003_normeTix/tests/bin/Debug/net48/normeTix.Tests.dll -noshadow -noappdomain > "$out" 2>&1
 code=$?
 cat "$out"
 awk '/Total: *[0-9]+, Errors/ { gsub(/[^0-9 ]/, " "); split($0, n, " +"); i = (n[1] == "" ? 2 : 1)

@@ -35,8 +35,7 @@ namespace Cef3
 
     public sealed class CefDomEvent
     {
-        internal CefDomEvent(string type, CefDomNode target) { Type = type; Target = target; }
-        public string Type { get; private set; }
+        internal CefDomEvent(CefDomNode target) { Target = target; }
         public CefDomNode Target { get; private set; }
     }
 
@@ -116,7 +115,7 @@ namespace Cef3
             List<KeyValuePair<string, CefDomEventListener>> list;
             if (!listeners.TryGetValue(node, out list)) return;
             foreach (KeyValuePair<string, CefDomEventListener> entry in list.ToArray())
-                if (entry.Key == eventType) entry.Value.InvokeHandleEvent(new CefDomEvent(eventType, this));
+                if (entry.Key == eventType) entry.Value.InvokeHandleEvent(new CefDomEvent(this));
         }
 
         static CefDomNode Wrap(HtmlNode node) { return node == null ? null : new CefDomNode(node); }
