@@ -42,7 +42,8 @@ Public Class LoginTests
             form.Show()
             Assert.Equal(MachineInfo.MacAddressReader.GetMacAddress(), form.llblMac.Text)
             form.txtUser.Text = "user1"
-            Assert.Equal("user1", normeTix.TextCipher.Decrypt(Registry.CurrentUser.OpenSubKey("Key").GetValue("")))
+            form.txtPw.Text = "pw1"
+            Assert.Equal("user1", normeTix.TextCipher.Decrypt(Registry.CurrentUser.OpenSubKey("Key").GetValue("[acct]")))
             Assert.Equal({"[noreply]"}, ModalBoxes.Answer(Sub() form.btnLogin.PerformClick()))
             Assert.False(BindingOptions.IsLoggedIn)
         End Using
@@ -52,6 +53,7 @@ Public Class LoginTests
                                                               Application.DoEvents()
                                                           End Sub))
             Assert.Equal("user1", form.txtUser.Text)
+            Assert.Equal("pw1", form.txtPw.Text)
             Assert.False(BindingOptions.IsLoggedIn)
         End Using
     End Sub

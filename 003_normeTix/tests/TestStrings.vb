@@ -40,6 +40,8 @@ Module TestStrings
         "59672" & vbTab & "[from>to]", ' TaskTests
         "60368" & vbTab & "[noreply]", ' LoginTests
         "44040" & vbTab & "[limit]", ' LoginTests
+        "1144" & vbTab & "[acct]", ' LoginTests
+        "1156" & vbTab & "[pw]", ' LoginTests
         "44074" & vbTab & "[/limit]", ' LoginTests
         "39606" & vbTab & "[empty]", ' ReportTests
         "40290" & vbTab & "Software\\normeTixTests\\[report]", ' ReportTests

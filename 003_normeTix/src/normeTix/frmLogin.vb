@@ -77,8 +77,8 @@ Public Class frmLogin
         ' This runs on every invalidation, not just once, so both boxes are reloaded from the
         ' registry each time. Setting Text raises TextChanged, which writes the values straight
         ' back.
-        txtUser.Text = TextCipher.Decrypt(RegistryAccess.RegistryValueReader.ReadRegistryValue("Key", "", ""))
-        txtPw.Text = TextCipher.Decrypt(RegistryAccess.RegistryValueReader.ReadRegistryValue("Key", "", ""))
+        txtUser.Text = TextCipher.Decrypt(RegistryAccess.RegistryValueReader.ReadRegistryValue("Key", ConfigClient.ConfigLoader.GetMessageText(1144), ""))
+        txtPw.Text = TextCipher.Decrypt(RegistryAccess.RegistryValueReader.ReadRegistryValue("Key", ConfigClient.ConfigLoader.GetMessageText(1156), ""))
     End Sub
 
     ''' <summary>
@@ -298,12 +298,12 @@ Public Class frmLogin
     ''' <remarks></remarks>
     Private Sub txtUser_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUser.TextChanged
         ' This saves on every keystroke. The account is trimmed before it is encrypted.
-        RegistryAccess.RegistryValueReader.WriteRegistryValue("Key", "", TextCipher.Encrypt(Trim(txtUser.Text)))
+        RegistryAccess.RegistryValueReader.WriteRegistryValue("Key", ConfigClient.ConfigLoader.GetMessageText(1144), TextCipher.Encrypt(Trim(txtUser.Text)))
     End Sub
 
     Private Sub txtPw_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPw.TextChanged
         ' The password is saved untrimmed, so leading and trailing spaces are kept.
-        RegistryAccess.RegistryValueReader.WriteRegistryValue("Key", "", TextCipher.Encrypt(txtPw.Text))
+        RegistryAccess.RegistryValueReader.WriteRegistryValue("Key", ConfigClient.ConfigLoader.GetMessageText(1156), TextCipher.Encrypt(txtPw.Text))
     End Sub
 
 #End Region
