@@ -30,15 +30,17 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub StatisticsWithoutAdRowsClearsTheSummaryAndSaysSo()
+    Public Sub StatisticsClearsTheSummaryWithoutAdRowsAndGroupsAnAdRowBySite()
         Try
             form.rankCountList.Items.Add("old")
             form.btnCount.PerformClick()
             Assert.Empty(form.rankCountList.Items)
             Assert.Equal("[none]", form.lblStatus.Text)
-            ' Grouping ad rows adds subitems through late-bound member names that are hidden strings.
+            ' One ad row makes one summary row for its site: counts, shares and the keyword.
             form.chuangyiList.Items.Add(New ListViewItem({"kw", "site", "a.com", "", "", "", "", "", ""}))
-            Assert.Throws(Of MissingMemberException)(Sub() form.btnCount.PerformClick())
+            form.btnCount.PerformClick()
+            Dim row As ListViewItem = Assert.Single(form.rankCountList.Items.Cast(Of ListViewItem))
+            Assert.Equal("site|a.com|1|100|1|100|kw||", String.Join("|", row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
         Finally
             Cleanup()
         End Try
@@ -80,12 +82,28 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub ExcelExportEndsInItsOwnErrorMessageAndLeavesTheWindowUsable()
+    Public Sub ExcelExportWritesTheFourSheetWorkbookToTheOutputFolder()
         Try
-            form.rankList.Items.Add("kw")
-            Dim texts As List(Of String) = ModalBoxes.Answer(Sub() form.btnExp.PerformClick())
-            Assert.Contains("Cannot create ActiveX component.", texts)
-            Assert.True(form.Visible AndAlso form.btnExp.Enabled)
+            Directory.CreateDirectory(outDir)
+            Registry.CurrentUser.CreateSubKey(RegKey).SetValue("[out]", outDir)
+            form.rankList.Items.Add(New ListViewItem({"kw1", "1", "2"}))
+            form.rankList.Items.Add(New ListViewItem({"kw2", "3"}))
+            form.chuangyiList.Items.Add(New ListViewItem({"alt", "x", "a.com", "", "", "", "", "", ""}))
+            form.txtNoRank.Text = "词三"
+            ' After the save the file is opened through the shell, which ends in the export's box here.
+            Assert.Single(ModalBoxes.Answer(Sub() form.btnExp.PerformClick()))
+            Dim file As String = Assert.Single(Directory.GetFiles(outDir))
+            Assert.EndsWith("[T]_[E4]_[P0]-.xml", file)
+            Dim ss As XNamespace = "urn:schemas-microsoft-com:office:spreadsheet"
+            Dim sheets = XDocument.Load(file).Root.Elements(ss + "Worksheet").ToList()
+            Dim rows = Function(sheet As XElement) sheet.Descendants(ss + "Row").Select(Function(r) String.Join("|", r.Elements(ss + "Cell").Select(Function(c) c.Attribute(ss + "Index").Value & "=" & c.Value))).ToList()
+            Assert.Equal({"[s1]", "[s2]", "[s3]", "[s4]"}, sheets.Select(Function(s) s.Attribute(ss + "Name").Value))
+            Assert.Equal("1=[h1]|2=[h2]|4=[h4]|6=|8=|10=", rows(sheets(0))(0))
+            Assert.Equal("2=[a]|3=[b]|4=[a]|5=[b]|6=[a]|7=[b]|8=[a]|9=[b]|10=[a]|11=[b]", rows(sheets(0))(1))
+            Assert.Equal("1=kw1|2=1|3=2|4=|5=|6=|7=|8=|9=|10=|11=", rows(sheets(0))(2))
+            Assert.StartsWith("1=kw2|2=3|3=|", rows(sheets(0))(3))
+            Assert.StartsWith("1=alt|2=x", rows(sheets(1))(1))
+            Assert.Equal({"1=[caption]", "1=词三"}, rows(sheets(3)))
         Finally
             Cleanup()
         End Try

@@ -48,6 +48,53 @@ Module TestStrings
         "40374" & vbTab & "[out]", ' ReportTests
         "40384" & vbTab & "\\", ' ReportTests
         "40390" & vbTab & "[T]", ' ReportTests
+        "39648" & vbTab & "Excel.Application", ' ReportTests: the Excel stand-in's ProgId and member names
+        "39686" & vbTab & "Workbooks", ' ReportTests
+        "39708" & vbTab & "Add", ' ReportTests
+        "39718" & vbTab & "Worksheets", ' ReportTests
+        "39734" & vbTab & "Sheets", ' ReportTests
+        "39758" & vbTab & "Name", ' ReportTests
+        "39784" & vbTab & "Cells", ' ReportTests
+        "39798" & vbTab & "Font", ' ReportTests
+        "39810" & vbTab & "Bold", ' ReportTests
+        "39822" & vbTab & "HorizontalAlignment", ' ReportTests
+        "39864" & vbTab & "Size", ' ReportTests
+        "39876" & vbTab & "Range", ' ReportTests
+        "39904" & vbTab & "MergeCells", ' ReportTests
+        "40082" & vbTab & "Resize", ' ReportTests
+        "40098" & vbTab & "Value", ' ReportTests
+        "40214" & vbTab & "EntireColumn", ' ReportTests
+        "40242" & vbTab & "AutoFit", ' ReportTests
+        "40260" & vbTab & "Count", ' ReportTests
+        "40274" & vbTab & "Delete", ' ReportTests
+        "40468" & vbTab & "SaveAs", ' ReportTests
+        "40484" & vbTab & "Close", ' ReportTests
+        "40498" & vbTab & "Quit", ' ReportTests
+        "39890" & vbTab & "B1:C1", ' ReportTests
+        "39938" & vbTab & "D1:E1", ' ReportTests
+        "39962" & vbTab & "F1:G1", ' ReportTests
+        "39986" & vbTab & "H1:I1", ' ReportTests
+        "40010" & vbTab & "J1:K1", ' ReportTests
+        "40034" & vbTab & "A1:A2", ' ReportTests
+        "40074" & vbTab & "A3", ' ReportTests
+        "40124" & vbTab & "A2", ' ReportTests
+        "39770" & vbTab & "[s1]", ' ReportTests
+        "40112" & vbTab & "[s2]", ' ReportTests
+        "40132" & vbTab & "[s3]", ' ReportTests
+        "40148" & vbTab & "[s4]", ' ReportTests
+        "39928" & vbTab & "[h1]", ' ReportTests
+        "39952" & vbTab & "[h2]", ' ReportTests
+        "39976" & vbTab & "[h4]", ' ReportTests
+        "40058" & vbTab & "[a]", ' ReportTests
+        "40066" & vbTab & "[b]", ' ReportTests
+        "40160" & vbTab & "[caption]", ' ReportTests
+        "40434" & vbTab & "_", ' ReportTests
+        "39200" & vbTab & "-", ' ReportTests
+        "40456" & vbTab & ".xml", ' ReportTests
+        "35670" & vbTab & "SubItems", ' ReportTests: the statistics' late-bound ListViewItem members
+        "35690" & vbTab & "Add", ' ReportTests
+        "35700" & vbTab & "Text", ' ReportTests
+        "1180" & vbTab & "0", ' ReportTests
         "35768" & vbTab & "\[rank1].txt", ' ReportTests
         "35732" & vbTab & "\[rank2].txt", ' ReportTests
         "43590" & vbTab & "\[r1].txt", ' ReportTests

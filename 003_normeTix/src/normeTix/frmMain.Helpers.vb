@@ -540,7 +540,7 @@ Namespace normeTix
             Return response.GetResponseStream()
         End Function
         Friend Sub ReleaseComObjectRef(ByVal value As Object)
-            If value IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(value)
+            If value IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(value) Then Runtime.InteropServices.Marshal.ReleaseComObject(value)
         End Sub
         Friend Function DelegateToHelper(ByVal url As String, ByVal body As String) As String
             Return DownloadString(url, body)
