@@ -70,6 +70,12 @@ Public Class MainWindowTests
         Open()
         f.tmrCount.Enabled = False
         Assert.Equal({"[E3]", "[PC]", "[P1]", "d2"}, {f.cmbSearch.Text, f.cmbDevice.Text, f.cmbPro.Text, f.cmbCity.Text})
+        ' A later repaint, as during a run that locked the region boxes, reads nothing over them.
+        f.cmbPro.Enabled = False
+        f.Invalidate()
+        Application.DoEvents()
+        Assert.False(f.cmbPro.Enabled)
+        Assert.Equal("d2", f.cmbCity.Text)
     End Sub
 
     <Fact>

@@ -117,6 +117,7 @@ Public Class RankCheckTests
     <Theory>
     <InlineData("[E1]", "u=http%3A%2F%2Fwww.ad.example%2Fp'><t class=a>Title</t><d>Desc</d><x1>Extra</x2><g>http://t.example/</g>", "http://www.ad.example/p|ad.example|Title|Desc|Extra|http://t.example/")>
     <InlineData("[E3]", "<h href='{0}'>Title</h><h>Desc</h><m>Extra</h>", "x<span class=""prov-name"">ad3.example</span>|ad3.example|Title|Desc|Extra|{0}")>
+    <InlineData("[E3]", "<h href='{0}'>Title</h><m>Extra</h>", "x<span class=""prov-name"">ad3.example</span>|ad3.example|Title|[all]|Extra|{0}")>
     <InlineData("[E4]", "url='ad4.example>$tail'><k>T4</x2>", "ad4.example>$tail|ad4.example|T4|[all]|[all]|[all]")>
     Public Sub RecordsSplitIntoSixFieldsByTheEnginesLayout(ByVal key As String, ByVal content As String, ByVal expected As String)
         ' Engine 3 reads the shown address from the page its link leads to.
@@ -214,6 +215,9 @@ Public Class RankCheckTests
             driver.ExecuteScript("document.getElementsByClassName('opt')[2].remove(); document.getElementById('log').textContent = '';")
             Assert.False(scrape())
             Assert.Equal("dev;", driver.FindElement(OpenQA.Selenium.By.Id("log")).Text)
+            ' A closed browser session gives up after its retries instead of hanging.
+            driver.Quit()
+            Assert.False(scrape())
         Finally
             driver.Quit()
             File.Delete(TestStrings.BackEndPage)

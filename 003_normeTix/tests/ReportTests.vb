@@ -41,6 +41,11 @@ Public Class ReportTests
             form.btnCount.PerformClick()
             Dim row As ListViewItem = Assert.Single(form.rankCountList.Items.Cast(Of ListViewItem))
             Assert.Equal("site|a.com|1|100|1|100|kw||", String.Join("|", row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
+            ' With no matched row the matched share is zero, not a division by zero.
+            form.chuangyiList.Items(0).SubItems(4).Text = "x"
+            form.btnCount.PerformClick()
+            row = Assert.Single(form.rankCountList.Items.Cast(Of ListViewItem))
+            Assert.Equal("site|a.com|0|0|1|100||kw|", String.Join("|", row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
         Finally
             Cleanup()
         End Try
@@ -104,6 +109,12 @@ Public Class ReportTests
             Assert.StartsWith("1=kw2|2=3|3=|", rows(sheets(0))(3))
             Assert.StartsWith("1=alt|2=x", rows(sheets(1))(1))
             Assert.Equal({"1=[caption]", "1=词三"}, rows(sheets(3)))
+            ' Without alternate rows, and so without statistics, sheets 2 and 3 keep only their headers.
+            form.chuangyiList.Items.Clear()
+            IO.File.Delete(file)
+            Assert.Single(ModalBoxes.Answer(Sub() form.btnExp.PerformClick()))
+            sheets = XDocument.Load(file).Root.Elements(ss + "Worksheet").ToList()
+            Assert.Equal({1, 1}, {rows(sheets(1)).Count, rows(sheets(2)).Count})
         Finally
             Cleanup()
         End Try

@@ -66,10 +66,17 @@ Public Class TaskTests
             form.cmbCity.SetItemChecked(2, True)
             form.btnAdd.PerformClick()
             Assert.Equal("1|[M]|[E4]|g2|[P1]|c1[row]2|[M]|[E4]|g2|[P1]|c3", Saved("[tasks]"))
+            form.txtNum.Text = ""
+            Assert.Equal({""}, ModalBoxes.Answer(Sub() form.btnPiAdd.PerformClick()))
+            Assert.Equal(2, form.lstTask.Items.Count)
             form.txtNum.Text = "2"
             form.btnPiAdd.PerformClick()
             Assert.Equal("1c12c33c14c35c16c3", Order())
-            form.cmbPro.Text = "[P0]"
+            ' A province chosen while the city list is being cleared empties it under the first change.
+            form.cmbPro.Text = "[P1]"
+            form.BeginInvoke(Sub() form.cmbPro.Text = "[P0]")
+            form.cmbPro.SelectedIndex = form.cmbPro.Items.IndexOf("")
+            Assert.Equal("[P0]", form.cmbPro.Text)
             Assert.Equal(0, form.cmbCity.Items.Count)
             form.btnAdd.PerformClick()
             form.btnPiAdd.PerformClick()
@@ -117,6 +124,9 @@ Public Class TaskTests
             Assert.Equal({"[past]"}, Key(form.txtTo, "OnKeyUp", New KeyEventArgs(Keys.D3)))
             form.txtFrom.Text = "2"
             form.txtTo.Text = "1"
+            Assert.Equal({"[from>to]"}, Key(form.txtFrom, "OnKeyUp", New KeyEventArgs(Keys.D2)))
+            ' An empty end box reads as 0 instead of failing.
+            form.txtTo.Text = ""
             Assert.Equal({"[from>to]"}, Key(form.txtFrom, "OnKeyUp", New KeyEventArgs(Keys.D2)))
             form.txtTo.Text = "2"
             form.txtJg.Text = " 30 "

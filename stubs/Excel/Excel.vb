@@ -137,8 +137,10 @@ Namespace Excel
         Public Property HorizontalAlignment As Integer
         Public Property MergeCells As Boolean
 
+        ''' <summary>As in Excel, a size under one is an error.</summary>
         Public ReadOnly Property Resize(ByVal RowSize As Integer, ByVal ColumnSize As Integer) As Range
             Get
+                If RowSize < 1 OrElse ColumnSize < 1 Then Throw New COMException("Application-defined or object-defined error")
                 Return New Range(sheet, row, column, RowSize, ColumnSize)
             End Get
         End Property

@@ -10,7 +10,7 @@ Namespace RegistryAccess
                 If subKey Is Nothing Then
                     ' A new key gets no value on this call. The default is written on the next
                     ' call.
-                    Dim createdKey As RegistryKey = currentUserKey.CreateSubKey(item1)
+                    currentUserKey.CreateSubKey(item1).Close()
                     Return item4
                 End If
                 Dim valueNames As String() = subKey.GetValueNames()

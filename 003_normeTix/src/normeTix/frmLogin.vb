@@ -28,20 +28,23 @@ Public Class frmLogin
         ' Pending UI messages are handled before the blocking download starts.
         Application.DoEvents()
         Try
-            Dim c As New NewWebClient(10000)
-            If Encode = 1 Then
-                ' Encode = 1 decodes with the system ANSI code page. Any other value decodes as
-                ' UTF-8.
-                Dim s_Reader As StreamReader = New StreamReader(c.OpenRead(URL), Encoding.Default)
-                Dim s_Source1 As String
-                s_Source1 = s_Reader.ReadToEnd
-                sSource = s_Source1
-            Else
-                Dim s_Reader As StreamReader = New StreamReader(c.OpenRead(URL), Encoding.UTF8)
-                Dim s_Source2 As String
-                s_Source2 = s_Reader.ReadToEnd
-                sSource = s_Source2
-            End If
+            Using c As New NewWebClient(10000)
+                If Encode = 1 Then
+                    ' Encode = 1 decodes with the system ANSI code page. Any other value decodes as
+                    ' UTF-8.
+                    Using s_Reader As StreamReader = New StreamReader(c.OpenRead(URL), Encoding.Default)
+                        Dim s_Source1 As String
+                        s_Source1 = s_Reader.ReadToEnd
+                        sSource = s_Source1
+                    End Using
+                Else
+                    Using s_Reader As StreamReader = New StreamReader(c.OpenRead(URL), Encoding.UTF8)
+                        Dim s_Source2 As String
+                        s_Source2 = s_Reader.ReadToEnd
+                        sSource = s_Source2
+                    End Using
+                End If
+            End Using
         Catch ex As Exception
             ' Any failure returns "", so callers cannot tell an error from an empty page.
             sSource = ""
@@ -74,9 +77,10 @@ Public Class frmLogin
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub frmLogin_Invalidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.InvalidateEventArgs) Handles Me.Invalidated
-        ' This runs on every invalidation, not just once, so both boxes are reloaded from the
-        ' registry each time. Setting Text raises TextChanged, which writes the values straight
-        ' back.
+        ' This runs on the first invalidation only, when the window opens, so a later repaint
+        ' does not reload the boxes while the user types. Setting Text raises TextChanged, which
+        ' writes the values straight back.
+        RemoveHandler Me.Invalidated, AddressOf frmLogin_Invalidated
         txtUser.Text = TextCipher.Decrypt(RegistryAccess.RegistryValueReader.ReadRegistryValue("Key", ConfigClient.ConfigLoader.GetMessageText(1144), ""))
         txtPw.Text = TextCipher.Decrypt(RegistryAccess.RegistryValueReader.ReadRegistryValue("Key", ConfigClient.ConfigLoader.GetMessageText(1156), ""))
     End Sub

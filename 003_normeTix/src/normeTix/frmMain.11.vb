@@ -131,8 +131,8 @@ Partial Public Class frmMain
                 Next
             Next
             ' Sheets 2 and 3 use the same anchor string for their data block, below a one-row
-            ' header.
-            CallByName(CallByName(CallByName(CallByName(objWorkbook, ResolveFromIndex(39734), CallType.Get, 2), ResolveFromIndex(39876), CallType.Get, ResolveFromIndex(40124)), ResolveFromIndex(40082), CallType.Get, GetAltList(Me).Items.Count, GetAltList(Me).Columns.Count), ResolveFromIndex(40098), CallType.Let, arrAlt)
+            ' header. An empty list writes no block, since a range cannot be resized to no rows.
+            If GetAltList(Me).Items.Count > 0 Then CallByName(CallByName(CallByName(CallByName(objWorkbook, ResolveFromIndex(39734), CallType.Get, 2), ResolveFromIndex(39876), CallType.Get, ResolveFromIndex(40124)), ResolveFromIndex(40082), CallType.Get, GetAltList(Me).Items.Count, GetAltList(Me).Columns.Count), ResolveFromIndex(40098), CallType.Let, arrAlt)
 
             ' Sheet 3 is read from the rank-count list after this call, so this call must stay
             ' before the sheet 3 export.
@@ -161,7 +161,7 @@ Partial Public Class frmMain
                     End If
                 Next
             Next
-            CallByName(CallByName(CallByName(CallByName(objWorkbook, ResolveFromIndex(39734), CallType.Get, 3), ResolveFromIndex(39876), CallType.Get, ResolveFromIndex(40124)), ResolveFromIndex(40082), CallType.Get, GetRankCount(Me).Items.Count, GetRankCount(Me).Columns.Count), ResolveFromIndex(40098), CallType.Let, arrCount)
+            If GetRankCount(Me).Items.Count > 0 Then CallByName(CallByName(CallByName(CallByName(objWorkbook, ResolveFromIndex(39734), CallType.Get, 3), ResolveFromIndex(39876), CallType.Get, ResolveFromIndex(40124)), ResolveFromIndex(40082), CallType.Get, GetRankCount(Me).Items.Count, GetRankCount(Me).Columns.Count), ResolveFromIndex(40098), CallType.Let, arrCount)
 
             ''''第4个sheet
             CallByName(CallByName(objWorkbook, ResolveFromIndex(39734), CallType.Get, 4), ResolveFromIndex(39758), CallType.Let, ResolveFromIndex(40148))
@@ -204,7 +204,6 @@ Partial Public Class frmMain
 
             CallByName(objWorkbook, ResolveFromIndex(40468), CallType.Method, filePath)
             CallByName(objWorkbook, ResolveFromIndex(40484), CallType.Method)
-            CallByName(objExcel, ResolveFromIndex(40498), CallType.Method)
 
             Dim psi As New ProcessStartInfo()
             psi.FileName = filePath
@@ -212,11 +211,15 @@ Partial Public Class frmMain
             If Not _isBusy Then Process.Start(psi)
 
         Catch ex As Exception
-            MessageBox.Show(Err.Description, ResolveFromIndex(1360), MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            If Not _isBusy Then MessageBox.Show(Err.Description, ResolveFromIndex(1360), MessageBoxButtons.OK, MessageBoxIcon.Hand)
 
         Finally
-            ' Runs on success and failure alike. The workbook is released before the application
-            ' object that owns it.
+            ' Runs on success and failure alike, so the automation server quits after a failure
+            ' too; a server that is already gone raises nothing here. The workbook is released
+            ' before the application object that owns it.
+            If objExcel IsNot Nothing Then
+                Try : CallByName(objExcel, ResolveFromIndex(40498), CallType.Method) : Catch : End Try
+            End If
             ReleaseComObjectRef(objWorkbook)
             ReleaseComObjectRef(objExcel)
 

@@ -52,9 +52,9 @@ Partial Public Class frmMain
             Application.DoEvents()
             rankItem = CType(GetRankCount(Me).Items(i), ListViewItem)
             ' VB "/" divides as Double. For example, 3 of 12 matches gives 25. If nothing matched,
-            ' matchedTotal is 0 and this yields NaN rather than throwing. allTotal is never 0
-            ' here, since every keyword adds one appearance.
-            rankItem.SubItems(3).Text = Math.Round(CInt(rankItem.SubItems(2).Text) / matchedTotal * 100, 2) & ResolveFromIndex(40554)
+            ' matchedTotal and every count are 0, so dividing by 1 gives a zero share. allTotal is
+            ' never 0 here, since every keyword adds one appearance.
+            rankItem.SubItems(3).Text = Math.Round(CInt(rankItem.SubItems(2).Text) / Math.Max(matchedTotal, 1) * 100, 2) & ResolveFromIndex(40554)
             rankItem.SubItems(5).Text = Math.Round(CInt(rankItem.SubItems(4).Text) / allTotal * 100, 2) & ResolveFromIndex(40554)
         Next
     End Sub

@@ -238,11 +238,12 @@ Partial Public Class frmMain
         ' Each share is the row's count divided by the column total, times 100, rounded to 2
         ' places, with ResolveFromIndex(40554) appended. For example, with matched counts of 1 and
         ' 2, the total is 3 and the shares are 33.33 and 66.67. If no source item matched,
-        ' sumColumn2 is 0, and every share in subitem 3 becomes a division by zero.
+        ' sumColumn2 is 0 and every count is 0, so dividing by 1 makes every share in subitem 3
+        ' zero.
         For i As Integer = 0 To GetListItemCount(GetListItems(GetRankCount(Me))) - 1
             ProcessEvents()
             Dim rankItem As ListViewItem = DirectCast(GetListItemAt(GetListItems(GetRankCount(Me)), i), ListViewItem)
-            SetSubItemText(GetSubItemAt(GetSubItems(rankItem), 3), ConcatStrings(DoubleToString(RoundValue(ParseInt(GetSubItemText(GetSubItemAt(GetSubItems(rankItem), 2))) / sumColumn2 * 100.0R, 2)), ResolveFromIndex(40554)))
+            SetSubItemText(GetSubItemAt(GetSubItems(rankItem), 3), ConcatStrings(DoubleToString(RoundValue(ParseInt(GetSubItemText(GetSubItemAt(GetSubItems(rankItem), 2))) / Math.Max(sumColumn2, 1) * 100.0R, 2)), ResolveFromIndex(40554)))
             SetSubItemText(GetSubItemAt(GetSubItems(rankItem), 5), ConcatStrings(DoubleToString(RoundValue(ParseInt(GetSubItemText(GetSubItemAt(GetSubItems(rankItem), 4))) / sumColumn4 * 100.0R, 2)), ResolveFromIndex(40554)))
         Next
     End Sub

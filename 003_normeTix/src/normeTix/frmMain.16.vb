@@ -55,8 +55,6 @@ Partial Public Class frmMain
             SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
             SetColumnHeaderWidth(InvokeFormAction11(Me), 0)
         ElseIf CompareStrings(strSearch, ResolveFromIndex(2550), False) = 0 Then
-            ' InvokeFormAction11 is not set in this branch, so it keeps the width the previous
-            ' engine left.
             SetColumnHeaderWidth(InvokeFormAction2(Me), 0)
             SetColumnHeaderWidth(InvokeFormAction3(Me), 0)
             SetColumnHeaderWidth(InvokeFormAction4(Me), 0)
@@ -66,6 +64,7 @@ Partial Public Class frmMain
             SetColumnHeaderWidth(InvokeFormAction8(Me), 150)
             SetColumnHeaderWidth(InvokeFormAction9(Me), 150)
             SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
+            SetColumnHeaderWidth(InvokeFormAction11(Me), 0)
             ' The GetBaiduBackPage control is detached from its parent only when the value read
             ' under key 34138 equals the same string passed as the third argument.
             If CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1180), False) = 0 Then
@@ -87,18 +86,21 @@ Partial Public Class frmMain
         ProcessEvents()
 
         Try
-            Dim Client As New WebClient()
+            Using Client As New WebClient()
 
-            Select Case encodingType
-                Case 1
-                    Dim reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetDefaultEncoding(), Encoding))
-                    Dim sc As String = CStr(ReadStreamToEnd(reader))
-                    DownloadText = sc
-                Case 2
-                    Dim utf8Reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetUtf8Encoding(), Encoding))
-                    Dim utf8Text As String = CStr(ReadStreamToEnd(utf8Reader))
-                    DownloadText = utf8Text
-            End Select
+                Select Case encodingType
+                    Case 1
+                        Using reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetDefaultEncoding(), Encoding))
+                            Dim sc As String = CStr(ReadStreamToEnd(reader))
+                            DownloadText = sc
+                        End Using
+                    Case 2
+                        Using utf8Reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetUtf8Encoding(), Encoding))
+                            Dim utf8Text As String = CStr(ReadStreamToEnd(utf8Reader))
+                            DownloadText = utf8Text
+                        End Using
+                End Select
+            End Using
 
         Catch ex As Exception
             DownloadText = ""

@@ -124,9 +124,9 @@ Partial Public Class frmMain
                     extraText = CStr(ResolveFromIndex(2634))
                 End If
                 targetUrl = GetBetween(content, CStr(ResolveFromIndex(3236)), CStr(ResolveFromIndex(2590)), "")
-                ' A fixed prefix is added before URL-decoding. The replacement then runs on the
-                ' decoded text.
-                targetUrl = Replace(HttpUtility.UrlDecode(CStr(ResolveFromIndex(3298)) & targetUrl), CStr(ResolveFromIndex(3340)), CStr(ResolveFromIndex(3354)))
+                ' A fixed prefix is added to a found address before URL-decoding. The replacement
+                ' then runs on the decoded text. A missing address gets the fallback below.
+                If targetUrl <> "" Then targetUrl = Replace(HttpUtility.UrlDecode(CStr(ResolveFromIndex(3298)) & targetUrl), CStr(ResolveFromIndex(3340)), CStr(ResolveFromIndex(3354)))
                 If targetUrl Is Nothing Or targetUrl = "" Then
                     targetUrl = CStr(ResolveFromIndex(2634))
                 End If
@@ -186,13 +186,13 @@ Partial Public Class frmMain
 
             Case CStr(ResolveFromIndex(2526))
                 ' The title and description come from the same split. Part 0 is the title and part
-                ' 1 the description.
+                ' 1 the description; a block without the separator has no description.
                 Dim textParts() As String = Split(GetBetween(content, CStr(ResolveFromIndex(3628)), CStr(ResolveFromIndex(3078)), CStr(ResolveFromIndex(3636))), CStr(ResolveFromIndex(3636)))
                 titleText = TransformText(CStr(ResolveFromIndex(3628)) & textParts(0) & CStr(ResolveFromIndex(3078)))
                 If titleText Is Nothing Or titleText = "" Then
                     titleText = CStr(ResolveFromIndex(2634))
                 End If
-                descText = TransformText(CStr(ResolveFromIndex(3628)) & textParts(1) & CStr(ResolveFromIndex(3078)))
+                descText = TransformText(CStr(ResolveFromIndex(3628)) & If(textParts.Length > 1, textParts(1), "") & CStr(ResolveFromIndex(3078)))
                 If descText Is Nothing Or descText = "" Then
                     descText = CStr(ResolveFromIndex(2634))
                 End If

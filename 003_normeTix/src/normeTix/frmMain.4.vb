@@ -55,7 +55,7 @@ Partial Public Class frmMain
             mz = xmlDoc.Value
         End If
         arr = mz.Split(CChar(vbLf))
-        mr = Nothing
+        mr = New String() {""}
         aa = arr.Length - 1
 
         For i = 0 To aa
@@ -66,8 +66,7 @@ Partial Public Class frmMain
             End If
         Next
 
-        ' If no line contains a, or b is none of the three keys, mr stays Nothing and indexing it
-        ' throws.
+        ' If no line contains a, or b is none of the three keys, the key is "".
         FindMatchingKey = mr(0)
 
     End Function

@@ -83,10 +83,11 @@ Namespace normeTix
             If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2422), False) = 0 Then
                 If Not _isRunning Then
                     ShowMessage(ResolveFromIndex(34726), MsgBoxStyle.OkOnly, Nothing)
+                    EnableControls()
                     Return
                 End If
                 ' Reading the window handles throws if the browser session is gone. The flag is
-                ' then reset and RunRankCheck is called.
+                ' then reset and RunRankCheck is called. Each refusal unlocks the controls again.
                 Try
                     Dim handle As String = CStr(GetWindowHandle(_primaryDriver))
                     Dim windowHandles As ReadOnlyCollection(Of String) = _primaryDriver.WindowHandles
@@ -94,6 +95,7 @@ Namespace normeTix
                     ShowMessage(ResolveFromIndex(34764), MsgBoxStyle.OkOnly, Nothing)
                     _isRunning = False
                     RunRankCheck()
+                    EnableControls()
                     Return
                 End Try
             End If
@@ -101,6 +103,7 @@ Namespace normeTix
             If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2506), False) = 0 Then
                 If Not _isCounting Then
                     ShowMessage(ResolveFromIndex(34794), MsgBoxStyle.OkOnly, Nothing)
+                    EnableControls()
                     Return
                 End If
                 Try
@@ -110,6 +113,7 @@ Namespace normeTix
                     ShowMessage(ResolveFromIndex(34832), MsgBoxStyle.OkOnly, Nothing)
                     _isCounting = False
                     RunRankCheck()
+                    EnableControls()
                     Return
                 End Try
             End If

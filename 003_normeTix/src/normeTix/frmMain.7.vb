@@ -10,10 +10,13 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Retries until the filters are set and returns True, or returns False when the device list
-    ''' has fewer than three entries. Any exception restarts the whole sequence from the page check.
+    ''' has fewer than three entries. Any exception restarts the whole sequence from the page check,
+    ''' up to ten times; then it returns False, as when an element never appears or the browser
+    ''' session is closed.
     ''' </summary>
     Private Function ScrapeRankings() As Boolean
         Dim result As Boolean
+        Dim retry As Integer = 0
         Do
             Try
                 Dim html As String = _primaryDriver.PageSource
@@ -73,7 +76,8 @@ Partial Public Class frmMain
                 result = True
                 Exit Do
             Catch ex As Exception
-
+                If retry >= 10 Then Exit Do
+                retry += 1
             End Try
         Loop
         Return result

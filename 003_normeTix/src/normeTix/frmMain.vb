@@ -38,10 +38,11 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' This runs on every Invalidated event, not only once at startup, so each repaint request
-    ''' re-reads these settings from the config file and resets the controls.
+    ''' This runs on the first Invalidated event only, when the window opens, so a later repaint
+    ''' request does not re-read these settings over the controls.
     ''' </summary>
     Private Sub OnFormInvalidated(a As Object, b As InvalidateEventArgs) Handles Me.Invalidated
+        RemoveHandler Me.Invalidated, AddressOf OnFormInvalidated
         SetComboBoxText(GetSearchComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2410), ResolveFromIndex(2422), AppSettings.BindingOptions.ConfigFilePath))
         SetComboBoxText(GetDeviceComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2430), ResolveFromIndex(2442), AppSettings.BindingOptions.ConfigFilePath))
         ' This runs between the device and product reads, so it sees the restored search and

@@ -61,6 +61,8 @@ Partial Public Class frmSetTask
     Private Sub RenumberItems()
         For i = 0 To lstTask.Items.Count - 1
             Application.DoEvents()
+            ' A delete handled inside DoEvents may have shortened the list and renumbered it.
+            If i >= lstTask.Items.Count Then Exit For
             lstTask.Items(i).Text = (i + 1).ToString
         Next
         ' Every renumbering also saves the list.

@@ -12,6 +12,8 @@ Namespace normeTix
             If cmbCity.Items.Count > 0 Then
                 For i = 0 To cmbCity.Items.Count - 1
                     Application.DoEvents()
+                    ' A province change handled inside DoEvents may already have emptied the list.
+                    If i >= cmbCity.Items.Count Then Exit For
                     cmbCity.SetSelected(i, False)
                 Next
             End If

@@ -126,11 +126,12 @@ Partial Public Class frmSetTask
         If Me.txtFrom.Text = GetResourceString(1180) Then
             Me.txtFrom.Text = GetResourceString(1530)
         End If
-        If CInt(Me.txtFrom.Text) > Me.lstTask.Items.Count Then
+        ' Val reads an empty or overlong box without throwing; empty counts as 0.
+        If Val(Me.txtFrom.Text) > Me.lstTask.Items.Count Then
             MsgBox(GetResourceString(59654), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
         ' The two checks are independent, so both messages can appear for one key press.
-        If CInt(Me.txtFrom.Text) > CInt(Me.txtTo.Text) Then
+        If Val(Me.txtFrom.Text) > Val(Me.txtTo.Text) Then
             MsgBox(GetResourceString(59672), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
     End Sub
@@ -138,10 +139,10 @@ Partial Public Class frmSetTask
         If Me.txtTo.Text = GetResourceString(1180) Then
             Me.txtTo.Text = GetResourceString(1530)
         End If
-        If CInt(Me.txtTo.Text) > Me.lstTask.Items.Count Then
+        If Val(Me.txtTo.Text) > Me.lstTask.Items.Count Then
             MsgBox(GetResourceString(59654), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
-        If CInt(Me.txtTo.Text) < CInt(Me.txtFrom.Text) Then
+        If Val(Me.txtTo.Text) < Val(Me.txtFrom.Text) Then
             MsgBox(GetResourceString(59700), MsgBoxStyle.OkOnly, GetResourceString(500))
         End If
     End Sub

@@ -36,8 +36,8 @@ Partial Class frmSetTask
     Private Sub FillTaskList(sender As Object, e As EventArgs) Handles btnPiAdd.Click
         ' VB's And binds tighter than Or, so the city test is "list has cities And
         ' CountMatchingRows() = 0". Or and And do not short-circuit, so CountMatchingRows() always
-        ' runs.
-        If cmbDevice.Text = "" Or cmbSearch.Text = "" Or cmbPro.Text = "" Or cmbCity.Items.Count > 0 And CountMatchingRows() = 0 Or cmbKwType.Text = "" Then
+        ' runs. An empty repeat count is refused here too.
+        If cmbDevice.Text = "" Or cmbSearch.Text = "" Or cmbPro.Text = "" Or cmbCity.Items.Count > 0 And CountMatchingRows() = 0 Or cmbKwType.Text = "" Or txtNum.Text = "" Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
             Return
         End If

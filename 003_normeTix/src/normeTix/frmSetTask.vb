@@ -12,6 +12,8 @@ Namespace normeTix
         Friend WithEvents cmbKwType As System.Windows.Forms.ComboBox
 
         Private Sub HandleInvalidated(sender As System.Object, e As System.Windows.Forms.InvalidateEventArgs) Handles Me.Invalidated
+            ' Read once, when the window opens, so a later repaint does not overwrite the boxes.
+            RemoveHandler Me.Invalidated, AddressOf HandleInvalidated
             Dim str As String = InvokeLateGetMember(GetResourceString(44830), GetResourceString(44922), GetResourceString(44938))
             Dim t() As String = Split(str, GetResourceString(44948))
 
