@@ -28,7 +28,7 @@ internal class ScriptFunctionHandler : CefV8Handler
                 {
                     string id = arguments[0].GetStringValue();
                     string value = arguments[1].GetStringValue();
-                    string result = BrowserRegistry.GlobalScope.GetScriptValue(m_Browser, id, value);
+                    string result = BrowserRegistry.GlobalScope.GetScriptValue(m_Browser ?? BrowserRegistry.GlobalScope.Browser.cefBrowser, id, value);
                     retval = CefV8Value.CreateString(result);
                     return true;
                 }

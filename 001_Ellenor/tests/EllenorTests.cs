@@ -85,7 +85,10 @@ namespace Ellenor.Tests
             Assert.Equal("function function", browser.EvaluateScript("typeof fnA + ' ' + typeof fnB"));
             browser.ExecuteScript("var later = 'set'");
             Assert.Equal("set", browser.EvaluateScript("later"));
+            // A failing script answers at once, not after the 5 s wait for a reply.
+            var watch = System.Diagnostics.Stopwatch.StartNew();
             Assert.Null(browser.EvaluateScript("nothing.here"));
+            Assert.True(watch.Elapsed < TimeSpan.FromSeconds(4));
             Close(browser);
         }
 

@@ -36,8 +36,13 @@ namespace Cef3
 
         public static void Shutdown() { App = null; }
 
+        /// <summary>True while the render handler's OnWebKitInitialized runs.</summary>
+        internal static bool WebKitInitializing;
+
+        /// <summary>As in the engine, an extension is taken only during OnWebKitInitialized; elsewhere this fails.</summary>
         public static bool RegisterExtension(string extensionName, string javascriptCode, CefV8Handler handler)
         {
+            if (!WebKitInitializing) return false;
             Extensions[extensionName] = new KeyValuePair<string, CefV8Handler>(javascriptCode, handler);
             return true;
         }

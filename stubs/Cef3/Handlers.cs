@@ -44,7 +44,12 @@ namespace Cef3
         internal bool InvokeOnProcessMessageReceived(CefBrowser browser, CefProcessId sourceProcess, CefProcessMessage message) { return OnProcessMessageReceived(browser, sourceProcess, message); }
         internal void InvokeOnContextCreated(CefBrowser browser, CefFrame frame, CefV8Context context) { OnContextCreated(browser, frame, context); }
         internal CefLoadHandler InvokeGetLoadHandler() { return GetLoadHandler(); }
-        internal void InvokeOnWebKitInitialized() { OnWebKitInitialized(); }
+        internal void InvokeOnWebKitInitialized()
+        {
+            CefRuntime.WebKitInitializing = true;
+            try { OnWebKitInitialized(); }
+            finally { CefRuntime.WebKitInitializing = false; }
+        }
         internal void InvokeOnBrowserCreated(CefBrowser browser) { OnBrowserCreated(browser); }
         internal bool InvokeOnBeforeNavigation(CefBrowser browser, CefFrame frame, CefRequest request, CefNavigationType navigationType, bool isRedirect) { return OnBeforeNavigation(browser, frame, request, navigationType, isRedirect); }
     }

@@ -64,13 +64,17 @@ namespace CefRenderBridge
             {
                 CefV8Value result;
                 CefV8Exception exception;
-                // The outcome of TryEval is not checked, so a script that throws can leave result
-                // null and the IsString test below would fail.
                 // The script is everything after the command's '|', so a '|' inside it is kept.
                 e.GetMainFrame().V8Context.TryEval(((string)o.Name).Substring(command.Length + 1), out result, out exception);
                 // Cleared first so a value of a type tested below none of these checks leaves null
                 // rather than the previous result.
                 BrowserRegistry.GlobalScope.VjLktiBur0 = null;
+                // A script that throws leaves result null: the reply is null, and IsLoaded is set.
+                if (result == null)
+                {
+                    BrowserRegistry.GlobalScope.IsLoaded = true;
+                    return true;
+                }
                 if (result.IsString)
                 {
                     BrowserRegistry.GlobalScope.VjLktiBur0 = result.GetStringValue();
@@ -131,12 +135,6 @@ namespace CefRenderBridge
 
         protected override void OnContextCreated(global::Cef3.CefBrowser e, global::Cef3.CefFrame h, global::Cef3.CefV8Context o)
         {
-            string extensionCode;
-            CefV8Handler extensionHandler;
-            extensionCode = (string)ProcessMessages.StringTable.CXBQFN4CDs(2456);
-            extensionHandler = new ScriptFunctionHandler(e);
-            // Registration runs on every context creation, not once per process.
-            CefRuntime.RegisterExtension((string)ProcessMessages.StringTable.CXBQFN4CDs(3344), extensionCode, extensionHandler);
             int first = ((Ellenor.ChromeWebBrowser)browser).aKYrOwiTc;
             int second = ((Ellenor.ChromeWebBrowser)browser).DpRd8Rb2o;
             // The sizing script is built and run only when both values are positive; a zero or
@@ -170,6 +168,13 @@ namespace CefRenderBridge
 
         protected override void OnWebKitInitialized()
         {
+            string extensionCode;
+            CefV8Handler extensionHandler;
+            extensionCode = (string)ProcessMessages.StringTable.CXBQFN4CDs(2456);
+            // The engine takes extensions only here, before any script context exists. No browser
+            // exists yet either, so the handler serves whichever browser the control holds.
+            extensionHandler = new ScriptFunctionHandler(null);
+            CefRuntime.RegisterExtension((string)ProcessMessages.StringTable.CXBQFN4CDs(3344), extensionCode, extensionHandler);
             base.OnWebKitInitialized();
         }
 
