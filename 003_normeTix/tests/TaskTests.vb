@@ -72,8 +72,7 @@ Public Class TaskTests
             form.txtNum.Text = "2"
             form.btnPiAdd.PerformClick()
             Assert.Equal("1c12c33c14c35c16c3", Order())
-            ' A province chosen while the city list is being cleared empties it under the first change.
-            form.cmbPro.Text = "[P1]"
+            ' A province chosen while the three cities of [P1] are being cleared empties the list under the first change.
             form.BeginInvoke(Sub() form.cmbPro.Text = "[P0]")
             form.cmbPro.SelectedIndex = form.cmbPro.Items.IndexOf("")
             Assert.Equal("[P0]", form.cmbPro.Text)
