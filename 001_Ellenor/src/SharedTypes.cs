@@ -7,7 +7,7 @@ using Cef3;
 namespace ProcessMessages
 {
     /// <summary>
-    /// The assembly's string table, under both of its names. Read once, on the first lookup, from
+    /// The assembly's string table. Read once, on the first lookup, from
     /// Ellenor.strings beside the assembly: one entry a line, id TAB text, with \n \r \t \\
     /// escapes. An id the file lacks, or a missing file, gives "".
     /// </summary>
@@ -15,8 +15,6 @@ namespace ProcessMessages
     {
         static Dictionary<int, string> table;
         static readonly object sync = new object();
-
-        internal static string CXBQFN4CDs(int id) { return GetString(id); }
 
         internal static string GetString(int id)
         {
@@ -76,7 +74,7 @@ internal static class BrowserRegistry
     internal static class GlobalScope
     {
         internal static volatile bool IsLoaded;
-        internal static object VjLktiBur0;
+        internal static object ScriptResult;
         internal static object ElementValue;
         internal static Ellenor.ChromeWebBrowser WebBrowser;
         internal static Ellenor.ChromeWebBrowser Browser;
@@ -86,8 +84,8 @@ internal static class BrowserRegistry
         /// <summary>The page's setValue(id, value): sends the set-value command, then reads the element's value back.</summary>
         internal static string GetScriptValue(CefBrowser browser, string id, string value)
         {
-            browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2326) + "|" + id + "|" + value));
-            browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2292) + "|" + id));
+            browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.GetString(2326) + "|" + id + "|" + value));
+            browser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.GetString(2292) + "|" + id));
             return Convert.ToString(ElementValue);
         }
     }
@@ -124,10 +122,10 @@ namespace Ellenor.Core
 }
 
 // The protector's runtime hooks: no-ops.
-namespace Bootstrap { internal static class Bootstrap { internal static void Initialize() { } internal static void kLjw4iIsCLsZtxc4lksN0j() { } } }
-namespace Diagnostics { internal static class BootstrapHolder { internal static void Initialize() { } internal static void sIf9Wh1zX3tIq() { } } }
-namespace CefKeyboardForwarding { partial class KeyboardEventForwarder { static void FaKZZ0kklByIWsctGTK(object o) { } } }
-namespace CefRenderBridge { partial class JsBridgeRenderHandler { static void h7Fux74Smv75JtxjC21(object o) { } } }
-namespace CefResourceDump { partial class RequestDumpHandler { static void rx6TlA4J5ROlkH7HZ98(object o) { } } }
+namespace Bootstrap { internal static class Bootstrap { internal static void Initialize() { } } }
+namespace Diagnostics { internal static class BootstrapHolder { internal static void Initialize() { } } }
+namespace CefKeyboardForwarding { partial class KeyboardEventForwarder { static void RegisterInstance(object o) { } } }
+namespace CefRenderBridge { partial class JsBridgeRenderHandler { static void RegisterInstance(object o) { } } }
+namespace CefResourceDump { partial class RequestDumpHandler { static void RegisterInstance(object o) { } } }
 namespace DomScraper { partial class PageVisitor { static void InitializeVisitor(object o) { } } }
 namespace DataAccess { partial class DatabaseHelper { static void RegisterInstance(object o) { } } }

@@ -124,7 +124,7 @@ namespace DataAccess
 
         internal static string GetResourceString(int index)
         {
-            return (string)ProcessMessages.StringTable.GetString(index);
+            return ProcessMessages.StringTable.GetString(index);
         }
     }
 }

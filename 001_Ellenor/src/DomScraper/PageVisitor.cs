@@ -9,10 +9,10 @@ namespace DomScraper
 	internal partial class PageVisitor : Cef3.CefDomVisitor
 	{
 		private MessageKind messageKind;
-		private object elementId;
-		private object elementValue;
-		private object binding;
-		private object browser;
+		private string elementId;
+		private string elementValue;
+		private ListenerBinding binding;
+		private Cef3.CefBrowser browser;
 		/// <summary>
 		/// Used for GetValue, SetValue and FindElement. elementValue stays null, and binding stays
 		/// null, so FindElement would fail when it reads the binding.
@@ -20,7 +20,7 @@ namespace DomScraper
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public PageVisitor(Cef3.CefBrowser browser, MessageKind kind, string id)
 		{
-			FlushLog();
+			InitializeRuntime();
 			InitializeVisitor(this);
 			messageKind = kind;
 			elementId = id;
@@ -32,7 +32,7 @@ namespace DomScraper
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public PageVisitor(Cef3.CefBrowser browser, MessageKind kind, string id, string value)
 		{
-			FlushLog();
+			InitializeRuntime();
 			InitializeVisitor(this);
 			messageKind = kind;
 			elementId = id;
@@ -46,7 +46,7 @@ namespace DomScraper
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public PageVisitor(Cef3.CefBrowser browser, MessageKind kind, ListenerBinding listenerBinding)
 		{
-			FlushLog();
+			InitializeRuntime();
 			InitializeVisitor(this);
 			this.browser = browser;
 			messageKind = kind;
@@ -64,7 +64,7 @@ namespace DomScraper
 				// Cleared first so that a missing element leaves an empty value rather than the
 				// previous result.
 				BrowserRegistry.GlobalScope.ElementValue = "";
-				node = (CefDomNode)GetElementById2(document, elementId);
+				node = document.GetElementById(elementId);
 				if (node == null)
 				{
 					// IsLoaded is set on the missing-element path as well as the found path, so a
@@ -72,38 +72,37 @@ namespace DomScraper
 					BrowserRegistry.GlobalScope.IsLoaded = true;
 					return;
 				}
-				BrowserRegistry.GlobalScope.ElementValue = GetNodeValue(node);
+				BrowserRegistry.GlobalScope.ElementValue = node.Value;
 				// For any tag other than the one named by this resource string, the inner text
 				// replaces the node value read above.
-				if (IsNotEqual(ToLowerName(GetTagName(node)), GetResourceString(2014)))
+				if (node.ElementTagName.ToLower() != GetResourceString(2014))
 				{
-					BrowserRegistry.GlobalScope.ElementValue = GetInnerText(node);
+					BrowserRegistry.GlobalScope.ElementValue = node.InnerText;
 				}
 				BrowserRegistry.GlobalScope.IsLoaded = true;
 				break;
 			case MessageKind.SetValue:
-				node = (CefDomNode)GetElementById2(document, elementId);
+				node = document.GetElementById(elementId);
 				if (node == null)
 				{
 					return;
 				}
 				// Editable nodes get the attribute set directly. Other nodes are changed by a
 				// script built from a format string, with the id as {0} and the value as {1}.
-				if (IsNodeEditable(node))
+				if (node.IsEditable)
 				{
-					SetNodeAttribute(node, GetResourceString(2028), elementValue);
+					node.SetAttribute(GetResourceString(2028), elementValue);
 				}
 				else
 				{
-					string script = (string)GetResourceString(2042);
-					script = (string)FormatString(script, elementId, elementValue);
-					RunScript(BrowserRegistry.GlobalScope.WebBrowser, script);
+					string script = string.Format(GetResourceString(2042), elementId, elementValue);
+					BrowserRegistry.GlobalScope.WebBrowser.ExecuteScript(script);
 				}
 				break;
 			case MessageKind.FindElement:
 				// The outcome is only whether the lookup returned null. Nothing is stored, and
 				// IsLoaded is not set.
-				node = (CefDomNode)GetElementById2(document, GetBindingId(binding));
+				node = document.GetElementById(binding.id);
 				if (node == null)
 				{
 					return;
@@ -114,30 +113,30 @@ namespace DomScraper
 				// IsLoaded stays false while the tree is built and becomes true only after the
 				// whole recursion finishes.
 				BrowserRegistry.GlobalScope.IsLoaded = false;
-				root = (CefDomNode)GetDocumentRoot(document);
+				root = document.Root;
 				Ellenor.Core.CwbElement rootElement = CreateElement(root);
 				// The tree for each browser identifier is replaced on every LoadTree, so only the
 				// latest scan is kept per browser.
-				if (!BrowserRegistry.GlobalScope.ElementsByBrowser.ContainsKey(GetBrowserId(browser)))
+				if (!BrowserRegistry.GlobalScope.ElementsByBrowser.ContainsKey(browser.Identifier))
 				{
-					BrowserRegistry.GlobalScope.ElementsByBrowser.Add(GetBrowserId(browser), rootElement);
+					BrowserRegistry.GlobalScope.ElementsByBrowser.Add(browser.Identifier, rootElement);
 				}
 				else
 				{
-					BrowserRegistry.GlobalScope.ElementsByBrowser[GetBrowserId(browser)] = rootElement;
+					BrowserRegistry.GlobalScope.ElementsByBrowser[browser.Identifier] = rootElement;
 				}
-				path = (string)GetResourceString(2144);
-				SetIndexPath(rootElement, path);
+				path = GetResourceString(2144);
+				rootElement.IndexPath = path;
 				BuildElementTree(root, rootElement, path);
 				BrowserRegistry.GlobalScope.IsLoaded = true;
 				break;
 			}
 			case MessageKind.BindEvents:
-				root = (CefDomNode)GetDocumentRoot(document);
-				path = (string)GetResourceString(2144);
+				root = document.Root;
+				path = GetResourceString(2144);
 				// The walk starts at the document root with the same root path as LoadTree, so the
 				// binding id is compared against the same index paths the tree holds.
-				BindListeners(root, path, new ElementListenerHost((Ellenor.ChromeWebBrowser.TCallBackElementEventListener)GetListener(binding)));
+				BindListeners(root, path, new ElementListenerHost(binding.GetListener()));
 				BrowserRegistry.GlobalScope.IsLoaded = true;
 				break;
 			}
@@ -151,30 +150,30 @@ namespace DomScraper
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void BindListeners(CefDomNode node, string path, ElementListenerHost listenerHost)
 		{
-			if (!HasChildNodes(node))
+			if (!node.HasChildren)
 			{
 				return;
 			}
-			CefDomNode child = (CefDomNode)GetFirstChild(node);
+			CefDomNode child = node.FirstChild;
 			for (int index = 0; child != null; index++)
 			{
-				string childPath = (string)ConcatPath(path, GetResourceString(2150), index.ToString());
+				string childPath = string.Concat(path, GetResourceString(2150), index.ToString());
 				// When a child's path equals the binding id, the listener is attached to that child
 				// for the binding's event, and the remaining siblings at this level are skipped. The
 				// caller's level continues with its own next sibling.
-				if (IsEqual(childPath, GetBindingId(binding)))
+				if (childPath == binding.id)
 				{
-					AddEventListener(child, GetLabel(binding), listenerHost);
+					child.AddEventListener(binding.GetLabel(), listenerHost, false);
 					return;
 				}
 				BindListeners(child, childPath, listenerHost);
-				child = (CefDomNode)GetNextSibling(child);
+				child = child.NextSibling;
 				// Application.DoEvents runs after each sibling except the first, which keeps the
 				// UI pumping during long walks. Other message handlers, including ones that start
 				// another Visit, can run in the middle of the traversal.
 				if (index > 0)
 				{
-					ProcessMessages();
+					Application.DoEvents();
 				}
 			}
 		}
@@ -184,26 +183,26 @@ namespace DomScraper
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void BuildElementTree(CefDomNode node, Ellenor.Core.CwbElement parent, string path)
 		{
-			if (!HasChildNodes(node))
+			if (!node.HasChildren)
 			{
 				return;
 			}
-			CefDomNode child = (CefDomNode)GetFirstChild(node);
+			CefDomNode child = node.FirstChild;
 			for (int index = 0; child != null; index++)
 			{
 				Ellenor.Core.CwbElement element = CreateElement(child);
 				// The child path is the parent path, then the separator string, then the
 				// zero-based sibling index. With root path R and separator s, the second child of
 				// the root's first child gets R + s + "0" + s + "1".
-				SetIndexPath(element, ConcatPath(path, GetResourceString(2150), index.ToString()));
+				element.IndexPath = string.Concat(path, GetResourceString(2150), index.ToString());
 				parent.ChildElements.Add(element);
 				// The recursion reads the path back from the element, so the children build on
 				// exactly what was stored.
-				BuildElementTree(child, element, (string)GetIndexPath(element));
-				child = (CefDomNode)GetNextSibling(child);
+				BuildElementTree(child, element, element.IndexPath);
+				child = child.NextSibling;
 				if (index > 0)
 				{
-					ProcessMessages();
+					Application.DoEvents();
 				}
 			}
 		}
@@ -216,15 +215,15 @@ namespace DomScraper
 			// Stays empty when the node lacks the attribute, so elements without an id get an
 			// empty string, never null.
 			string id = string.Empty;
-			if (NodeHasAttribute(node, GetResourceString(2156)))
+			if (node.HasAttribute(GetResourceString(2156)))
 			{
-				id = (string)GetNodeAttribute(node, GetResourceString(2156));
+				id = node.GetAttribute(GetResourceString(2156));
 			}
-			Ellenor.Core.CwbElement element = new Ellenor.Core.CwbElement((CefBrowser)browser, id, (string)GetTagName(node), (string)GetNodeAttribute(node, GetResourceString(2028)), IsElementNode(node), IsNodeEditable(node), HasChildNodes(node), (string)GetInnerText(node), NodeHasAttributes(node));
+			Ellenor.Core.CwbElement element = new Ellenor.Core.CwbElement(browser, id, node.ElementTagName, node.GetAttribute(GetResourceString(2028)), node.IsElement, node.IsEditable, node.HasChildren, node.InnerText, node.HasAttributes);
 			IEnumerator<KeyValuePair<string, string>> enumerator = node.GetAttributes().GetEnumerator();
 			try
 			{
-				while (MoveToNext(enumerator))
+				while (enumerator.MoveNext())
 				{
 					KeyValuePair<string, string> attribute = enumerator.Current;
 					((ICollection<KeyValuePair<string, string>>)element.Attributes).Add(attribute);
@@ -234,7 +233,7 @@ namespace DomScraper
 			{
 				if (enumerator != null)
 				{
-					DisposeEnumerator(enumerator);
+					enumerator.Dispose();
 				}
 			}
 			return element;
@@ -245,164 +244,14 @@ namespace DomScraper
 			InitializeStatics();
 		}
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static void FlushLog()
+		internal static void InitializeRuntime()
 		{
 			Diagnostics.BootstrapHolder.Initialize();
 		}
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetElementById2(object document, object id)
-		{
-			return ((CefDomDocument)document).GetElementById((string)id);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetNodeValue(object node)
-		{
-			return ((CefDomNode)node).Value;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetTagName(object node)
-		{
-			return ((CefDomNode)node).ElementTagName;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object ToLowerName(object name)
-		{
-			return ((string)name).ToLower();
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetResourceString(int id)
+		internal static string GetResourceString(int id)
 		{
 			return global::ProcessMessages.StringTable.GetString(id);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool IsNotEqual(object left, object right)
-		{
-			return (string)left != (string)right;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetInnerText(object node)
-		{
-			return ((CefDomNode)node).InnerText;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool IsNodeEditable(object node)
-		{
-			return ((CefDomNode)node).IsEditable;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool SetNodeAttribute(object node, object name, object value)
-		{
-			return ((CefDomNode)node).SetAttribute((string)name, (string)value);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object FormatString(object format, object first, object second)
-		{
-			return string.Format((string)format, first, second);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static void RunScript(object webBrowser, object script)
-		{
-			((Ellenor.ChromeWebBrowser)webBrowser).ExecuteScript((string)script);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetBindingId(object listenerBinding)
-		{
-			return ((ListenerBinding)listenerBinding).id;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetDocumentRoot(object document)
-		{
-			return ((CefDomDocument)document).Root;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static int GetBrowserId(object cefBrowser)
-		{
-			return ((CefBrowser)cefBrowser).Identifier;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static void SetIndexPath(object element, object path)
-		{
-			((Ellenor.Core.CwbElement)element).IndexPath = (string)path;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetLabel(object listenerBinding)
-		{
-			return ((ListenerBinding)listenerBinding).GetLabel();
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static void AddEventListener(object node, object eventType, object listener)
-		{
-			((CefDomNode)node).AddEventListener((string)eventType, (CefDomEventListener)listener, false);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetListener(object listenerBinding)
-		{
-			return ((ListenerBinding)listenerBinding).GetListener();
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool HasChildNodes(object node)
-		{
-			return ((CefDomNode)node).HasChildren;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetFirstChild(object node)
-		{
-			return ((CefDomNode)node).FirstChild;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object ConcatPath(object first, object second, object third)
-		{
-			return string.Concat((string)first, (string)second, (string)third);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool IsEqual(object left, object right)
-		{
-			return (string)left == (string)right;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetNextSibling(object node)
-		{
-			return ((CefDomNode)node).NextSibling;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static void ProcessMessages()
-		{
-			Application.DoEvents();
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetIndexPath(object element)
-		{
-			return ((Ellenor.Core.CwbElement)element).IndexPath;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool NodeHasAttribute(object node, object name)
-		{
-			return ((CefDomNode)node).HasAttribute((string)name);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static object GetNodeAttribute(object node, object name)
-		{
-			return ((CefDomNode)node).GetAttribute((string)name);
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool IsElementNode(object node)
-		{
-			return ((CefDomNode)node).IsElement;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool NodeHasAttributes(object node)
-		{
-			return ((CefDomNode)node).HasAttributes;
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static bool MoveToNext(object enumerator)
-		{
-			return ((IEnumerator)enumerator).MoveNext();
-		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal static void DisposeEnumerator(object enumerator)
-		{
-			((IDisposable)enumerator).Dispose();
 		}
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static void InitializeStatics()

@@ -4,11 +4,10 @@ namespace Downloads
 {
     class DownloadEventHandler : Cef3.CefDownloadHandler
     {
-private object owner;
+private Ellenor.ChromeWebBrowser owner;
 
 public DownloadEventHandler(Ellenor.ChromeWebBrowser browser)
 {
-// The constructor only accepts ChromeWebBrowser, so the later casts always succeed.
 owner = browser;
 }
 
@@ -17,13 +16,13 @@ protected override void OnBeforeDownload(Cef3.CefBrowser browser, Cef3.CefDownlo
 // True shows the save dialog, prefilled with the suggested name, before the owner is notified.
 callback.Continue(suggestedName, true);
 base.OnBeforeDownload(browser, downloadItem, suggestedName, callback);
-((Ellenor.ChromeWebBrowser)owner).jpKPMTXq3();
+owner.OnBeforeDownload();
 }
 
 protected override void OnDownloadUpdated(Cef3.CefBrowser browser, Cef3.CefDownloadItem downloadItem, Cef3.CefDownloadItemCallback callback)
 {
 base.OnDownloadUpdated(browser, downloadItem, callback);
-((Ellenor.ChromeWebBrowser)owner).LDgZvpg8D(downloadItem.TotalBytes, downloadItem.ReceivedBytes, downloadItem.CurrentSpeed, downloadItem.PercentComplete, downloadItem.Url, downloadItem.SuggestedFileName, downloadItem.MimeType, downloadItem.IsComplete, downloadItem.IsInProgress);
+owner.OnDownloadUpdated(downloadItem.TotalBytes, downloadItem.ReceivedBytes, downloadItem.CurrentSpeed, downloadItem.PercentComplete, downloadItem.Url, downloadItem.SuggestedFileName, downloadItem.MimeType, downloadItem.IsComplete, downloadItem.IsInProgress);
 }
 }
 }

@@ -51,7 +51,7 @@ namespace Ellenor
         string startUrl;
         readonly Dictionary<string, ListenerBinding> bindings = new Dictionary<string, ListenerBinding>();
         /// <summary>Screen width and height for the renderer's sizing script (SetScreenSize).</summary>
-        internal int aKYrOwiTc, DpRd8Rb2o;
+        internal int ScreenWidth, ScreenHeight;
 
         public bool ShowDefContextMenu { get; set; }
 
@@ -116,17 +116,17 @@ namespace Ellenor
         /// <summary>The script's value, or null when it fails or no reply comes in time.</summary>
         public object EvaluateScript(string script)
         {
-            return SendAndWait(ProcessMessages.StringTable.CXBQFN4CDs(2360) + "|" + script) ? BrowserRegistry.GlobalScope.VjLktiBur0 : null;
+            return SendAndWait(ProcessMessages.StringTable.GetString(2360) + "|" + script) ? BrowserRegistry.GlobalScope.ScriptResult : null;
         }
 
         public string GetElementValue(string id)
         {
-            return SendAndWait(ProcessMessages.StringTable.CXBQFN4CDs(2292) + "|" + id) ? Convert.ToString(BrowserRegistry.GlobalScope.ElementValue) : null;
+            return SendAndWait(ProcessMessages.StringTable.GetString(2292) + "|" + id) ? Convert.ToString(BrowserRegistry.GlobalScope.ElementValue) : null;
         }
 
         public void SetElementValue(string id, string value)
         {
-            if (cefBrowser != null) cefBrowser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2326) + "|" + id + "|" + value));
+            if (cefBrowser != null) cefBrowser.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.GetString(2326) + "|" + id + "|" + value));
         }
 
         /// <summary>Keeps the binding under its label and sends the bind-listener command for it.</summary>
@@ -136,7 +136,7 @@ namespace Ellenor
             binding.SetLabel(label);
             binding.SetListener(listener);
             bindings[label] = binding;
-            return SendAndWait(ProcessMessages.StringTable.CXBQFN4CDs(2392) + "|" + label);
+            return SendAndWait(ProcessMessages.StringTable.GetString(2392) + "|" + label);
         }
 
         /// <summary>The page's element tree and its URL's cookies; null before the browser exists.</summary>
@@ -150,8 +150,8 @@ namespace Ellenor
 
         public void SetScreenSize(int width, int height)
         {
-            aKYrOwiTc = width;
-            DpRd8Rb2o = height;
+            ScreenWidth = width;
+            ScreenHeight = height;
         }
 
         public void CloseBrowser()
@@ -171,21 +171,21 @@ namespace Ellenor
             return BrowserRegistry.GlobalScope.IsLoaded;
         }
 
-        internal void FRmghM3rO(bool alt, bool ctrl, bool shift, bool focusOnEditableField, int keyCode, char character)
+        internal void OnBrowserKeyDown(bool alt, bool ctrl, bool shift, bool focusOnEditableField, int keyCode, char character)
         {
             BrowserKeyDown?.Invoke(this, new BrowserKeyDownEventArgs(alt, ctrl, shift, focusOnEditableField, keyCode, character));
         }
 
-        internal object u6NNW8i03(string bindingName)
+        internal ListenerBinding GetBinding(string bindingName)
         {
             ListenerBinding binding;
             bindings.TryGetValue(bindingName, out binding);
             return binding;
         }
 
-        internal void jpKPMTXq3() { BeforeDownload?.Invoke(this, EventArgs.Empty); }
+        internal void OnBeforeDownload() { BeforeDownload?.Invoke(this, EventArgs.Empty); }
 
-        internal void LDgZvpg8D(long totalBytes, long receivedBytes, long currentSpeed, int percentComplete, string url, string suggestedFileName, string mimeType, bool isComplete, bool isInProgress)
+        internal void OnDownloadUpdated(long totalBytes, long receivedBytes, long currentSpeed, int percentComplete, string url, string suggestedFileName, string mimeType, bool isComplete, bool isInProgress)
         {
             DownloadUpdated?.Invoke(this, new DownloadEventArgs(totalBytes, receivedBytes, currentSpeed, percentComplete, url, suggestedFileName, mimeType, isComplete, isInProgress));
         }

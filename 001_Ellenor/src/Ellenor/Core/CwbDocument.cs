@@ -30,7 +30,7 @@ namespace Ellenor.Core
             {
                 Root.ChildElements.Clear();
             }
-            this.webView.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.CXBQFN4CDs(2424)));
+            this.webView.SendProcessMessage(CefProcessId.Renderer, CefProcessMessage.Create(ProcessMessages.StringTable.GetString(2424)));
             // Blocks the calling thread in a busy loop until the renderer's reply sets IsLoaded;
             // if no reply ever arrives, this never returns.
             do { } while (!BrowserRegistry.GlobalScope.IsLoaded);
