@@ -2,7 +2,6 @@ using System;
 using System.Windows.Forms;
 using Cef3;
 using Ellenor;
-using MenuEntry = Startup2.MenuEntry;
 
 internal class ChromeContextMenu : CefContextMenuHandler
 {
@@ -44,7 +43,7 @@ internal class ChromeContextMenu : CefContextMenuHandler
                     model.AddItem(i, item.Text);
                 }
 
-                m.StatusCode = i;
+                m.CommandId = i;
                 i++;
             }
         }
@@ -56,7 +55,7 @@ internal class ChromeContextMenu : CefContextMenuHandler
     {
         foreach (MenuEntry item in m_MenuItems)
         {
-            if (item.StatusCode == command_id)
+            if (item.CommandId == command_id)
             {
                 ((MenuItem)item.Tag).PerformClick();
                 break;
