@@ -34,22 +34,22 @@ internal class ScriptFunctionHandler : CefV8Handler
                 }
             case "backupElement":
                 {
-                    string key = arguments[0].GetStringValue();
-                    BrowserRegistry.GlobalScope.Database.InitializeDatabase(key);
+                    string databaseName = arguments[0].GetStringValue();
+                    BrowserRegistry.GlobalScope.Database.InitializeDatabase(databaseName);
                     retval = CefV8Value.CreateString("ok");
                     return true;
                 }
             case "createHashString":
                 {
-                    string nameString = arguments[0].GetStringValue();
-                    Int32 hash = BrowserRegistry.GlobalScope.Database.ExecuteUpdate(nameString);
-                    retval = CefV8Value.CreateInt(hash);
+                    string sql = arguments[0].GetStringValue();
+                    Int32 rowsAffected = BrowserRegistry.GlobalScope.Database.ExecuteUpdate(sql);
+                    retval = CefV8Value.CreateInt(rowsAffected);
                     return true;
                 }
             case "callBackElement":
                 {
-                    string actionType = arguments[0].GetStringValue();
-                    string result = BrowserRegistry.GlobalScope.Database.BuildInsertScript(actionType);
+                    string query = arguments[0].GetStringValue();
+                    string result = BrowserRegistry.GlobalScope.Database.BuildInsertScript(query);
                     retval = CefV8Value.CreateString(result);
                     return true;
                 }
