@@ -95,8 +95,7 @@ namespace DomScraper
 				}
 				else
 				{
-					string script = string.Format(GetResourceString(2042), elementId, elementValue);
-					BrowserRegistry.GlobalScope.WebBrowser.ExecuteScript(script);
+					BrowserRegistry.GlobalScope.WebBrowser.ExecuteScript(string.Format(GetResourceString(2042), elementId, elementValue));
 				}
 				break;
 			case MessageKind.FindElement:

@@ -40,12 +40,7 @@ namespace Ellenor {
         public NewWindowEventArgs(string url, object request) {
             _newUrl = url;
             _frameName = string.Empty;
-            // The request is stored as given, so Request is null when the caller passes null.
-            if (null != request) {
-                _request = request;
-            } else {
-                _request = null;
-            }
+            _request = request;
         }
         public string NewUrl {
             get {
