@@ -217,13 +217,13 @@ Public Class MainWindowTests
     Public Sub MenuItemsAndButtonsOpenTheirWindows()
         Open()
         Dim clicks As New Dictionary(Of Action, Func(Of Form)) From {
-            {AddressOf f.mnuInterval.PerformClick, Function() f.GetDgwHolder().frmSet},
-            {AddressOf f.mnuPromo.PerformClick, Function() f.GetDgwHolder().frmSetUserPw},
-            {AddressOf f.btnSetUser.PerformClick, Function() f.GetDgwHolder().frmSetUserPw},
-            {AddressOf f.mnuBrowser.PerformClick, Function() f.GetDgwHolder().frmChrome},
-            {AddressOf f.btnChromeBug.PerformClick, Function() f.GetDgwHolder().frmChrome},
-            {AddressOf f.btnSetTask.PerformClick, Function() f.GetDgwHolder().frmSetTask},
-            {AddressOf f.mnuLogin.PerformClick, Function() f.GetDgwHolder().frmLogin}}
+            {AddressOf f.mnuInterval.PerformClick, Function() f.GetForms().frmSet},
+            {AddressOf f.mnuPromo.PerformClick, Function() f.GetForms().frmSetUserPw},
+            {AddressOf f.btnSetUser.PerformClick, Function() f.GetForms().frmSetUserPw},
+            {AddressOf f.mnuBrowser.PerformClick, Function() f.GetForms().frmChrome},
+            {AddressOf f.btnChromeBug.PerformClick, Function() f.GetForms().frmChrome},
+            {AddressOf f.btnSetTask.PerformClick, Function() f.GetForms().frmSetTask},
+            {AddressOf f.mnuLogin.PerformClick, Function() f.GetForms().frmLogin}}
         Directory.CreateDirectory(dir & "/chromedriver")
         Try
             For Each c In clicks

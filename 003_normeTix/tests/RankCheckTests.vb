@@ -108,8 +108,8 @@ Public Class RankCheckTests
         Open("kw", "[p2]", "")
         AppSettings.BindingOptions.IsLoggedIn = True
         Assert.Equal({"[noreply]", "[login]"}, ModalBoxes.Answer(AddressOf f.btnStart.PerformClick))
-        Assert.True(f.GetDgwHolder().frmLogin.Visible)
-        f.GetDgwHolder().frmLogin.Dispose()
+        Assert.True(f.GetForms().frmLogin.Visible)
+        f.GetForms().frmLogin.Dispose()
         Assert.False(f.txtKw.ReadOnly)
         Assert.Empty(f.rankList.Items)
     End Sub
@@ -142,17 +142,17 @@ Public Class RankCheckTests
             f.cmbSearch.SelectedIndex = 1
             Dim texts As List(Of String) = ModalBoxes.Answer(Sub()
                                                                  Dim watch As Stopwatch = Stopwatch.StartNew()
-                                                                 Do Until f.GetDgwHolder().frmChrome.Visible OrElse watch.ElapsedMilliseconds > 5000
+                                                                 Do Until f.GetForms().frmChrome.Visible OrElse watch.ElapsedMilliseconds > 5000
                                                                      Application.DoEvents()
                                                                  Loop
                                                              End Sub)
             Assert.Equal({"[update]"}, texts)
-            Assert.True(f.GetDgwHolder().frmChrome.Visible)
+            Assert.True(f.GetForms().frmChrome.Visible)
             Assert.True(f.btnStart.Enabled And f.cmbSearch.Enabled)
             Assert.Same(f.tabMain, f.pageBaiduBack.Parent)
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
-            f.GetDgwHolder().frmChrome.Dispose()
+            f.GetForms().frmChrome.Dispose()
             If madeDir Then Directory.Delete(dir & "/chromedriver")
         End Try
     End Sub

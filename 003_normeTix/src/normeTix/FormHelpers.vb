@@ -24,7 +24,7 @@ Namespace normeTix
         End Function
 
         ''' <summary>The INI write (section, key, value, path).</summary>
-        Friend Sub CompareValues(ByVal section As String, ByVal key As String, ByVal value As String, ByVal path As String)
+        Friend Sub WriteIni(ByVal section As String, ByVal key As String, ByVal value As String, ByVal path As String)
             IniFileInterop.IniFileNative.WriteIni(section, key, value, path)
         End Sub
 

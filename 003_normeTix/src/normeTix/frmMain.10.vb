@@ -33,12 +33,12 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnMainFormLoad(ByVal a As Object, ByVal b As EventArgs) Handles txtFrom.TextChanged
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.ConfigFilePath)
+        WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
     Private Sub SaveRankings(ByVal a As Object, ByVal b As System.EventArgs) Handles btnClearResult.Click
         Dim sw As System.IO.StreamWriter
-        Dim sw2 As System.IO.StreamWriter
+        Dim writer As System.IO.StreamWriter
         ' When _isBusy is set, the confirmation is skipped and everything is cleared without
         ' asking.
         If Not _isBusy Then
@@ -54,9 +54,9 @@ Partial Public Class frmMain
         sw = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35768))), False, CType(GetDefaultEncoding(), Encoding))
         WriteLineToWriter(sw, "")
         sw.Close()
-        sw2 = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732))), False, CType(GetDefaultEncoding(), Encoding))
-        WriteLineToWriter(sw2, "")
-        sw2.Close()
+        writer = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732))), False, CType(GetDefaultEncoding(), Encoding))
+        WriteLineToWriter(writer, "")
+        writer.Close()
         SetTextBoxText(GetNoRankTextBox(Me), "")
     End Sub
 

@@ -132,8 +132,8 @@ Partial Public Class frmMain
         End Try
 
         ' Stored credentials are encrypted twice, so they are decrypted twice.
-        userName = DecryptText(DecryptText(InvokeExternal(ResolveFromIndex(42372), ResolveFromIndex(42448), "")))
-        password = DecryptText(DecryptText(InvokeExternal(ResolveFromIndex(42372), ResolveFromIndex(42458), "")))
+        userName = DecryptText(DecryptText(ReadRegistryValue(ResolveFromIndex(42372), ResolveFromIndex(42448), "")))
+        password = DecryptText(DecryptText(ReadRegistryValue(ResolveFromIndex(42372), ResolveFromIndex(42458), "")))
 
         ' With no saved user name the browser stays open at the start page, but the timer is never
         ' enabled.
@@ -181,7 +181,7 @@ Partial Public Class frmMain
 
             ' The password is typed only when this stored setting matches. Otherwise only the user
             ' name is filled in.
-            If InvokeExternal(ResolveFromIndex(42538), ResolveFromIndex(42636), ResolveFromIndex(42656)) = ResolveFromIndex(42670) Then
+            If ReadRegistryValue(ResolveFromIndex(42538), ResolveFromIndex(42636), ResolveFromIndex(42656)) = ResolveFromIndex(42670) Then
                 passwordElement = FindElementBy(_secondaryDriver, ById(ResolveFromIndex(42682)))
                 TypeText(passwordElement, password)
             End If
@@ -247,8 +247,8 @@ Partial Public Class frmMain
             Exit Sub
         End Try
 
-        userName = DecryptText(DecryptText(InvokeExternal(ResolveFromIndex(42372), ResolveFromIndex(42802), "")))
-        password = DecryptText(DecryptText(InvokeExternal(ResolveFromIndex(42372), ResolveFromIndex(42812), "")))
+        userName = DecryptText(DecryptText(ReadRegistryValue(ResolveFromIndex(42372), ResolveFromIndex(42802), "")))
+        password = DecryptText(DecryptText(ReadRegistryValue(ResolveFromIndex(42372), ResolveFromIndex(42812), "")))
 
         If userName = "" Then
             Exit Sub
@@ -292,7 +292,7 @@ Partial Public Class frmMain
             userNameElement = FindElementBy(_primaryDriver, ById(ResolveFromIndex(43000)))
             TypeText(userNameElement, userName)
 
-            rememberPassword = InvokeExternal(ResolveFromIndex(43038), ResolveFromIndex(42636), ResolveFromIndex(42656)) = ResolveFromIndex(42670)
+            rememberPassword = ReadRegistryValue(ResolveFromIndex(43038), ResolveFromIndex(42636), ResolveFromIndex(42656)) = ResolveFromIndex(42670)
 
             If rememberPassword Then
                 passwordElement = FindElementBy(_primaryDriver, ById(ResolveFromIndex(43136)))

@@ -16,9 +16,9 @@ Partial Public Class frmMain
 
     Private Sub RunWorkflow(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSearch.SelectedIndexChanged
         ' The chosen engine is saved first, before the refresh below and the column changes.
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
+        WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
         RunWorkflow()
-        SetTimerEnabled(InvokeFormAction1(Me), True)
+        SetTimerEnabled(GetCountTimer(Me), True)
         ' This engine only gets device ResolveFromIndex(2442); ValidateAndNotify enforces the same
         ' pairing when the device is changed.
         If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2550), False) = 0 Then
@@ -33,48 +33,48 @@ Partial Public Class frmMain
         If CompareStrings(strSearch, ResolveFromIndex(2422), False) = 0 OrElse CompareStrings(strSearch, ResolveFromIndex(2526), False) = 0 Then
             ' A width of 0 hides a column, so each engine block decides which result columns are
             ' visible. Engines 2422 and 2526 share one layout.
-            SetColumnHeaderWidth(InvokeFormAction2(Me), 100)
-            SetColumnHeaderWidth(InvokeFormAction3(Me), 100)
-            SetColumnHeaderWidth(InvokeFormAction4(Me), 100)
-            SetColumnHeaderWidth(InvokeFormAction5(Me), 100)
-            SetColumnHeaderWidth(InvokeFormAction6(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction7(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction8(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction9(Me), 150)
-            SetColumnHeaderWidth(InvokeFormAction10(Me), 200)
-            SetColumnHeaderWidth(InvokeFormAction11(Me), 300)
+            SetColumnHeaderWidth(GetColumnHeader2(Me), 100)
+            SetColumnHeaderWidth(GetColumnHeader3(Me), 100)
+            SetColumnHeaderWidth(GetColumnHeader4(Me), 100)
+            SetColumnHeaderWidth(GetColumnHeader5(Me), 100)
+            SetColumnHeaderWidth(GetColumnHeader6(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader7(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader8(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader9(Me), 150)
+            SetColumnHeaderWidth(GetColumnHeader10(Me), 200)
+            SetColumnHeaderWidth(GetColumnHeader11(Me), 300)
         ElseIf CompareStrings(strSearch, ResolveFromIndex(2506), False) = 0 Then
-            SetColumnHeaderWidth(InvokeFormAction2(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction3(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction4(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction5(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction6(Me), 100)
-            SetColumnHeaderWidth(InvokeFormAction7(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction8(Me), 150)
-            SetColumnHeaderWidth(InvokeFormAction9(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction11(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader2(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader3(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader4(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader5(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader6(Me), 100)
+            SetColumnHeaderWidth(GetColumnHeader7(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader8(Me), 150)
+            SetColumnHeaderWidth(GetColumnHeader9(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader10(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader11(Me), 0)
         ElseIf CompareStrings(strSearch, ResolveFromIndex(2550), False) = 0 Then
-            SetColumnHeaderWidth(InvokeFormAction2(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction3(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction4(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction5(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction6(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction7(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction8(Me), 150)
-            SetColumnHeaderWidth(InvokeFormAction9(Me), 150)
-            SetColumnHeaderWidth(InvokeFormAction10(Me), 0)
-            SetColumnHeaderWidth(InvokeFormAction11(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader2(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader3(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader4(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader5(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader6(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader7(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader8(Me), 150)
+            SetColumnHeaderWidth(GetColumnHeader9(Me), 150)
+            SetColumnHeaderWidth(GetColumnHeader10(Me), 0)
+            SetColumnHeaderWidth(GetColumnHeader11(Me), 0)
             ' The GetBaiduBackPage control is detached from its parent only when the value read
             ' under key 34138 equals the same string passed as the third argument.
-            If CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1180), False) = 0 Then
+            If CompareStrings(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1180), False) = 0 Then
                 SetParentControl(GetBaiduBackPage(Me), Nothing)
             End If
         End If
     End Sub
 
     Private Sub ResetDisplay(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrCount.Tick
-        SetTimerEnabled(InvokeFormAction1(Me), False)
+        SetTimerEnabled(GetCountTimer(Me), False)
         RunRankCheck()
     End Sub
 
@@ -108,7 +108,7 @@ Partial Public Class frmMain
     End Function
 
     Private Sub ApplyCurrentSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInterval.Click
-        ShowControl(GetFrmSet(GetDgwHolder()))
+        ShowControl(GetFrmSet(GetForms()))
     End Sub
 
     Private Sub ValidateAndNotify(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDevice.SelectedIndexChanged
@@ -120,23 +120,23 @@ Partial Public Class frmMain
                 SetComboBoxText(GetDeviceComboBox(Me), ResolveFromIndex(2442))
             End If
         End If
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
+        WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
     Private Sub RefreshList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPromo.Click
-        ShowControl(GetFrmSetUserPw(GetDgwHolder()))
+        ShowControl(GetFrmSetUserPw(GetForms()))
     End Sub
 
     Private Sub ReloadList(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetUser.Click
-        ShowControl(GetFrmSetUserPw(GetDgwHolder()))
+        ShowControl(GetFrmSetUserPw(GetForms()))
     End Sub
 
     Private Sub ShowLogin(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLogin.Click
-        ShowControl(GetLoginForm(GetDgwHolder()))
+        ShowControl(GetLoginForm(GetForms()))
     End Sub
 
     Private Sub SaveProvince(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPro.SelectedIndexChanged
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2454), GetComboText(GetProComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
+        WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2454), GetComboText(GetProComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
         ' The city list follows the province, from the same lists as the task editor's.
         Dim cities As String = frmSetTask.GetCityList(GetComboText(GetSearchComboBox(Me)), GetComboText(GetProComboBox(Me)))
         GetCityComboBox(Me).Items.Clear()

@@ -19,7 +19,7 @@ Namespace normeTix
 
             Try
 
-                Dim exportDir As String = InvokeExternal(ResolveFromIndex(40290), ResolveFromIndex(40374), "")
+                Dim exportDir As String = ReadRegistryValue(ResolveFromIndex(40290), ResolveFromIndex(40374), "")
 
                 Dim exportPath As Object
                 Dim content As String
@@ -41,8 +41,8 @@ Namespace normeTix
 
                 ' Both paths are passed before any copy or writer targets them, the folder first
                 ' and then its subfolder.
-                InvokeHelper(CStr(exportPath), True)
-                InvokeHelper(CStr(exportPath & ResolveFromIndex(43566)), True)
+                CreateParentFolder(CStr(exportPath), True)
+                CreateParentFolder(CStr(exportPath & ResolveFromIndex(43566)), True)
 
                 ' Overwrite is True, so a second export into the same time-stamped folder replaces
                 ' these copies.
@@ -136,15 +136,15 @@ Namespace normeTix
             If Not confirmed Then Exit Sub
 
             ' Missing saved values default to an empty string before decryption.
-            accountName = DecryptText(InvokeExternal(ResolveFromIndex(1074), ResolveFromIndex(1144), ""))
+            accountName = DecryptText(ReadRegistryValue(ResolveFromIndex(1074), ResolveFromIndex(1144), ""))
 
-            accountKey = DecryptText(InvokeExternal(ResolveFromIndex(1074), ResolveFromIndex(1156), ""))
+            accountKey = DecryptText(ReadRegistryValue(ResolveFromIndex(1074), ResolveFromIndex(1156), ""))
 
             sqlValue = ResolveFromIndex(1766) & accountName & ResolveFromIndex(44232) & accountKey & ResolveFromIndex(1836) & AppSettings.BindingOptions.MachineCode & ResolveFromIndex(44278) & DecryptText(DecryptText(ResolveFromIndex(44300))) & ResolveFromIndex(44496) & AppSettings.BindingOptions.PCVersion & ResolveFromIndex(1592)
 
             ' Success requires the helper's reply to equal this one string exactly, and any other
             ' reply counts as failure.
-            succeeded = DelegateToHelper(ResolveFromIndex(1912), sqlValue) = ResolveFromIndex(2020)
+            succeeded = DownloadString(ResolveFromIndex(1912), sqlValue) = ResolveFromIndex(2020)
 
             If succeeded Then
                 ShowMessage(ResolveFromIndex(44516) & accountName & ResolveFromIndex(44562), MsgBoxStyle.OkOnly, ResolveFromIndex(44616))

@@ -98,14 +98,14 @@ Partial Public Class frmMain
             Return
         End If
 
-        taskText = InvokeExternal(ResolveFromIndex(44694), ResolveFromIndex(44780), "")
+        taskText = ReadRegistryValue(ResolveFromIndex(44694), ResolveFromIndex(44780), "")
         If Trim(taskText) = "" Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
             Return
         End If
 
         tasks = Split(taskText, ResolveFromIndex(44820), -1, CompareMethod.Binary)
-        rangeText = InvokeExternal(ResolveFromIndex(44830), ResolveFromIndex(44922), "")
+        rangeText = ReadRegistryValue(ResolveFromIndex(44830), ResolveFromIndex(44922), "")
         range = Split(rangeText, ResolveFromIndex(44948), -1, CompareMethod.Binary)
         ' Range values are 1-based task numbers, so an end equal to tasks.Length is still
         ' accepted.
@@ -179,7 +179,7 @@ Partial Public Class frmMain
             RunSafely(Nothing, Nothing)
             ' No wait follows the last task in the range.
             If i < endNo - 1 Then
-                interval = CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(45082), "", AppSettings.BindingOptions.ConfigFilePath))
+                interval = CInt(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(45082), "", AppSettings.BindingOptions.ConfigFilePath))
                 lblTask.Text = "" & CStr(i + 1) & "" & CStr(startNo) & "" & CStr(endNo) & "" & CStr(interval) & ""
                 ' interval is in seconds, so 30 becomes Pause(30000).
                 Pause(interval * 1000)
@@ -214,11 +214,11 @@ Partial Public Class frmMain
         ' The index is a Short, so task numbers above 32767 overflow in CShort.
         Dim i As Short
 
-        rangeText = InvokeExternal(ResolveFromIndex(44830), ResolveFromIndex(44922), "")
+        rangeText = ReadRegistryValue(ResolveFromIndex(44830), ResolveFromIndex(44922), "")
         range = Split(rangeText, ResolveFromIndex(44948), -1, CompareMethod.Binary)
         startNo = CInt(range(0))
         endNo = CInt(range(1))
-        taskText = InvokeExternal(ResolveFromIndex(44694), ResolveFromIndex(44780), "")
+        taskText = ReadRegistryValue(ResolveFromIndex(44694), ResolveFromIndex(44780), "")
         If Trim(taskText) = "" Then
             Return False
         End If
@@ -254,7 +254,7 @@ Partial Public Class frmMain
         folder = dlg.SelectedPath
         hasFolder = (folder <> "")
         If hasFolder Then
-            DelegateToExternalCall(ResolveFromIndex(40290), ResolveFromIndex(40374), folder)
+            WriteRegistryValue(ResolveFromIndex(40290), ResolveFromIndex(40374), folder)
             MsgBox("" & folder, MsgBoxStyle.OkOnly, "")
         Else
             MsgBox("", MsgBoxStyle.OkOnly, "")
@@ -270,7 +270,7 @@ Partial Public Class frmMain
     Private Sub OpenOutputFolder(sender As Object, e As EventArgs) Handles btnOpenDir.Click
         Dim folder As String
 
-        folder = InvokeExternal(ResolveFromIndex(40290), ResolveFromIndex(40374), "")
+        folder = ReadRegistryValue(ResolveFromIndex(40290), ResolveFromIndex(40374), "")
         If folder = "" Then
             ' With no stored folder, the startup folder is opened instead.
             folder = Application.StartupPath & ""

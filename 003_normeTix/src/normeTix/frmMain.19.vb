@@ -20,7 +20,7 @@ Partial Class frmMain
 
     Private Sub NavigateToStartPage(ByVal a As Object, ByVal b As System.EventArgs) Handles mnuBrowser.Click
         ' The arguments are ignored, so callers pass Nothing.
-        ShowControl(GetFrmChrome(GetDgwHolder()))
+        ShowControl(GetFrmChrome(GetForms()))
     End Sub
 
     Private Sub OnStartButtonClick(ByVal a As Object, ByVal b As System.EventArgs) Handles btnChromeBug.Click
@@ -36,7 +36,7 @@ Partial Class frmMain
         If Not hasKwType Then
             Return
         End If
-        ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(41810), GetComboText(GetKwTypeComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
+        WriteIni(ResolveFromIndex(1164), ResolveFromIndex(41810), GetComboText(GetKwTypeComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
         filePath = CStr(ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), GetComboText(GetKwTypeComboBox(Me)), ResolveFromIndex(34196)))
         ' A missing group file is created with starting text, so the read below always finds a
         ' file.
@@ -89,7 +89,7 @@ Partial Class frmMain
                 allText = CStr(ConcatThreeStrings(allText, ResolveFromIndex(3940), GetComboBoxItem(GetComboItems(GetKwTypeComboBox(Me)), index).ToString()))
             Next
         End If
-        DelegateToExternalCall(ResolveFromIndex(41728), ResolveFromIndex(41798), allText)
+        WriteRegistryValue(ResolveFromIndex(41728), ResolveFromIndex(41798), allText)
         ' Creates the new group's file with its starting text.
         ListViewFileTools.ListViewExporter.WriteTextFile(ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), kwType, ResolveFromIndex(34196)), ConcatThreeStrings(ResolveFromIndex(45190), kwType, ResolveFromIndex(45208)), False, 0)
         SetComboBoxText(GetKwTypeComboBox(Me), kwType)
@@ -146,7 +146,7 @@ Partial Class frmMain
             Next
         End If
         ' The joined list is written out after removal, so the deleted name is no longer in it.
-        DelegateToExternalCall(ResolveFromIndex(41728), ResolveFromIndex(41798), allText)
+        WriteRegistryValue(ResolveFromIndex(41728), ResolveFromIndex(41798), allText)
         ' The path is built from the name captured before removal, not from the new selection.
         filePath = CStr(ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), kwType, ResolveFromIndex(34196)))
         fileFound = FileExists(filePath)
@@ -168,7 +168,7 @@ Partial Class frmMain
             ExitApplication()
         End If
         SetCrossThreadCheck(False)
-        isMatched = CompareStrings(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(1172), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1530), False) = 0
+        isMatched = CompareStrings(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(1172), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath), ResolveFromIndex(1530), False) = 0
         If isMatched Then
             SetFormText(Me, ConcatThreeStrings(ResolveFromIndex(45414), _baseTitle, ResolveFromIndex(45436)))
         Else
@@ -189,10 +189,10 @@ Partial Class frmMain
         SetParentControl(_browser, GetBaiduBackPage(Me))
         ' The keyword groups that ProcessRecords and PromptAndProcess store are listed again, and
         ' the group last chosen (SaveSessionData) is selected, as frmSetTask does.
-        For Each kwType As String In Split(InvokeExternal(ResolveFromIndex(41728), ResolveFromIndex(41798), ""), ResolveFromIndex(3940))
+        For Each kwType As String In Split(ReadRegistryValue(ResolveFromIndex(41728), ResolveFromIndex(41798), ""), ResolveFromIndex(3940))
             If kwType <> "" Then AddComboItem(GetComboItems(GetKwTypeComboBox(Me)), kwType)
         Next
-        SetComboBoxText(GetKwTypeComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(41810), "", AppSettings.BindingOptions.ConfigFilePath))
+        SetComboBoxText(GetKwTypeComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(41810), "", AppSettings.BindingOptions.ConfigFilePath))
         SetTextBoxText(GetNoRankTextBox(Me), ListViewFileTools.ListViewExporter.ReadTextFile(ConcatStrings(GetStartupPath(), ResolveFromIndex(43946)), 0))
     End Sub
 

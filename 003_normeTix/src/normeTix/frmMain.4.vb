@@ -15,23 +15,23 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Function ExtractSection(a As String) As String
-        Dim text5 As String
-        text5 = ""
+        Dim section As String
+        section = ""
         ' The opening tag is removed before this test, so only the closing tag decides the branch.
         If InStr(Replace(a, "<span class=""prov-name"">", "", 1, -1), "</span>") > 0 Then
-            text5 = GetBetween(a, "<span class=""prov-name"">", "</span>", "")
+            section = GetBetween(a, "<span class=""prov-name"">", "</span>", "")
         Else
-            text5 = Replace(Replace(a, Chr(34), "", 1, -1), ",", "", 1, -1)
-            If InStr(text5, "status=$") > 0 Then
+            section = Replace(Replace(a, Chr(34), "", 1, -1), ",", "", 1, -1)
+            If InStr(section, "status=$") > 0 Then
                 ' The added leading quote makes GetBetween return everything before "status=$";
                 ' quotes were stripped above, so it is the only one.
-                text5 = GetBetween(Chr(34) & text5, Chr(34), "status=$", "")
+                section = GetBetween(Chr(34) & section, Chr(34), "status=$", "")
             End If
-            If InStr(text5, ">$") > 0 Then
-                text5 = GetBetween(Chr(34) & text5, Chr(34), ">$", "")
+            If InStr(section, ">$") > 0 Then
+                section = GetBetween(Chr(34) & section, Chr(34), ">$", "")
             End If
         End If
-        ExtractSection = text5
+        ExtractSection = section
     End Function
 
     Private Function FindMatchingKey(ByVal a As String, ByVal b As String) As String

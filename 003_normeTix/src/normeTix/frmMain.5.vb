@@ -6,7 +6,7 @@ Namespace normeTix
         Inherits Form
 
         Private Sub OnFormShown(ByVal sender As Object, ByVal e As EventArgs) Handles cmbCity.SelectedIndexChanged
-            ExecuteLong4(ResolveFromIndex(1164), ResolveFromIndex(2470), GetCityComboBox(Me).Text, AppSettings.BindingOptions.ConfigFilePath)
+            WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2470), GetCityComboBox(Me).Text, AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
         Private Sub OnNewWindowOpened(ByVal sender As Object, ByVal e As Ellenor.NewWindowEventArgs)
@@ -90,7 +90,7 @@ Namespace normeTix
             ' pageSource holds the source of the window the loop stopped on, so this re-tests the
             ' match found above.
             If InStr(pageSource, keyword) > 0 Then
-                If ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath) = ResolveFromIndex(1180) Then
+                If ReadIni(ResolveFromIndex(1164), ResolveFromIndex(34138), ResolveFromIndex(1180), AppSettings.BindingOptions.ConfigFilePath) = ResolveFromIndex(1180) Then
                     GetBaiduBackPage(Me).Parent = Nothing
                 End If
                 ' Stops the check-back timer and restores the window so the message is seen.
@@ -131,7 +131,7 @@ Namespace normeTix
             GetCountButton(Me).Enabled = True
             GetClearResultButton(Me).Enabled = True
             GetTxtExportButton(Me).Enabled = True
-            GetExportButton2(Me).Enabled = True
+            GetExportButton(Me).Enabled = True
             ' The start button stays disabled while _isBusy is set, even though the other controls
             ' come back.
             If Not _isBusy Then

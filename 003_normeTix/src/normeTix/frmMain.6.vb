@@ -24,7 +24,7 @@ Namespace normeTix
             ' VB's Or does not short-circuit, so VerifyLogin runs even when IsLoggedIn is False.
             If Not AppSettings.BindingOptions.IsLoggedIn Or Not VerifyLogin() Then
                 ShowMessage(ResolveFromIndex(34602), MsgBoxStyle.OkOnly, ResolveFromIndex(500))
-                ShowControl(GetLoginForm(GetDgwHolder()))
+                ShowControl(GetLoginForm(GetForms()))
                 Return
             End If
 
@@ -62,7 +62,7 @@ Namespace normeTix
             SetControlEnabled(GetCountButton(Me), False)
             SetControlEnabled(GetClearResultButton(Me), False)
             SetControlEnabled(GetTxtExportButton(Me), False)
-            SetControlEnabled(GetExportButton2(Me), False)
+            SetControlEnabled(GetExportButton(Me), False)
             ' Clear any stop flag left from an earlier run, so this run is not ended at once.
             AppSettings.BindingOptions.StopRequested = False
 

@@ -37,7 +37,7 @@ Partial Public Class frmMain
                 Exit Sub
             End If
             SetItemText(GetStatusLabel(Me), ResolveFromIndex(35156) & CStr(i + 1) & ResolveFromIndex(35170) & CStr(_lines.Length))
-            pageSource = GetPageSource2(_browser)
+            pageSource = GetPageSource(_browser)
             ' A page without this marker ends the whole run, not just this keyword.
             If InStr(pageSource, ResolveFromIndex(pageMarker), CompareMethod.Binary) = 0 Then
                 EnableControls()
@@ -50,7 +50,7 @@ Partial Public Class frmMain
             ' A line that is blank once this token is removed is not searched, but it still waits
             ' the delay and counts as finished below.
             If Trim(Replace(_lines(i), ResolveFromIndex(2590), "", 1, -1, CompareMethod.Binary)) = "" Then
-                Pause(CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
+                Pause(CInt(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
             Else
                 ' The city choice wins; the province is used only when the city box is empty.
                 area = CStr(IIf(GetComboText(GetCityComboBox(Me)) = "", GetComboText(GetProComboBox(Me)), GetComboText(GetCityComboBox(Me))))
@@ -60,7 +60,7 @@ Partial Public Class frmMain
                 RunBrowserScript(_browser, ResolveFromIndex(36296))
                 _isClosing = False
                 RunBrowserScript(_browser, ResolveFromIndex(36366) & Trim(_lines(i)) & ResolveFromIndex(36458))
-                Pause(CInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
+                Pause(CInt(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
                 ' Cleared so a result from the previous keyword cannot pass the check below.
                 result = Nothing
                 retry = 0

@@ -40,7 +40,7 @@ Namespace normeTix
                 ' 10.
                 SetItemText(GetStatusLabel(Me), ConcatFourStrings(ResolveFromIndex(35156), IntToText(lineIndex + 1), ResolveFromIndex(35170), IntToText(_lines.Length)))
 
-                pageSource = CStr(GetPageSource2(_browser))
+                pageSource = CStr(GetPageSource(_browser))
                 ' FindSubstringIndex returns 0 when the text is absent, so a page lacking that
                 ' text halts the run. The window is restored and briefly made topmost so the
                 ' message is not hidden.
@@ -56,7 +56,7 @@ Namespace normeTix
                 ' A line that is blank once that text is removed and spaces trimmed sends no
                 ' query, but still waits the configured delay and still advances the From box.
                 If CompareStrings(TrimText(ReplaceText(_lines(lineIndex), ResolveFromIndex(2590), "", 1, -1, CompareMethod.Binary)), "", False) = 0 Then
-                    Pause(ParseInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
+                    Pause(ParseInt(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
                 Else
                     ' Uses the city box text when it is non-empty, otherwise the GetProComboBox
                     ' text.
@@ -69,7 +69,7 @@ Namespace normeTix
                     ' Reset before the keyword script runs.
                     _isClosing = False
                     RunBrowserScript(_browser, ConcatThreeStrings(ResolveFromIndex(36366), TrimText(_lines(lineIndex)), ResolveFromIndex(36458)))
-                    Pause(ParseInt(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
+                    Pause(ParseInt(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(36008), ResolveFromIndex(36022), AppSettings.BindingOptions.ConfigFilePath)))
 
                     result = Nothing
                     retry = 0

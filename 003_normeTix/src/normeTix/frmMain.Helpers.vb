@@ -66,7 +66,7 @@ Namespace normeTix
         Friend Function GetTxtExportButton(ByVal f As frmMain) As Button
             Return f.btnExpTxt
         End Function
-        Friend Function GetExportButton2(ByVal f As frmMain) As Button
+        Friend Function GetExportButton(ByVal f As frmMain) As Button
             Return f.btnExp
         End Function
         Friend Function GetRankList(ByVal f As frmMain) As ListView
@@ -96,40 +96,40 @@ Namespace normeTix
         Friend Function GetCheckBackTimerObject(ByVal f As frmMain) As Timer
             Return f.tmrStatus
         End Function
-        Friend Function InvokeFormAction1(ByVal f As frmMain) As Timer
+        Friend Function GetCountTimer(ByVal f As frmMain) As Timer
             Return f.tmrCount
         End Function
-        Friend Function InvokeFormAction2(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader2(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader2
         End Function
-        Friend Function InvokeFormAction3(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader3(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader3
         End Function
-        Friend Function InvokeFormAction4(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader4(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader4
         End Function
-        Friend Function InvokeFormAction5(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader5(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader5
         End Function
-        Friend Function InvokeFormAction6(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader6(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader6
         End Function
-        Friend Function InvokeFormAction7(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader7(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader7
         End Function
-        Friend Function InvokeFormAction8(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader8(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader8
         End Function
-        Friend Function InvokeFormAction9(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader9(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader9
         End Function
-        Friend Function InvokeFormAction10(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader10(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader10
         End Function
-        Friend Function InvokeFormAction11(ByVal f As frmMain) As ColumnHeader
+        Friend Function GetColumnHeader11(ByVal f As frmMain) As ColumnHeader
             Return f.ColumnHeader11
         End Function
-        Friend Function GetDgwHolder() As My.MyProject.MyForms
+        Friend Function GetForms() As My.MyProject.MyForms
             Return My.Forms
         End Function
         Friend Function GetFrmSet(ByVal holder As My.MyProject.MyForms) As frmSet
@@ -445,16 +445,13 @@ Namespace normeTix
 #End Region
 
 #Region "Configuration, registry and crypto"
-        Friend Function ExecuteQuery4(ByVal section As String, ByVal key As String, ByVal defaultValue As String, ByVal path As String) As String
+        Friend Function ReadIni(ByVal section As String, ByVal key As String, ByVal defaultValue As String, ByVal path As String) As String
             Return IniFileInterop.IniFileNative.ReadIniValue(section, key, defaultValue, path)
         End Function
-        Friend Sub ExecuteLong4(ByVal section As String, ByVal key As String, ByVal value As String, ByVal path As String)
-            IniFileInterop.IniFileNative.WriteIni(section, key, value, path)
-        End Sub
-        Friend Function InvokeExternal(ByVal section As String, ByVal key As String, ByVal defaultValue As String) As String
+        Friend Function ReadRegistryValue(ByVal section As String, ByVal key As String, ByVal defaultValue As String) As String
             Return RegistryAccess.RegistryValueReader.ReadRegistryValue(section, key, defaultValue)
         End Function
-        Friend Sub DelegateToExternalCall(ByVal section As String, ByVal key As String, ByVal value As String)
+        Friend Sub WriteRegistryValue(ByVal section As String, ByVal key As String, ByVal value As String)
             RegistryAccess.RegistryValueReader.WriteRegistryValue(section, key, value)
         End Sub
         Friend Function DecryptText(ByVal text As String) As String
@@ -497,7 +494,7 @@ Namespace normeTix
             File.Delete(path)
         End Sub
         ''' <summary>Creates the folder that holds path.</summary>
-        Friend Sub InvokeHelper(ByVal path As String, ByVal create As Boolean)
+        Friend Sub CreateParentFolder(ByVal path As String, ByVal create As Boolean)
             Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
         End Sub
         Friend Shared Function ReadStreamToEnd(ByVal reader As StreamReader) As String
@@ -542,12 +539,6 @@ Namespace normeTix
         Friend Sub ReleaseComObjectRef(ByVal value As Object)
             If value IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(value) Then Runtime.InteropServices.Marshal.ReleaseComObject(value)
         End Sub
-        Friend Function DelegateToHelper(ByVal url As String, ByVal body As String) As String
-            Return DownloadString(url, body)
-        End Function
-        Friend Function ConvertWithHelper(ByVal url As String) As String
-            Return DownloadText(url)
-        End Function
         ''' <summary>The host of url ("" when url is not an absolute URL).</summary>
         Friend Function GetDomain(ByVal unused As String, ByVal url As String, ByVal engine As String) As String
             Dim parsed As Uri = Nothing
@@ -610,7 +601,7 @@ Namespace normeTix
         Friend Function StartProcess(ByVal fileName As String) As Process
             Return Process.Start(fileName)
         End Function
-        Friend Function StartProcess2(ByVal info As ProcessStartInfo) As Process
+        Friend Function StartProcess(ByVal info As ProcessStartInfo) As Process
             Return Process.Start(info)
         End Function
         Friend Sub SetProcessFileName(ByVal info As ProcessStartInfo, ByVal fileName As String)
@@ -671,11 +662,11 @@ Namespace normeTix
             Return VerifyLogin()
         End Function
 
-        Friend Function GetRankTitle(ByVal key As String, ByVal sub6 As String, ByVal searchType As String) As String
+        Friend Function GetRankTitle(ByVal key As String, ByVal link As String, ByVal searchType As String) As String
             Return key
         End Function
-        Friend Function FindRankIndex(ByVal key As String, ByVal sub6 As String, ByVal searchType As String) As Integer
-            Return FindRankRow(GetRankTitle(key, sub6, searchType))
+        Friend Function FindRankIndex(ByVal key As String, ByVal link As String, ByVal searchType As String) As Integer
+            Return FindRankRow(GetRankTitle(key, link, searchType))
         End Function
 
         ''' <summary>The summary row whose subitem 1 is title, else -1.</summary>
@@ -694,7 +685,7 @@ Namespace normeTix
         Friend Sub StopBrowser(ByVal browser As Ellenor.ChromeWebBrowser)
             browser.Stop()
         End Sub
-        Friend Function GetPageSource2(ByVal browser As Ellenor.ChromeWebBrowser) As String
+        Friend Function GetPageSource(ByVal browser As Ellenor.ChromeWebBrowser) As String
             Return browser.GetPageSource()
         End Function
         Friend Sub RunBrowserScript(ByVal browser As Ellenor.ChromeWebBrowser, ByVal script As String)

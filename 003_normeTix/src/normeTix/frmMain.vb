@@ -34,7 +34,7 @@ Partial Public Class frmMain
         SetTimerEnabled(GetCheckBackTimerObject(Me), False)
         Dim psi As New ProcessStartInfo()
         SetProcessFileName(psi, ConcatStrings(GetStartupPath(), ResolveFromIndex(2374)))
-        Dim pro As Process = StartProcess2(psi)
+        Dim pro As Process = StartProcess(psi)
     End Sub
 
     ''' <summary>
@@ -43,14 +43,14 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub OnFormInvalidated(a As Object, b As InvalidateEventArgs) Handles Me.Invalidated
         RemoveHandler Me.Invalidated, AddressOf OnFormInvalidated
-        SetComboBoxText(GetSearchComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2410), ResolveFromIndex(2422), AppSettings.BindingOptions.ConfigFilePath))
-        SetComboBoxText(GetDeviceComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2430), ResolveFromIndex(2442), AppSettings.BindingOptions.ConfigFilePath))
+        SetComboBoxText(GetSearchComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2410), ResolveFromIndex(2422), AppSettings.BindingOptions.ConfigFilePath))
+        SetComboBoxText(GetDeviceComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2430), ResolveFromIndex(2442), AppSettings.BindingOptions.ConfigFilePath))
         ' This runs between the device and product reads, so it sees the restored search and
         ' device text.
         RunWorkflow()
-        SetComboBoxText(GetProComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2454), ResolveFromIndex(2462), AppSettings.BindingOptions.ConfigFilePath))
-        SetComboBoxText(GetCityComboBox(Me), ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2470), "", AppSettings.BindingOptions.ConfigFilePath))
-        SetTextBoxText(GetFromTextBox(Me), TrimText(ExecuteQuery4(ResolveFromIndex(1164), ResolveFromIndex(2478), ResolveFromIndex(1530), AppSettings.BindingOptions.ConfigFilePath)))
+        SetComboBoxText(GetProComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2454), ResolveFromIndex(2462), AppSettings.BindingOptions.ConfigFilePath))
+        SetComboBoxText(GetCityComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2470), "", AppSettings.BindingOptions.ConfigFilePath))
+        SetTextBoxText(GetFromTextBox(Me), TrimText(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2478), ResolveFromIndex(1530), AppSettings.BindingOptions.ConfigFilePath)))
     End Sub
 End Class
 End Namespace

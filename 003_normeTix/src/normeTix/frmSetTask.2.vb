@@ -87,7 +87,7 @@ Partial Public Class frmSetTask
             Next
         End If
         ' An empty list saves an empty string.
-        InvokeHelperSet(GetResourceString(44694), GetResourceString(44780), taskText)
+        WriteRegistryValue(GetResourceString(44694), GetResourceString(44780), taskText)
 
     End Sub
 

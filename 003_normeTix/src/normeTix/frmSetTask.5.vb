@@ -29,10 +29,10 @@ Partial Public Class frmSetTask
     End Sub
 
     Private Sub ShowTaskStatus(sender As Object, e As EventArgs) Handles txtFrom.TextChanged
-        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
+        WriteRegistryValue(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
     Private Sub ShowTaskInfo(sender As Object, e As EventArgs) Handles txtTo.TextChanged
-        InvokeHelperSet(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
+        WriteRegistryValue(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
     Private Sub RebuildRankList(sender As Object, e As EventArgs) Handles btnAdd.Click
         ' VB's And binds tighter than Or, so this means: any choice is blank, or cities exist but
@@ -159,7 +159,7 @@ Partial Public Class frmSetTask
     End Sub
     Private Sub SaveRunIndex(sender As Object, e As EventArgs) Handles txtJg.TextChanged
         ' The text is trimmed before saving, so surrounding spaces are never stored.
-        CompareValues(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtJg.Text), AppSettings.BindingOptions.ConfigFilePath)
+        WriteIni(GetResourceString(1164), GetResourceString(45082), Trim(Me.txtJg.Text), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
 End Class

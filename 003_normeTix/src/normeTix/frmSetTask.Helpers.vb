@@ -47,15 +47,15 @@ Namespace normeTix
             Application.DoEvents()
         End Sub
 
-        Private Shared Function InvokeLateGetMember(ByVal section As Object, ByVal key As Object, ByVal defaultValue As Object) As String
+        Private Shared Function ReadRegistryValue(ByVal section As Object, ByVal key As Object, ByVal defaultValue As Object) As String
             Return RegistryAccess.RegistryValueReader.ReadRegistryValue(section, key, defaultValue)
         End Function
 
-        Private Shared Sub InvokeHelperSet(ByVal section As Object, ByVal key As Object, ByVal value As Object)
+        Private Shared Sub WriteRegistryValue(ByVal section As Object, ByVal key As Object, ByVal value As Object)
             RegistryAccess.RegistryValueReader.WriteRegistryValue(section, key, value)
         End Sub
 
-        Private Shared Function InvokeHelperMethod(ByVal section As String, ByVal key As String, ByVal defaultValue As String, ByVal path As String) As String
+        Private Shared Function ReadIni(ByVal section As String, ByVal key As String, ByVal defaultValue As String, ByVal path As String) As String
             Return IniFileInterop.IniFileNative.ReadIni(section, key, defaultValue, path)
         End Function
 

@@ -14,17 +14,17 @@ Namespace normeTix
         Private Sub HandleInvalidated(sender As System.Object, e As System.Windows.Forms.InvalidateEventArgs) Handles Me.Invalidated
             ' Read once, when the window opens, so a later repaint does not overwrite the boxes.
             RemoveHandler Me.Invalidated, AddressOf HandleInvalidated
-            Dim str As String = InvokeLateGetMember(GetResourceString(44830), GetResourceString(44922), GetResourceString(44938))
+            Dim str As String = ReadRegistryValue(GetResourceString(44830), GetResourceString(44922), GetResourceString(44938))
             Dim t() As String = Split(str, GetResourceString(44948))
 
             ' The stored value must contain the separator, or t(1) throws.
             txtFrom.Text = t(0)
             txtTo.Text = t(1)
-            txtJg.Text = InvokeHelperMethod(GetResourceString(1164), GetResourceString(45082), GetResourceString(45094), AppSettings.BindingOptions.ConfigFilePath)
+            txtJg.Text = ReadIni(GetResourceString(1164), GetResourceString(45082), GetResourceString(45094), AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
         Private Sub HandleFormLoad(sender As System.Object, e As System.EventArgs) Handles Me.Load
-            Dim str As String = InvokeLateGetMember(GetResourceString(44694), GetResourceString(44780), "")
+            Dim str As String = ReadRegistryValue(GetResourceString(44694), GetResourceString(44780), "")
 
             ' Splitting an empty string gives one empty field, and columns(1) would then throw. An
             ' empty setting therefore means no tasks.
@@ -46,7 +46,7 @@ Namespace normeTix
                 Next
             End If
 
-            Dim kwTypes As String = InvokeLateGetMember(GetResourceString(41728), GetResourceString(41798), "")
+            Dim kwTypes As String = ReadRegistryValue(GetResourceString(41728), GetResourceString(41798), "")
 
             Dim hasTypes As Boolean = (kwTypes <> "")
 
@@ -55,14 +55,14 @@ Namespace normeTix
                 Exit Sub
             End If
 
-            Dim t2() As String = Split(kwTypes, GetResourceString(3940))
+            Dim types() As String = Split(kwTypes, GetResourceString(3940))
 
-            For i As Integer = 0 To t2.Length - 1
+            For i As Integer = 0 To types.Length - 1
                 Application.DoEvents()
-                cmbKwType.Items.Add(t2(i))
+                cmbKwType.Items.Add(types(i))
             Next
 
-            Dim page As String = InvokeHelperMethod(GetResourceString(1164), GetResourceString(41810), "", AppSettings.BindingOptions.ConfigFilePath)
+            Dim page As String = ReadIni(GetResourceString(1164), GetResourceString(41810), "", AppSettings.BindingOptions.ConfigFilePath)
 
             If page <> "" Then
                 cmbKwType.Text = page
