@@ -32,11 +32,11 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnMainFormLoad(ByVal a As Object, ByVal b As EventArgs) Handles txtFrom.TextChanged
+    Private Sub txtFrom_TextChanged(ByVal a As Object, ByVal b As EventArgs) Handles txtFrom.TextChanged
         WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2478), TrimText(GetTextBoxText(GetFromTextBox(Me))), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
-    Private Sub SaveRankings(ByVal a As Object, ByVal b As System.EventArgs) Handles btnClearResult.Click
+    Private Sub btnClearResult_Click(ByVal a As Object, ByVal b As System.EventArgs) Handles btnClearResult.Click
         Dim sw As System.IO.StreamWriter
         Dim writer As System.IO.StreamWriter
         ' When _isBusy is set, the confirmation is skipped and everything is cleared without
@@ -60,7 +60,7 @@ Partial Public Class frmMain
         SetTextBoxText(GetNoRankTextBox(Me), "")
     End Sub
 
-    Private Sub RunSafely(ByVal a As Object, ByVal b As System.EventArgs) Handles btnExp.Click
+    Private Sub btnExp_Click(ByVal a As Object, ByVal b As System.EventArgs) Handles btnExp.Click
         Try
             GenerateReport()
         Catch ex As Exception

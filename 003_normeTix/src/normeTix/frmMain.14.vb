@@ -119,7 +119,7 @@ Partial Public Class frmMain
             ' so no sign-in is attempted.
             If InStr(message, ResolveFromIndex(42052)) > 0 Then
                 MsgBox(ResolveFromIndex(42140), vbOKOnly, ResolveFromIndex(34594))
-                OnStartButtonClick(Nothing, Nothing)
+                btnChromeBug_Click(Nothing, Nothing)
             End If
 
             If InStr(message, ResolveFromIndex(42236)) > 0 Then
@@ -235,7 +235,7 @@ Partial Public Class frmMain
 
             If InStr(message, ResolveFromIndex(42052)) > 0 Then
                 MsgBox(ResolveFromIndex(42140), vbOKOnly, ResolveFromIndex(34594))
-                OnStartButtonClick(Nothing, Nothing)
+                btnChromeBug_Click(Nothing, Nothing)
             End If
 
             If InStr(message, ResolveFromIndex(42236)) > 0 Then

@@ -5,7 +5,7 @@ Namespace normeTix
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub RunWorkflow()
+    Private Sub LoadProvinces()
         Dim searchText As String = Nothing
         ' Both region lists are emptied and enabled before the engine is checked, so every path,
         ' including an unrecognised engine, leaves them empty and enabled with no stale entries

@@ -14,12 +14,12 @@ Namespace normeTix
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub RunWorkflow(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSearch.SelectedIndexChanged
+    Private Sub cmbSearch_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSearch.SelectedIndexChanged
         ' The chosen engine is saved first, before the refresh below and the column changes.
         WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2410), GetComboText(GetSearchComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
-        RunWorkflow()
+        LoadProvinces()
         SetTimerEnabled(GetCountTimer(Me), True)
-        ' This engine only gets device ResolveFromIndex(2442); ValidateAndNotify enforces the same
+        ' This engine only gets device ResolveFromIndex(2442); cmbDevice_SelectedIndexChanged enforces the same
         ' pairing when the device is changed.
         If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2550), False) = 0 Then
             SetComboBoxText(GetDeviceComboBox(Me), ResolveFromIndex(2442))
@@ -73,7 +73,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ResetDisplay(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrCount.Tick
+    Private Sub tmrCount_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrCount.Tick
         SetTimerEnabled(GetCountTimer(Me), False)
         RunRankCheck()
     End Sub
@@ -107,11 +107,11 @@ Partial Public Class frmMain
         End Try
     End Function
 
-    Private Sub ApplyCurrentSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInterval.Click
+    Private Sub mnuInterval_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInterval.Click
         ShowControl(GetFrmSet(GetForms()))
     End Sub
 
-    Private Sub ValidateAndNotify(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDevice.SelectedIndexChanged
+    Private Sub cmbDevice_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDevice.SelectedIndexChanged
         If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2550), False) = 0 Then
             If CompareStrings(GetComboText(GetDeviceComboBox(Me)), ResolveFromIndex(34288), False) = 0 Then
                 ShowMessage(ResolveFromIndex(43546), MsgBoxStyle.OkOnly, ResolveFromIndex(500))
@@ -123,11 +123,11 @@ Partial Public Class frmMain
         WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2430), GetComboText(GetDeviceComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
     End Sub
 
-    Private Sub RefreshList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPromo.Click
+    Private Sub mnuPromo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPromo.Click
         ShowControl(GetFrmSetUserPw(GetForms()))
     End Sub
 
-    Private Sub ReloadList(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetUser.Click
+    Private Sub btnSetUser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetUser.Click
         ShowControl(GetFrmSetUserPw(GetForms()))
     End Sub
 

@@ -113,7 +113,7 @@ Namespace normeTix
         End Sub
 
 
-        Private Sub ImportRecords(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeMac.Click
+        Private Sub btnChangeMac_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeMac.Click
 
             Dim limitReached As Boolean
 
@@ -196,7 +196,7 @@ Namespace normeTix
         End Function
 
 
-        Private Sub PrintRankings(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNoRank.TextChanged
+        Private Sub txtNoRank_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNoRank.TextChanged
 
             ListViewExporter.WriteTextFile(GetStartupPath() & ResolveFromIndex(43946), GetTextBoxText(GetNoRankTextBox(Me)), False, 1)
         End Sub

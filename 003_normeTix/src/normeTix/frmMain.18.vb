@@ -10,7 +10,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub ScanEntries(sender As Object, e As EventArgs) Handles btnSplit.Click
+    Private Sub btnSplit_Click(sender As Object, e As EventArgs) Handles btnSplit.Click
         Dim words() As String
         Dim result As String
         Dim i As Integer
@@ -49,7 +49,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub CopyResultToClipboard(sender As Object, e As EventArgs) Handles btnSetTask.Click
+    Private Sub btnSetTask_Click(sender As Object, e As EventArgs) Handles btnSetTask.Click
         frmSetTask.Show()
     End Sub
 
@@ -59,7 +59,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub UpdateRankings(sender As Object, e As EventArgs) Handles btnStartMulti.Click
+    Private Sub btnStartMulti_Click(sender As Object, e As EventArgs) Handles btnStartMulti.Click
         Dim taskText As String
         Dim tasks() As String
         Dim rangeText As String
@@ -115,19 +115,19 @@ Partial Public Class frmMain
             Return
         End If
 
-        ' ParseRankLine returns Object, which is converted to Boolean for And; a True result
-        ' diverts to RunWorkflow instead of running the batch.
-        If ParseRankLine("") And Not _isRunning Then
+        ' TaskRangeHasEngine returns Object, which is converted to Boolean for And; a True result
+        ' diverts to cmbSearch_SelectedIndexChanged instead of running the batch.
+        If TaskRangeHasEngine("") And Not _isRunning Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
             cmbSearch.Text = ""
-            RunWorkflow(Nothing, Nothing)
+            cmbSearch_SelectedIndexChanged(Nothing, Nothing)
             Return
         End If
 
-        If ParseRankLine("") And Not _isCounting Then
+        If TaskRangeHasEngine("") And Not _isCounting Then
             MsgBox("", MsgBoxStyle.OkOnly, "")
             cmbSearch.Text = ""
-            RunWorkflow(Nothing, Nothing)
+            cmbSearch_SelectedIndexChanged(Nothing, Nothing)
             Return
         End If
 
@@ -151,7 +151,7 @@ Partial Public Class frmMain
             cmbPro.Text = fields(4)
             cmbCity.Text = Trim(Replace(fields(5), ResolveFromIndex(45072), "", 1, -1, CompareMethod.Binary))
             txtFrom.Text = ""
-            SaveRankings(Nothing, Nothing)
+            btnClearResult_Click(Nothing, Nothing)
             ' DoEvents inside the called steps lets the stop click clear _isBusy, so the flag is
             ' checked after each step.
             If Not _isBusy Then
@@ -176,7 +176,7 @@ Partial Public Class frmMain
                 Application.DoEvents()
             Loop
 
-            RunSafely(Nothing, Nothing)
+            btnExp_Click(Nothing, Nothing)
             ' No wait follows the last task in the range.
             If i < endNo - 1 Then
                 interval = CInt(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(45082), "", AppSettings.BindingOptions.ConfigFilePath))
@@ -204,7 +204,7 @@ Partial Public Class frmMain
     ''' <param name="keyword"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function ParseRankLine(ByVal keyword As String) As Object
+    Private Function TaskRangeHasEngine(ByVal keyword As String) As Object
         Dim rangeText As String
         Dim range() As String
         Dim startNo As Integer

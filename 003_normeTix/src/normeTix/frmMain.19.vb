@@ -18,16 +18,16 @@ Partial Class frmMain
 
     'Windows 窗体设计器所必需的
 
-    Private Sub NavigateToStartPage(ByVal a As Object, ByVal b As System.EventArgs) Handles mnuBrowser.Click
+    Private Sub mnuBrowser_Click(ByVal a As Object, ByVal b As System.EventArgs) Handles mnuBrowser.Click
         ' The arguments are ignored, so callers pass Nothing.
         ShowControl(GetFrmChrome(GetForms()))
     End Sub
 
-    Private Sub OnStartButtonClick(ByVal a As Object, ByVal b As System.EventArgs) Handles btnChromeBug.Click
-        NavigateToStartPage(Nothing, Nothing)
+    Private Sub btnChromeBug_Click(ByVal a As Object, ByVal b As System.EventArgs) Handles btnChromeBug.Click
+        mnuBrowser_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub SaveSessionData(ByVal a As Object, ByVal b As System.EventArgs) Handles cmbKwType.SelectedIndexChanged
+    Private Sub cmbKwType_SelectedIndexChanged(ByVal a As Object, ByVal b As System.EventArgs) Handles cmbKwType.SelectedIndexChanged
         Dim hasKwType As Boolean
         Dim filePath As String
         Dim fileMissing As Boolean
@@ -49,7 +49,7 @@ Partial Class frmMain
         SetGroupBoxText(GetGroupBox1(Me), ConcatStrings(ResolveFromIndex(45228), GetComboText(GetKwTypeComboBox(Me))))
     End Sub
 
-    Private Sub ProcessRecords(ByVal a As Object, ByVal b As System.EventArgs) Handles btnAdd.Click
+    Private Sub btnAdd_Click(ByVal a As Object, ByVal b As System.EventArgs) Handles btnAdd.Click
         Dim kwType As String
         Dim hasInput As Boolean
         Dim index As Integer
@@ -95,7 +95,7 @@ Partial Class frmMain
         SetComboBoxText(GetKwTypeComboBox(Me), kwType)
     End Sub
 
-    Private Sub PromptAndProcess(ByVal a As Object, ByVal b As System.EventArgs) Handles btnDel.Click
+    Private Sub btnDel_Click(ByVal a As Object, ByVal b As System.EventArgs) Handles btnDel.Click
         Dim isEmpty As Boolean
         Dim isLastItem As Boolean
         Dim confirmed As Boolean
@@ -187,8 +187,8 @@ Partial Class frmMain
         SetControlHeight(_browser, 568)
         SetControlAnchor(_browser, AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right)
         SetParentControl(_browser, GetBaiduBackPage(Me))
-        ' The keyword groups that ProcessRecords and PromptAndProcess store are listed again, and
-        ' the group last chosen (SaveSessionData) is selected, as frmSetTask does.
+        ' The keyword groups that btnAdd_Click and btnDel_Click store are listed again, and
+        ' the group last chosen (cmbKwType_SelectedIndexChanged) is selected, as frmSetTask does.
         For Each kwType As String In Split(ReadRegistryValue(ResolveFromIndex(41728), ResolveFromIndex(41798), ""), ResolveFromIndex(3940))
             If kwType <> "" Then AddComboItem(GetComboItems(GetKwTypeComboBox(Me)), kwType)
         Next

@@ -5,7 +5,7 @@ Namespace normeTix
     Partial Public Class frmMain
         Inherits Form
 
-        Private Sub OnFormShown(ByVal sender As Object, ByVal e As EventArgs) Handles cmbCity.SelectedIndexChanged
+        Private Sub cmbCity_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbCity.SelectedIndexChanged
             WriteIni(ResolveFromIndex(1164), ResolveFromIndex(2470), GetCityComboBox(Me).Text, AppSettings.BindingOptions.ConfigFilePath)
         End Sub
 
@@ -101,7 +101,7 @@ Namespace normeTix
             Me.TopMost = False
         End Sub
 
-        Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles txtKw.TextChanged
+        Private Sub txtKw_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtKw.TextChanged
             ' The keyword box is saved to a file named from the category, then its lines are
             ' cached and counted.
             If GetKwTypeComboBox(Me).Text <> "" Then
@@ -110,11 +110,11 @@ Namespace normeTix
                 GetKwCountLabel(Me).Text = ResolveFromIndex(34208) & _lines.Length
             Else
                 MsgBox(ResolveFromIndex(34226), MsgBoxStyle.OkOnly, ResolveFromIndex(500))
-                ProcessRecords(Nothing, Nothing)
+                btnAdd_Click(Nothing, Nothing)
             End If
         End Sub
 
-        Private Sub OnExitRequested(ByVal sender As Object, ByVal e As EventArgs) Handles btnClearKw.Click
+        Private Sub btnClearKw_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClearKw.Click
             If MsgBox(ResolveFromIndex(34252), MsgBoxStyle.YesNo, ResolveFromIndex(500)) = MsgBoxResult.Yes Then
                 GetKwTextBox(Me).Clear()
             End If

@@ -47,7 +47,7 @@ Partial Public Class frmMain
         SetComboBoxText(GetDeviceComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2430), ResolveFromIndex(2442), AppSettings.BindingOptions.ConfigFilePath))
         ' This runs between the device and product reads, so it sees the restored search and
         ' device text.
-        RunWorkflow()
+        LoadProvinces()
         SetComboBoxText(GetProComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2454), ResolveFromIndex(2462), AppSettings.BindingOptions.ConfigFilePath))
         SetComboBoxText(GetCityComboBox(Me), ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2470), "", AppSettings.BindingOptions.ConfigFilePath))
         SetTextBoxText(GetFromTextBox(Me), TrimText(ReadIni(ResolveFromIndex(1164), ResolveFromIndex(2478), ResolveFromIndex(1530), AppSettings.BindingOptions.ConfigFilePath)))

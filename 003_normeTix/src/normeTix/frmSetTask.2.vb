@@ -17,7 +17,7 @@ Imports OpenQA.Selenium.Html5
 Namespace normeTix
 Partial Public Class frmSetTask
 
-    Private Sub RefreshTaskItems(ByVal mylistView As ListView)
+    Private Sub MoveSelectedDown(ByVal mylistView As ListView)
         Dim mySelectedItem As Integer
         Dim mySelectedAtSubitem As Integer
         If mylistView.SelectedItems.Count = 0 Then   'If no item is selected, Exit Sub
@@ -48,13 +48,13 @@ Partial Public Class frmSetTask
 
     End Sub
 
-    Private Sub HandleTaskListLoad(ByVal sender As Object, ByVal e As EventArgs) Handles btnDown.Click
-        RefreshTaskItems(lstTask)
+    Private Sub btnDown_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDown.Click
+        MoveSelectedDown(lstTask)
         RenumberItems()
     End Sub
 
-    Private Sub HandleTaskListChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnUp.Click
-        RemoveCheckedItems(lstTask)
+    Private Sub btnUp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnUp.Click
+        MoveSelectedUp(lstTask)
         RenumberItems()
     End Sub
 
@@ -91,8 +91,8 @@ Partial Public Class frmSetTask
 
     End Sub
 
-    Private Sub HandleSaveClick(ByVal sender As Object, ByVal e As EventArgs) Handles cmbSearch.SelectedIndexChanged
-        RunTaskStateMachine()
+    Private Sub cmbSearch_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbSearch.SelectedIndexChanged
+        LoadProvinces()
         If cmbSearch.Text = GetResourceString(2550) Then
             cmbDevice.Text = GetResourceString(2442)
         End If

@@ -6,7 +6,7 @@ Partial Public Class frmSetTask
     ''' Clears the city list and refills the province combo for the current search source. Each call
     ''' starts from an empty province list, so calling it again adds no duplicates.
     ''' </summary>
-    Private Sub RunTaskStateMachine()
+    Private Sub LoadProvinces()
         '清空省份
         ClearComboItems(GetComboItems(GetCmbPro(Me)))
 

@@ -3,7 +3,7 @@ Namespace normeTix
         Inherits Form
 
         '按省份加载城市列表
-        Private Sub ImportTasks(sender As Object, e As EventArgs) Handles cmbPro.SelectedIndexChanged
+        Private Sub cmbPro_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbPro.SelectedIndexChanged
             ' Each call rebuilds the city list from nothing, using a new table. Before unbinding,
             ' every entry is deselected one by one. DoEvents runs between items, so queued window
             ' messages, including other user input on this form, are handled inside the loop. Keep

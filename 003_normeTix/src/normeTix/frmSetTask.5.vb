@@ -28,13 +28,13 @@ Partial Public Class frmSetTask
         End Select
     End Sub
 
-    Private Sub ShowTaskStatus(sender As Object, e As EventArgs) Handles txtFrom.TextChanged
+    Private Sub txtFrom_TextChanged(sender As Object, e As EventArgs) Handles txtFrom.TextChanged
         WriteRegistryValue(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
-    Private Sub ShowTaskInfo(sender As Object, e As EventArgs) Handles txtTo.TextChanged
+    Private Sub txtTo_TextChanged(sender As Object, e As EventArgs) Handles txtTo.TextChanged
         WriteRegistryValue(GetResourceString(44830), GetResourceString(44922), Me.txtFrom.Text & GetResourceString(44948) & Me.txtTo.Text)
     End Sub
-    Private Sub RebuildRankList(sender As Object, e As EventArgs) Handles btnAdd.Click
+    Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         ' VB's And binds tighter than Or, so this means: any choice is blank, or cities exist but
         ' none is checked. Or and And do not short-circuit, so CountMatchingRows always runs.
         Dim isEmpty As Boolean = Me.cmbDevice.Text = "" Or Me.cmbSearch.Text = "" Or Me.cmbPro.Text = "" Or Me.cmbCity.Items.Count > 0 And CountMatchingRows() = 0 Or Me.cmbKwType.Text = ""
@@ -86,7 +86,7 @@ Partial Public Class frmSetTask
         Return checkedCount
     End Function
 
-    Private Sub ConfirmDeleteRank(sender As Object, e As EventArgs) Handles btnClear.Click
+    Private Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
         Dim confirmed As Boolean = MsgBox(GetResourceString(59598), MsgBoxStyle.YesNo, GetResourceString(500)) = MsgBoxResult.Yes
         If Not confirmed Then
             Return
@@ -95,7 +95,7 @@ Partial Public Class frmSetTask
         UpdateTaskList()
     End Sub
 
-    Private Sub LoadRankItems(sender As Object, e As EventArgs) Handles btnDel.Click
+    Private Sub btnDel_Click(sender As Object, e As EventArgs) Handles btnDel.Click
         Dim count As Integer = Me.lstTask.SelectedItems.Count
         Dim hasSelection As Boolean = count > 0
         ' With no selection, the user gets a message and is never asked to confirm.

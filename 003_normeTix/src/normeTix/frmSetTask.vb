@@ -69,7 +69,7 @@ Namespace normeTix
             End If
         End Sub
 
-        Private Sub RemoveCheckedItems(lst As ListView)
+        Private Sub MoveSelectedUp(lst As ListView)
             Dim noSelection As Boolean = (lst.SelectedItems.Count = 0)
 
             If noSelection Then
