@@ -89,7 +89,7 @@ Namespace normeTix
                 ' Reading the window handles throws if the browser session is gone. The flag is
                 ' then reset and RunRankCheck is called. Each refusal unlocks the controls again.
                 Try
-                    Dim handle As String = CStr(GetWindowHandle(_primaryDriver))
+                    Dim handle As String = GetWindowHandle(_primaryDriver)
                     Dim windowHandles As ReadOnlyCollection(Of String) = _primaryDriver.WindowHandles
                 Catch ex As Exception
                     ShowMessage(ResolveFromIndex(34764), MsgBoxStyle.OkOnly, Nothing)
@@ -107,7 +107,7 @@ Namespace normeTix
                     Return
                 End If
                 Try
-                    Dim handle As String = CStr(GetWindowHandle(_secondaryDriver))
+                    Dim handle As String = GetWindowHandle(_secondaryDriver)
                     Dim windowHandles As ReadOnlyCollection(Of String) = _secondaryDriver.WindowHandles
                 Catch ex As Exception
                     ShowMessage(ResolveFromIndex(34832), MsgBoxStyle.OkOnly, Nothing)
@@ -119,7 +119,7 @@ Namespace normeTix
             End If
 
             If CompareStrings(GetComboText(GetDeviceComboBox(Me)), ResolveFromIndex(2442), False) = 0 Then
-                Dim engine As String = CStr(GetComboText(GetSearchComboBox(Me)))
+                Dim engine As String = GetComboText(GetSearchComboBox(Me))
                 If CompareStrings(engine, ResolveFromIndex(2422), False) = 0 Then
                     If Not ScrapeRankings() Then
                         ShowMessage(ResolveFromIndex(34862), MsgBoxStyle.OkOnly, Nothing)
@@ -150,7 +150,7 @@ Namespace normeTix
                     End If
                 End If
             Else
-                Dim engine As String = CStr(GetComboText(GetSearchComboBox(Me)))
+                Dim engine As String = GetComboText(GetSearchComboBox(Me))
                 If CompareStrings(engine, ResolveFromIndex(2422), False) = 0 Then
                     If Not ScrapeRankings() Then
                         ShowMessage(ResolveFromIndex(34862), MsgBoxStyle.OkOnly, Nothing)

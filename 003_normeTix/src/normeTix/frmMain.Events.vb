@@ -16,7 +16,7 @@ Namespace normeTix
                 Dim listener As New NewPageListener(AddressOf NavigateBrowser)
                 Me.Invoke(listener, New Object() {GetNewUrl(e), GetRequest(e)})
             Else
-                NavigateBrowser(CStr(GetNewUrl(e)), GetRequest(e))
+                NavigateBrowser(GetNewUrl(e), GetRequest(e))
             End If
         End Sub
 

@@ -63,7 +63,7 @@ Namespace normeTix
                 WriteLineToWriter(secondWriter, content)
                 CloseWriter(secondWriter)
 
-                GenerateRankingReport(CStr(GetComboText(GetSearchComboBox(Me))))
+                GenerateRankingReport(GetComboText(GetSearchComboBox(Me)))
 
                 listWriter = New StreamWriter(CStr(exportPath & ResolveFromIndex(43566)), False, GetDefaultEncoding())
 

@@ -190,7 +190,7 @@ Partial Public Class frmMain
 
             ' An empty result falls back to the application folder. The same suffix is appended in
             ' both cases.
-            Dim folder As String = CStr(ReadRegistryValue(ResolveFromIndex(40290), ResolveFromIndex(40374), ""))
+            Dim folder As String = ReadRegistryValue(ResolveFromIndex(40290), ResolveFromIndex(40374), "")
             If folder = "" Then
                 folder = Application.StartupPath & ResolveFromIndex(40384)
             Else

@@ -37,7 +37,7 @@ Partial Class frmMain
             Return
         End If
         WriteIni(ResolveFromIndex(1164), ResolveFromIndex(41810), GetComboText(GetKwTypeComboBox(Me)), AppSettings.BindingOptions.ConfigFilePath)
-        filePath = CStr(ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), GetComboText(GetKwTypeComboBox(Me)), ResolveFromIndex(34196)))
+        filePath = ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), GetComboText(GetKwTypeComboBox(Me)), ResolveFromIndex(34196))
         ' A missing group file is created with starting text, so the read below always finds a
         ' file.
         fileMissing = Not FileExists(filePath)
@@ -61,7 +61,7 @@ Partial Class frmMain
         ' Prompts again until the name matches no existing item. Empty input cancels without
         ' adding anything.
         Do
-            kwType = CStr(TrimText(ShowInputBox(ResolveFromIndex(45242), ResolveFromIndex(45264), "", -1, -1)))
+            kwType = TrimText(ShowInputBox(ResolveFromIndex(45242), ResolveFromIndex(45264), "", -1, -1))
             hasInput = CompareStrings(kwType, "", False) <> 0
             If Not hasInput Then
                 Return
@@ -86,7 +86,7 @@ Partial Class frmMain
             upper = GetComboItemCount(GetComboItems(GetKwTypeComboBox(Me))) - 1
             For index = 1 To upper
                 ProcessEvents()
-                allText = CStr(ConcatThreeStrings(allText, ResolveFromIndex(3940), GetComboBoxItem(GetComboItems(GetKwTypeComboBox(Me)), index).ToString()))
+                allText = ConcatThreeStrings(allText, ResolveFromIndex(3940), GetComboBoxItem(GetComboItems(GetKwTypeComboBox(Me)), index).ToString())
             Next
         End If
         WriteRegistryValue(ResolveFromIndex(41728), ResolveFromIndex(41798), allText)
@@ -123,7 +123,7 @@ Partial Class frmMain
         If Not confirmed Then
             Return
         End If
-        kwType = CStr(GetComboText(GetKwTypeComboBox(Me)))
+        kwType = GetComboText(GetKwTypeComboBox(Me))
         ' The neighbour is taken before removal because removing shifts the later indexes down.
         ' With 3 groups and index 2 selected, 3 > 3 is false, so it wraps to item 0.
         hasNext = GetComboItemCount(GetComboItems(GetKwTypeComboBox(Me))) > GetComboSelectedIndex(GetKwTypeComboBox(Me)) + 1
@@ -142,13 +142,13 @@ Partial Class frmMain
             upper = GetComboItemCount(GetComboItems(GetKwTypeComboBox(Me))) - 1
             For index = 1 To upper
                 ProcessEvents()
-                allText = CStr(ConcatThreeStrings(allText, ResolveFromIndex(3940), GetComboBoxItem(GetComboItems(GetKwTypeComboBox(Me)), index).ToString()))
+                allText = ConcatThreeStrings(allText, ResolveFromIndex(3940), GetComboBoxItem(GetComboItems(GetKwTypeComboBox(Me)), index).ToString())
             Next
         End If
         ' The joined list is written out after removal, so the deleted name is no longer in it.
         WriteRegistryValue(ResolveFromIndex(41728), ResolveFromIndex(41798), allText)
         ' The path is built from the name captured before removal, not from the new selection.
-        filePath = CStr(ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), kwType, ResolveFromIndex(34196)))
+        filePath = ConcatFourStrings(GetStartupPath(), ResolveFromIndex(34184), kwType, ResolveFromIndex(34196))
         fileFound = FileExists(filePath)
         If fileFound Then
             ' A missing file is skipped, so deleting a group without a file still succeeds.
@@ -177,7 +177,7 @@ Partial Class frmMain
         settings = New Ellenor.CSharpBrowserSettings()
         SetBrowserScreenSize(_browser, 1027, 768)
         settings.UserAgent = CStr(ResolveFromIndex(45498))
-        settings.CachePath = CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(45756)))
+        settings.CachePath = ConcatStrings(GetStartupPath(), ResolveFromIndex(45756))
         settings.Locale = CStr(ResolveFromIndex(45770))
         AddBrowserNewWindowHandler(_browser, New Ellenor.NewWindowEventHandler(AddressOf OnNewWindowOpened))
         AddBrowserDocumentCompletedHandler(_browser, New System.EventHandler(AddressOf OnBrowserReady))

@@ -24,7 +24,7 @@ Partial Public Class frmMain
 
     Private Sub HandleKeyPressSuppress(ByVal a As Object, ByVal b As KeyPressEventArgs) Handles txtFrom.KeyPress
         ' ChrW(8) is Backspace, and it must stay allowed or typed digits could not be erased.
-        Dim isAllowed As Boolean = IsDigitChar(GetKeyChar(b)) Or GetKeyChar(b) = ChrW(8)
+        Dim isAllowed As Boolean = IsDigitChar(GetKeyChar(b)) Or GetKeyChar(b) = ControlChars.Back
         If Not isAllowed Then
             SetKeyHandled(b, True)
         Else
@@ -51,10 +51,10 @@ Partial Public Class frmMain
         ClearListItems(GetListItems(GetRankCount(Me)))
         ' Append is False, so the file is truncated. The empty WriteLine leaves one line break,
         ' not a zero-byte file.
-        sw = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35768))), False, CType(GetDefaultEncoding(), Encoding))
+        sw = New StreamWriter(ConcatStrings(GetStartupPath(), ResolveFromIndex(35768)), False, GetDefaultEncoding())
         WriteLineToWriter(sw, "")
         sw.Close()
-        writer = New StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732))), False, CType(GetDefaultEncoding(), Encoding))
+        writer = New StreamWriter(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732)), False, GetDefaultEncoding())
         WriteLineToWriter(writer, "")
         writer.Close()
         SetTextBoxText(GetNoRankTextBox(Me), "")

@@ -18,7 +18,7 @@ Partial Public Class frmMain
         SetControlEnabled(GetCityComboBox(Me), True)
         ' The search engine picker's current text decides which province set is loaded. The match
         ' is on the exact text, not the selected index.
-        searchText = CStr(GetComboText(GetSearchComboBox(Me)))
+        searchText = GetComboText(GetSearchComboBox(Me))
 
         ' Each Case compares against text from ResolveFromIndex, and the first match wins. If two
         ' of these indices ever returned the same text, the later branch could never run.

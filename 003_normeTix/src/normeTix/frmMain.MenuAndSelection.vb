@@ -29,7 +29,7 @@ Partial Public Class frmMain
         If CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2422), False) <> 0 And CompareStrings(GetComboText(GetSearchComboBox(Me)), ResolveFromIndex(2506), False) <> 0 Then
             SetTimerEnabled(GetCheckBackTimerObject(Me), False)
         End If
-        Dim strSearch As String = CStr(GetComboText(GetSearchComboBox(Me)))
+        Dim strSearch As String = GetComboText(GetSearchComboBox(Me))
         If CompareStrings(strSearch, ResolveFromIndex(2422), False) = 0 OrElse CompareStrings(strSearch, ResolveFromIndex(2526), False) = 0 Then
             ' A width of 0 hides a column, so each engine block decides which result columns are
             ' visible. Engines 2422 and 2526 share one layout.
@@ -90,13 +90,13 @@ Partial Public Class frmMain
 
                 Select Case encodingType
                     Case 1
-                        Using reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetDefaultEncoding(), Encoding))
-                            Dim sc As String = CStr(ReadStreamToEnd(reader))
+                        Using reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), GetDefaultEncoding())
+                            Dim sc As String = ReadStreamToEnd(reader)
                             DownloadText = sc
                         End Using
                     Case 2
-                        Using utf8Reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), CType(GetUtf8Encoding(), Encoding))
-                            Dim utf8Text As String = CStr(ReadStreamToEnd(utf8Reader))
+                        Using utf8Reader As New StreamReader(CType(OpenReadUrl(Client, url), Stream), GetUtf8Encoding())
+                            Dim utf8Text As String = ReadStreamToEnd(utf8Reader)
                             DownloadText = utf8Text
                         End Using
                 End Select

@@ -204,7 +204,7 @@ Partial Public Class frmMain
                 ' The target is taken from the rebuilt title fragment. linkUrl and displayUrl
                 ' below are derived from it, so they must come after this line.
                 targetUrl = Replace(GetBetween(CStr(ResolveFromIndex(3628)) & textParts(0) & CStr(ResolveFromIndex(3078)), CStr(ResolveFromIndex(3706)), CStr(ResolveFromIndex(2590)), ""), CStr(ResolveFromIndex(3340)), CStr(ResolveFromIndex(3354)))
-                linkUrl = CStr(DownloadText(targetUrl))
+                linkUrl = DownloadText(targetUrl)
                 displayUrl = ExtractSection(linkUrl)
                 If descText Is Nothing Or descText = "" Then
                     descText = CStr(ResolveFromIndex(2634))

@@ -40,7 +40,7 @@ Namespace normeTix
                 ' 10.
                 SetItemText(GetStatusLabel(Me), ConcatFourStrings(ResolveFromIndex(35156), IntToText(lineIndex + 1), ResolveFromIndex(35170), IntToText(_lines.Length)))
 
-                pageSource = CStr(GetPageSource(_browser))
+                pageSource = GetPageSource(_browser)
                 ' FindSubstringIndex returns 0 when the text is absent, so a page lacking that
                 ' text halts the run. The window is restored and briefly made topmost so the
                 ' message is not hidden.
@@ -60,7 +60,7 @@ Namespace normeTix
                 Else
                     ' Uses the city box text when it is non-empty, otherwise the GetProComboBox
                     ' text.
-                    region = CStr(ToText(SelectIf(CompareStrings(GetComboText(GetCityComboBox(Me)), "", False) = 0, GetComboText(GetProComboBox(Me)), GetComboText(GetCityComboBox(Me)))))
+                    region = ToText(SelectIf(CompareStrings(GetComboText(GetCityComboBox(Me)), "", False) = 0, GetComboText(GetProComboBox(Me)), GetComboText(GetCityComboBox(Me))))
 
                     RunBrowserScript(_browser, ResolveFromIndex(36034))
                     RunBrowserScript(_browser, ConcatThreeStrings(ResolveFromIndex(36120), region, ResolveFromIndex(36152)))
@@ -80,7 +80,7 @@ Namespace normeTix
                         If AppSettings.BindingOptions.StopRequested Then Return
 
                         Try
-                            result = CStr(ToText(EvaluateBrowserScript(_browser, ResolveFromIndex(36918))))
+                            result = ToText(EvaluateBrowserScript(_browser, ResolveFromIndex(36918)))
                         Catch ex As Exception
                         End Try
 
@@ -145,7 +145,7 @@ Namespace normeTix
                                     ' Adds the end marker back around the piece, the same text
                                     ' that was counted and used to end the extraction, so the
                                     ' parser sees a whole record.
-                                    records(recordIndex) = CStr(ConcatThreeStrings(ResolveFromIndex(37060), records(recordIndex), ResolveFromIndex(36818)))
+                                    records(recordIndex) = ConcatThreeStrings(ResolveFromIndex(37060), records(recordIndex), ResolveFromIndex(36818))
                                     ' At least six fields are expected; indexes 0 to 5 are read
                                     ' below.
                                     fields = ParseRecordFields(records(recordIndex), CStr(ResolveFromIndex(parseKey)))
@@ -194,19 +194,19 @@ Namespace normeTix
 
                                     ' Joins the row text with its columns from index 1 to count
                                     ' minus one, using the same separator each time.
-                                    altLine = CStr(ToText(LateGetMember(altItem, Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing)))
+                                    altLine = ToText(LateGetMember(altItem, Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing))
 
                                     For altIndex = 1 To ToByteValue(SubtractValues(LateGetMember(LateGetMember(altItem, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35712), New Object() {}, Nothing, Nothing, Nothing), 1))
                                         ProcessEvents()
                                         args = New Object() {altIndex}
                                         copyBack = New Boolean() {True}
-                                        altLine = CStr(ToText(ConcatObjects(ConcatStrings(altLine, ResolveFromIndex(35726)), LateGetMember(LateGetMember(altItem, Nothing, ResolveFromIndex(35670), args, Nothing, Nothing, copyBack), Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing))))
+                                        altLine = ToText(ConcatObjects(ConcatStrings(altLine, ResolveFromIndex(35726)), LateGetMember(LateGetMember(altItem, Nothing, ResolveFromIndex(35670), args, Nothing, Nothing, copyBack), Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing)))
                                         If copyBack(0) Then altIndex = CByte(ConvertToType(GetObjectValue(args(0)), GetType(Byte)))
                                     Next
 
                                     ' Opened in append mode and closed after every record, so each
                                     ' line is on disk before the next record is handled.
-                                    altWriter = New System.IO.StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732))), True, CType(GetDefaultEncoding(), System.Text.Encoding))
+                                    altWriter = New System.IO.StreamWriter(ConcatStrings(GetStartupPath(), ResolveFromIndex(35732)), True, CType(GetDefaultEncoding(), System.Text.Encoding))
                                     WriteLineToWriter(altWriter, altLine)
                                     CloseWriter(altWriter)
                                 End If
@@ -215,17 +215,17 @@ Namespace normeTix
                             ' The rank row is written once per keyword, after all its records have
                             ' added their columns.
                             rankItem = GetListItemAt(GetListItems(GetRankList(Me)), GetListItemCount(GetListItems(GetRankList(Me))) - 1)
-                            rankLine = CStr(ToText(LateGetMember(rankItem, Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing)))
+                            rankLine = ToText(LateGetMember(rankItem, Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing))
 
                             For rankIndex = 1 To ToByteValue(SubtractValues(LateGetMember(LateGetMember(rankItem, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35712), New Object() {}, Nothing, Nothing, Nothing), 1))
                                 ProcessEvents()
                                 args = New Object() {rankIndex}
                                 copyBack = New Boolean() {True}
-                                rankLine = CStr(ToText(ConcatObjects(ConcatStrings(rankLine, ResolveFromIndex(35726)), LateGetMember(LateGetMember(rankItem, Nothing, ResolveFromIndex(35670), args, Nothing, Nothing, copyBack), Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing))))
+                                rankLine = ToText(ConcatObjects(ConcatStrings(rankLine, ResolveFromIndex(35726)), LateGetMember(LateGetMember(rankItem, Nothing, ResolveFromIndex(35670), args, Nothing, Nothing, copyBack), Nothing, ResolveFromIndex(35700), New Object() {}, Nothing, Nothing, Nothing)))
                                 If copyBack(0) Then rankIndex = CByte(ConvertToType(GetObjectValue(args(0)), GetType(Byte)))
                             Next
 
-                            rankWriter = New System.IO.StreamWriter(CStr(ConcatStrings(GetStartupPath(), ResolveFromIndex(35768))), True, CType(GetDefaultEncoding(), System.Text.Encoding))
+                            rankWriter = New System.IO.StreamWriter(ConcatStrings(GetStartupPath(), ResolveFromIndex(35768)), True, CType(GetDefaultEncoding(), System.Text.Encoding))
                             WriteLineToWriter(rankWriter, rankLine)
                             CloseWriter(rankWriter)
                         End If

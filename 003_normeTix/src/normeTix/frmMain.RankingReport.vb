@@ -38,7 +38,7 @@ Partial Public Class frmMain
                 For i As Integer = 0 To GetListItemCount(GetListItems(GetAltList(Me))) - 1
                     ProcessEvents()
                     Dim sourceItem As ListViewItem = DirectCast(GetListItemAt(GetListItems(GetAltList(Me)), i), ListViewItem)
-                    Dim rowIndex As Integer = FindRankIndex(CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2))), CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6))), searchType)
+                    Dim rowIndex As Integer = FindRankIndex(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6)), searchType)
                     Dim rankRow As Object
                     If rowIndex = -1 Then
                         AddListItem(GetListItems(GetRankCount(Me)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1)))
@@ -49,7 +49,7 @@ Partial Public Class frmMain
                         ' ResolveFromIndex(1180). Subitems 2 and 4 are later passed through
                         ' ToIntValue and ParseInt, so that starting value must convert to an
                         ' integer.
-                        LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {GetRankTitle(CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2))), CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6))), searchType)}, Nothing, Nothing, Nothing, True)
+                        LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {GetRankTitle(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6)), searchType)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
@@ -107,13 +107,13 @@ Partial Public Class frmMain
                     Dim sourceItem As ListViewItem = DirectCast(GetListItemAt(GetListItems(GetAltList(Me)), i), ListViewItem)
                     ' The key uses subitem 1, which is also the row text, so in this case each row
                     ' text maps to a single key per subitem 6 value.
-                    Dim rowIndex As Integer = FindRankIndex(CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1))), CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6))), searchType)
+                    Dim rowIndex As Integer = FindRankIndex(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6)), searchType)
                     Dim rankRow As Object
                     If rowIndex = -1 Then
                         AddListItem(GetListItems(GetRankCount(Me)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1)))
                         rowIndex = GetListItemCount(GetListItems(GetRankCount(Me))) - 1
                         rankRow = GetListItemAt(GetListItems(GetRankCount(Me)), rowIndex)
-                        LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {GetRankTitle(CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1))), CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6))), searchType)}, Nothing, Nothing, Nothing, True)
+                        LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {GetRankTitle(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6)), searchType)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
@@ -151,13 +151,13 @@ Partial Public Class frmMain
                 For i As Integer = 0 To GetListItemCount(GetListItems(GetAltList(Me))) - 1
                     ProcessEvents()
                     Dim sourceItem As ListViewItem = DirectCast(GetListItemAt(GetListItems(GetAltList(Me)), i), ListViewItem)
-                    Dim rowIndex As Integer = FindRankIndex(CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2))), CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6))), searchType)
+                    Dim rowIndex As Integer = FindRankIndex(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6)), searchType)
                     Dim rankRow As Object
                     If rowIndex = -1 Then
                         AddListItem(GetListItems(GetRankCount(Me)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 1)))
                         rowIndex = GetListItemCount(GetListItems(GetRankCount(Me))) - 1
                         rankRow = GetListItemAt(GetListItems(GetRankCount(Me)), rowIndex)
-                        LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {GetRankTitle(CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2))), CStr(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6))), searchType)}, Nothing, Nothing, Nothing, True)
+                        LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {GetRankTitle(GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 2)), GetSubItemText(GetSubItemAt(GetSubItems(sourceItem), 6)), searchType)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)
                         LateCallMember(LateGetMember(rankRow, Nothing, ResolveFromIndex(35670), New Object() {}, Nothing, Nothing, Nothing), Nothing, ResolveFromIndex(35690), New Object() {ResolveFromIndex(1180)}, Nothing, Nothing, Nothing, True)

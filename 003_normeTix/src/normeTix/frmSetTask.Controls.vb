@@ -26,7 +26,7 @@ Partial Class frmSetTask
     Private Sub HandleNumberKeyPress(sender As Object, e As KeyPressEventArgs) Handles txtNum.KeyPress
         ' Backspace (ChrW(8)) is let through so digits can still be erased. Any other non-digit
         ' key is swallowed by setting Handled.
-        If Char.IsDigit(e.KeyChar) Or e.KeyChar = ChrW(8) Then
+        If Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back Then
             e.Handled = False
         Else
             e.Handled = True

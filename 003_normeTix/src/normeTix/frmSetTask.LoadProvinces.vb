@@ -39,7 +39,7 @@ Partial Public Class frmSetTask
         ' Select Case compares this text exactly with the resource strings below, including case
         ' and spaces. If the text matches no source, the province combo stays empty but both
         ' controls are still enabled.
-        Dim searchText As String = CStr(GetComboText(GetCmbSearch(Me)))
+        Dim searchText As String = GetComboText(GetCmbSearch(Me))
 
         '按搜索类型填充省份
         Select Case searchText

@@ -10,10 +10,10 @@ Partial Public Class frmSetTask
         Select Case True
             Case Asc(e.KeyChar) = Keys.Back
 
-            Case Asc(e.KeyChar) >= 48 AndAlso Asc(e.KeyChar) <= 57
+            Case Asc(e.KeyChar) >= Keys.D0 AndAlso Asc(e.KeyChar) <= Keys.D9
 
             Case Else
-                e.KeyChar = Chr(0)
+                e.KeyChar = ControlChars.NullChar
         End Select
     End Sub
 
@@ -21,10 +21,10 @@ Partial Public Class frmSetTask
         Select Case True
             Case Asc(e.KeyChar) = Keys.Back
 
-            Case Asc(e.KeyChar) >= 48 AndAlso Asc(e.KeyChar) <= 57
+            Case Asc(e.KeyChar) >= Keys.D0 AndAlso Asc(e.KeyChar) <= Keys.D9
 
             Case Else
-                e.KeyChar = Chr(0)
+                e.KeyChar = ControlChars.NullChar
         End Select
     End Sub
 
@@ -150,7 +150,7 @@ Partial Public Class frmSetTask
     Private Sub SuppressInvalidKeys(sender As Object, e As KeyPressEventArgs) Handles txtJg.KeyPress
         ' Char.IsDigit also accepts non-ASCII Unicode digits, so this filter lets through more
         ' than the 48–57 range used by the filters above.
-        Dim flag As Boolean = Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8)
+        Dim flag As Boolean = Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back
         If flag Then
             e.Handled = False
         Else
