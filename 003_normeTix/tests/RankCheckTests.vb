@@ -204,7 +204,7 @@ Public Class RankCheckTests
             f.cmbPro.SelectedIndex = 0
             ' It retries until the filters are set, so it runs beside the test, which waits a bounded time.
             Dim scrape As Func(Of Boolean) = Function()
-                                                 Dim run As Threading.Tasks.Task(Of Object) = Threading.Tasks.Task.Run(Function() GetType(normeTix.frmMain).GetMethod("ScrapeRankings", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing))
+                                                 Dim run As Threading.Tasks.Task(Of Object) = Threading.Tasks.Task.Run(Function() GetType(normeTix.frmMain).GetMethod("SetRegionFilters", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing))
                                                  Assert.True(run.Wait(30000))
                                                  Return CBool(run.Result)
                                              End Function

@@ -121,7 +121,7 @@ Namespace normeTix
             If CompareStrings(GetComboText(GetDeviceComboBox(Me)), ResolveFromIndex(2442), False) = 0 Then
                 Dim engine As String = GetComboText(GetSearchComboBox(Me))
                 If CompareStrings(engine, ResolveFromIndex(2422), False) = 0 Then
-                    If Not ScrapeRankings() Then
+                    If Not SetRegionFilters() Then
                         ShowMessage(ResolveFromIndex(34862), MsgBoxStyle.OkOnly, Nothing)
                         EnableControls()
                         Return
@@ -152,7 +152,7 @@ Namespace normeTix
             Else
                 Dim engine As String = GetComboText(GetSearchComboBox(Me))
                 If CompareStrings(engine, ResolveFromIndex(2422), False) = 0 Then
-                    If Not ScrapeRankings() Then
+                    If Not SetRegionFilters() Then
                         ShowMessage(ResolveFromIndex(34862), MsgBoxStyle.OkOnly, Nothing)
                         EnableControls()
                         Return

@@ -14,7 +14,7 @@ Partial Public Class frmMain
     ''' up to ten times; then it returns False, as when an element never appears or the browser
     ''' session is closed.
     ''' </summary>
-    Private Function ScrapeRankings() As Boolean
+    Private Function SetRegionFilters() As Boolean
         Dim result As Boolean
         Dim retry As Integer = 0
         Do
