@@ -21,7 +21,7 @@ Namespace AppSettings
         Public Shared QueryInterval As Integer
 
         ''' <summary>Ends the running processes of that name.</summary>
-        Public Shared Sub ProcessSelectedFile(ByVal name As String)
+        Public Shared Sub KillProcesses(ByVal name As String)
             For Each p As Process In Process.GetProcessesByName(name)
                 p.Kill()
             Next

@@ -11,7 +11,7 @@ Public Class frmChrome
         End If
         ' Any failure shows one generic message and leaves the form open.
         Try
-            AppSettings.BindingOptions.ProcessSelectedFile("chrome")
+            AppSettings.BindingOptions.KillProcesses("chrome")
             ' Overwrites chromedriver.exe in the program folder. The source name is the chosen
             ' entry plus the ".exe" that frmChrome_Load removed.
             System.IO.File.Copy(Application.StartupPath & "\chromedriver\" & cmbVersion.Text & ".exe", Application.StartupPath & "\chromedriver.exe", True)
